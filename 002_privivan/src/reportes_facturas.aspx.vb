@@ -1,0 +1,4 @@
+Partial Public Class reportes_facturas
+    Inherits System.Web.UI.Page
+
+End Class
