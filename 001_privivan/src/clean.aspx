@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="clean.aspx.vb" Inherits="privivan.clean"%><%@ Reference Page="~/comunes/sql.aspx"%>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="clean.aspx.vb" Inherits="privivan.clean"%><%@ Reference Page="~/comunes/sql.aspx"%>
 <html>
 	<head>
 		<TITLE>Session Cleanup</TITLE>

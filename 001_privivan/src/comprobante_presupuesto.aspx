@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="comprobante_presupuesto.aspx.vb" Inherits="privivan.comprobante_presupuesto"%><%@ Reference Page="~/comunes/sql.aspx"%>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="comprobante_presupuesto.aspx.vb" Inherits="privivan.comprobante_presupuesto"%><%@ Reference Page="~/comunes/sql.aspx"%>
 <!DOCTYPE HTML PUBLIC "-//W3C//DTD HTML 4.0 Transitional//EN">
 <html>
 	<head>

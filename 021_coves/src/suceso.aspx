@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="suceso.aspx.vb" Inherits="coves.suceso"%><%@ Register TagPrefix="cc1" Namespace="MsgBox" Assembly="MsgBox" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="suceso.aspx.vb" Inherits="coves.suceso"%><%@ Register TagPrefix="cc1" Namespace="MsgBox" Assembly="MsgBox" %>
 <!DOCTYPE HTML PUBLIC "-//W3C//DTD HTML 4.0 Transitional//EN">
 <html>
 	<head>

@@ -1,4 +1,4 @@
-<%@ Page Language="vb" aspcompat="true" AutoEventWireup="false" Inherits="privivan.selvoto_configuracion" CodeFile="selvoto_configuracion.aspx.vb" %>
+<%@ Page Language="vb" aspcompat="true" AutoEventWireup="false" Inherits="privivan.selvoto_configuracion" CodeBehind="selvoto_configuracion.aspx.vb" %>
 <!-- #include file ="comunes/sql.aspx" -->
 <%
 	

@@ -1,0 +1,1 @@
+<%@ Application Language="vb" ClassName="aplicacion" Inherits="ASP.global_asax" %>
