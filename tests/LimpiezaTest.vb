@@ -28,18 +28,29 @@ Public Class LimpiezaTest
     Public Sub SinBaseDeDatosVaALaPaginaDeError()
         Dim config = Path.Combine(Sitio("privivan"), "web.config")
         Dim original = File.ReadAllText(config)
+        Dim b As New Navegador()
         Try
             File.WriteAllText(config, Text.RegularExpressions.Regex.Replace(original, "Data Source=127\.0\.0\.1,\d+", "Data Source=127.0.0.1,9;Connect Timeout=2"))
-            Dim b As New Navegador()
-            For intento = 1 To 20
-                b.Abrir("/privivan/comunes/clean.aspx?NumEs=1&idenvalidar=K9")
-                If b.Redirecciones.Count > 0 AndAlso b.Redirecciones(0).Contains("error.aspx") Then Exit For
-                Threading.Thread.Sleep(500)
-            Next
+            Assert.True(Esperar(b, "error.aspx"))
             Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=0&ref=Base Datos: selvoto, Servidor: 127.0.0.1&error=", b.Redirecciones(0))
             Assert.Contains("No se pudo Conectar a la Base de Datos", b.Html)
         Finally
             File.WriteAllText(config, original)
+            Esperar(New Navegador(), "selvoto_operacion.aspx")
         End Try
     End Sub
+
+    ' The application restarts when its web.config changes: asks clean.aspx until it redirects
+    ' where expected.
+    Private Shared Function Esperar(ByVal b As Navegador, ByVal destino As String) As Boolean
+        For intento = 1 To 60
+            Try
+                b.Abrir("/privivan/comunes/clean.aspx?NumEs=0&idenvalidar=K9")
+                If b.Redirecciones.Count > 0 AndAlso b.Redirecciones(0).Contains(destino) Then Return True
+            Catch ex As AggregateException
+            End Try
+            Threading.Thread.Sleep(500)
+        Next
+        Return False
+    End Function
 End Class
