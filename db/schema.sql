@@ -88,6 +88,20 @@ create table TOpcionesAut (
     primary key (NumUsuario, opcion)
 );
 
+-- coves users: the legacy login (SobreNombre, Clave) of a station, and the options they hold
+create table TUsuariosCoves (
+    NumUsuarioCoves int primary key,
+    SobreNombre     citext not null default '',
+    Clave           citext not null default '',
+    NumEs           int not null default 0
+);
+
+create table TOpcionesCoves (
+    NumUsuarioCoves int not null,
+    Opcion          int not null,                            -- 71 cambio de modo de operacion
+    primary key (NumUsuarioCoves, Opcion)
+);
+
 create table TDespachadores (
     NumDesp       int primary key,
     SobreNombre   citext not null default '',                -- 'BORRADO.' marks a deleted attendant

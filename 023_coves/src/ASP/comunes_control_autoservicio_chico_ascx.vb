@@ -5,7 +5,7 @@ Namespace Global.ASP
 ''' and gives them the fields the code-behind uses.
 ''' </summary>
 <System.Runtime.CompilerServices.CompilerGlobalScope()> _
-Public Class comunes_control_autoservicio_chico_ascx
+Public Class comunes_control_autoservicio_ascx
     Inherits Global.coves.control_autoservicio_chico
 
     Private Shared __initialized As Boolean
@@ -100,7 +100,7 @@ Public Class comunes_control_autoservicio_chico_ascx
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()> _
-    Private Sub __BuildControlTree(ByVal __ctrl As comunes_control_autoservicio_chico_ascx)
+    Private Sub __BuildControlTree(ByVal __ctrl As comunes_control_autoservicio_ascx)
         Dim imagen As Global.System.Web.UI.WebControls.Image
         Dim monto, volumen, prepago, siglas, noAut As Global.System.Web.UI.WebControls.Label
         Dim parser As Global.System.Web.UI.IParserAccessor = __ctrl
