@@ -160,7 +160,7 @@ Partial Class autoservicio_visual
             Reader = Comm.ExecuteReader
             Reader.Read()
 
-            Me.CNumEs.Text = CStr(Reader.Item("NumEs"))
+            If Me.CNumEs.Text = "" Then Me.CNumEs.Text = CStr(Reader.Item("NumEs"))
             
             Reader.Close()
         Catch
