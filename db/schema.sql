@@ -563,3 +563,28 @@ create table TMovsOperacion (                                -- 016
 -- 018 calls PrivivanMantenimientos.SP_RegistroConductores; its schema is created here,
 -- the procedure comes with the procedures.
 create schema if not exists PrivivanMantenimientos;
+
+------------------------------------------------------------------------------
+-- Connections (024 conexiones.aspx): the state of the centres, dispensers and
+-- printers, and the program versions (the grids' column names)
+------------------------------------------------------------------------------
+alter table TCentrosSelvoto add column EstadoConexion citext not null default '';
+
+create table TDispensarios (
+    NumDispensario int primary key,
+    Descripcion    citext not null default '',
+    DireccionIP    citext not null default '',
+    EstadoConexion citext not null default ''
+);
+
+create table TImpresoras (
+    NumImpresora     int primary key,
+    Descripcion      citext not null default '',
+    NombreODireccion citext not null default '',
+    EstadoConexion   citext not null default ''
+);
+
+create table TVersiones (
+    Programa citext primary key,
+    Version  citext not null default ''
+);

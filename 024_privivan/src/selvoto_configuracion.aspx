@@ -113,9 +113,9 @@
 	mostrarbancotarjeta=false
 	mostrarempresalentmetros=false
 	
-	ConnSelvoto=Server.CreateObject("Adodb.connection")
-	rsradec=Server.CreateObject("Adodb.recordset")
-	rs_aux=Server.CreateObject("Adodb.recordset")
+	ConnSelvoto=CreateObject("Adodb.connection")
+	rsradec=CreateObject("Adodb.recordset")
+	rs_aux=CreateObject("Adodb.recordset")
 	
 	ConnSelvoto.ConnectionString=Application("ConexionAsp")
 	ConnSelvoto.Open

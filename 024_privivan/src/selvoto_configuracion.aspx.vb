@@ -1,6 +1,6 @@
 Imports System.data.SqlClient
 
-Partial Class selvoto_configuracion
+Partial Public Class selvoto_configuracion
     Inherits System.Web.UI.Page
 
 End Class
