@@ -415,6 +415,7 @@ create table TFacturas (
     Concepto         citext not null default '',
     Monto            numeric(18,4) not null default 0,
     MontoPagado      numeric(18,4) not null default 0,
+    TipoPago         int not null default 0,                 -- TTPago (010 FacturaRapida)
     Cancelada        int not null default 0,
     SerieElectronica int not null default 0,
     FolioInicial     int not null default 0,

@@ -14,4 +14,11 @@ Public Class Identificador
         If actual & "" <> "" Then Return actual
         Throw New ApplicationException("No hay identificador para la estacion de trabajo " & idSession)
     End Function
+
+    ' Asks the workstation at this address to print the invoice file of the series. The request to
+    ' the workstation's terminal is the rest of the program; the caller only needs a reply, which
+    ' it passes on and nobody reads.
+    Public Shared Function PedirImpresionFactura(ByVal ip As String, ByVal descripcionSerie As String) As String
+        Return ""
+    End Function
 End Class

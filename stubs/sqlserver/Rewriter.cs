@@ -142,6 +142,9 @@ public static class Rewriter
                         Repl[i] = Ident(s); break;
                     case TSqlTokenType.UnicodeStringLiteral:
                         Repl[i] = s.Substring(1); break;
+                    // T-SQL ends a number at a letter ("5and"); PostgreSQL wants a space there.
+                    case TSqlTokenType.Integer or TSqlTokenType.Numeric when i < b && char.IsLetter((Toks[i + 1].Text ?? " ")[0]):
+                        Repl[i] = s + " "; break;
                     case TSqlTokenType.Variable:
                         var low = s.ToLowerInvariant();
                         if (low == "@@identity") Repl[i] = "lastval()";
