@@ -28,6 +28,8 @@ Public Class FacturacionTest
         Ejecutar("Delete From TFacturas Where NumSerie in (800, 801)")
         Ejecutar("Delete From TMovs Where NumMov between 800000 and 800099 or NumSerie in (800, 801)")
         Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumPosCarga, Producto, Volumen, Precio, IEPS, Monto, Fecha) Values (800001, 2, 1, 801, 10, 20, 0.5, 200, getdate())")
+        Ejecutar("Delete From TTransaccionesFacturaElectronica Where NumSerie = 801")
+        Ejecutar("Delete From TFacturasElectronicas Where SerieE = 'E801'")
         Ejecutar("Delete From TSeriesFact Where NumSerie in (800, 801)")
         Ejecutar("Insert Into TSeriesFact (NumSerie, Descripcion, NumFacturaSerie, SerieElectronica, NumFormatoFactura, NumEs) Values (800, 'T800', 500, 0, 800, 800), (801, 'E801', 70, 1, 801, 800)")
         Ejecutar("Delete From TTFormatoFactura Where NumFormatoFactura in (800, 801)")
@@ -99,5 +101,107 @@ Public Class FacturacionTest
         Assert.Equal(Space(40) & "    532.00", lineas(4))
         Assert.Equal("QUINIENTOS TREINTA Y DOS PESOS 00/100 M.N.", Regex.Replace(lineas(5).Trim(), " +", " "))
         Assert.StartsWith("NF:800001,", lineas(6))
+    End Sub
+
+    <Fact>
+    Public Sub EligeLaSeriePorSuBotonLaCambiaYCierra()
+        Preparar()
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws802")
+        Assert.EndsWith("/privivan/facturacion/selecciona_serie.aspx?Opcion=99", b.Redirecciones(0))
+        Assert.Contains("ESTACION 800", b.Html)
+        Dim renglon = b.Html.Split({"<tr"}, StringSplitOptions.None).First(Function(r) r.Contains(">E801<"))
+        Dim elegir = Regex.Match(renglon, "name=""([^""]+)"" value=""Elegir""").Groups(1).Value
+        b.Enviar(New Dictionary(Of String, String) From {{elegir, "Elegir"}})
+        Assert.EndsWith("/privivan/facturacion/factura_pv/factura_pv.aspx?opcion=8&NumEmpresa=800", b.Redirecciones(0))
+        Assert.Contains("E80170", b.Html)
+        Assert.Contains("value=""Cambiar Serie""", b.Html)
+
+        b.Enviar(New Dictionary(Of String, String) From {{"BtnCambiarSerie", "Cambiar Serie"}})
+        Assert.EndsWith("/privivan/facturacion/selecciona_serie.aspx?Opcion=99", b.Redirecciones(0))
+        b.Enviar(New Dictionary(Of String, String) From {{"BtnCerrar", "Cerrar"}})
+        Assert.EndsWith("/privivan/selvoto_operacion.aspx", b.Redirecciones(0))
+    End Sub
+
+    <Fact>
+    Public Sub RechazaTicketsFacturadosDeEmpresaOCaducados()
+        Preparar()
+        Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumPosCarga, Producto, Volumen, Precio, Monto, Fecha, NumFactura, NumEmpresa) Values " &
+                 "(800002, 2, 1, 801, 1, 20, 20, getdate(), 7, 0), (800003, 2, 1, 801, 1, 20, 20, getdate(), 0, 800), (800004, 2, 1, 801, 1, 20, 20, getdate() - 2, 0, 0)")
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        Buscar(b, "800002 ")
+        Assert.Contains("Este Movimiento ya esta Facturado", b.Html)
+        Buscar(b, "800003 ")
+        Assert.Contains("Este Movimiento Pertenece a una Empresa", b.Html)
+        Buscar(b, "800004 ")
+        Assert.Contains("Caducado para este Usuario", b.Html)
+        Assert.Equal(0, Renglones(b))
+    End Sub
+
+    <Fact>
+    Public Sub NoPasaDelLimiteDeArticulosDeLaSerie()
+        Preparar()
+        Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumPosCarga, Producto, Volumen, Precio, Monto, Fecha) Values (800002, 2, 1, 801, 1, 21, 21, getdate())")
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        Buscar(b, "LAVA802")
+        Buscar(b, "7500800")
+        Buscar(b, "800001 ")
+        ' The series' format takes 3 articles: a fourth is not added.
+        Buscar(b, "800002 ")
+        Assert.Equal(3, Renglones(b))
+        ' Meanwhile, in another window of the session, the series is chosen again with a format of 2.
+        Dim pagina = b.Html, url = b.Url
+        Ejecutar("Update TTFormatoFactura Set NumArtFact = 2 Where NumFormatoFactura = 800")
+        b.Abrir("/privivan/facturacion/selecciona_serie.aspx?Opcion=99")
+        b.Html = pagina
+        b.Url = url
+        b.Enviar(New Dictionary(Of String, String) From {{"BtnRealizarFactura", "Realizar Factura"}, {"ChkImprimirFactura", "on"}})
+        Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=912&error=Grid 3&sql=Session 2", b.Redirecciones(0))
+        Assert.Equal(0, CInt(Valor("Select count(*) From TFacturas Where NumSerie = 800")))
+        Assert.Equal(0, CInt(Valor("Select count(*) From TArticulosFactura Where NumSerie = 800")))
+    End Sub
+
+    <Fact>
+    Public Sub SiLaFacturaNoSePuedeCrearNoGuardaNada()
+        Preparar()
+        ' The series' next number is already taken.
+        Ejecutar("Insert Into TFacturas (NumSerie, NumFactura, NumEmpresa, Monto) Values (800, 500, 800, 1)")
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        Buscar(b, "800001 ")
+        Buscar(b, "7500800")
+        b.Enviar(New Dictionary(Of String, String) From {{"BtnRealizarFactura", "Realizar Factura"}, {"ChkImprimirFactura", "on"}})
+        Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=-1&ref=No se Pudo Insertar la Factura Rapida", b.Redirecciones(0))
+        Assert.Equal(0, CInt(Valor("Select count(*) From TArticulosFactura Where NumSerie = 800")))
+        Assert.Equal(0, CInt(Valor("Select NumFactura From TMovs Where NumMov = 800001")))
+        Assert.Equal(0, CInt(Valor("Select count(*) From TMovs Where NumSerie = 800")))
+        Assert.Equal(500, CInt(Valor("Select NumFacturaSerie From TSeriesFact Where NumSerie = 800")))
+    End Sub
+
+    <Fact>
+    Public Sub UnaSerieElectronicaEncolaLaFacturaYEsperaSuArchivo()
+        Preparar()
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws801")
+        Buscar(b, "LAVA802")
+        ' The electronic-invoice service, outside the program: completes the queued transaction.
+        Dim servicio = Threading.Tasks.Task.Run(
+            Sub()
+                For intento = 1 To 100
+                    Dim t = Valor("Select NumTransaccion From TTransaccionesFacturaElectronica Where NumSerie = 801 and NumFactura = 70 and Operacion = 'GeneraCFD'")
+                    If t IsNot Nothing Then
+                        Ejecutar("Insert Into TFacturasElectronicas (NumFacturaE, SerieE, NombreArchivo) Values (70, 'E801', 'E801-70')")
+                        Ejecutar("Update TTransaccionesFacturaElectronica Set Estado = 8, NumFacturaE = 70, SerieE = 'E801' Where NumTransaccion = @p0", t)
+                        Return
+                    End If
+                    Threading.Thread.Sleep(100)
+                Next
+            End Sub)
+        b.Enviar(New Dictionary(Of String, String) From {{"BtnRealizarFactura", "Realizar Factura"}, {"ChkImprimirFactura", "on"}})
+        servicio.Wait()
+        Assert.Contains("/privivan/facturacion/listar_empresas_factura.aspx?NombreArchivoFacturaElectronica= E801-70.pdf&opcion=8", b.Redirecciones(0))
+        Assert.Equal(1, CInt(Valor("Select SerieElectronica From TFacturas Where NumSerie = 801 and NumFactura = 70")))
     End Sub
 End Class

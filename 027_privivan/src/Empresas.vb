@@ -56,7 +56,7 @@ Public Module Empresas
                 End If
                 ' BuscaEstado returns an Integer, so only a number is spliced into the SQL text;
                 ' every other value travels as a parameter.
-                sql = "Insert Into TEmpresas (RazonSocial, Siglas, Direccion, Colonia, Ciudad, Estado, CodigoPostal, Telefono, Fax, RFC, TipoEmpresa, DiasAutSem) Values (@RazonSocial, @Siglas, @Direccion, @Colonia, @Ciudad, " & BuscaEstado(Cnn, Estado).ToString & ", @Tel, @CP, @NombreCorto, @RFC, 3, '0000000')"
+                sql = "Insert Into TEmpresas (RazonSocial, Siglas, Direccion, Colonia, Ciudad, Estado, CodigoPostal, Telefono, Fax, RFC, TipoEmpresa, DiasAutSem) Values (@RazonSocial, @Siglas, @Direccion, @Colonia, @Ciudad, " & BuscaEstado(Cnn, Estado).ToString & ", @CP, @Tel, @NombreCorto, @RFC, 3, '0000000')"
                 comando.CommandText = sql
                 comando.Parameters.Clear()
                 comando.Parameters.AddWithValue("@RazonSocial", RazonSocial)
