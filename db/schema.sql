@@ -36,6 +36,7 @@ create table TEstaciones (
     Siglas             citext not null default '',
     OpcionesEstacion   citext not null default '00000000',   -- char 5 cortes PC, 6 corte page, 7, 8 desglose sin impuestos
     NumImpAutoServicio int    not null default 0,
+    RFC                citext not null default '',           -- 001 charge/credit ticket
     Estado             int    not null default 0             -- TEstados
 );
 

@@ -262,7 +262,7 @@ Partial Class listar_empresas
 
     Private Sub DatosEmpresa_DeleteCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DatosEmpresa.DeleteCommand
         If e.Item.Cells(0).Text > "0" Then
-            Response.Redirect("/privivan/reportes/repempresas/reportes_empresa.aspx?RM=1&NumEmpresa=" & e.Item.Cells(0).Text)
+            Response.Redirect("/privivan/reportes/repempresas/reporte_empresa.aspx?RM=1&NumEmpresa=" & e.Item.Cells(0).Text)
         End If
     End Sub
     Private Sub MensajeBaja_YesChoosed(ByVal sender As System.Object, ByVal Key As String) Handles MensajeBaja.YesChoosed

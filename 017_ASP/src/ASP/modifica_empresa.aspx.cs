@@ -116,5 +116,139 @@ namespace ASP {
             @__ctrl.Text = "Aceptar";
             return @__ctrl;
         }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        public empresas_modifica_empresa_aspx() {
+            this.AppRelativeVirtualPath = "~/empresas/modifica_empresa.aspx";
+        }
+        
+        protected override bool SupportAutoEvents {
+            get {
+                return false;
+            }
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        private global::System.Web.UI.WebControls.TextBox @__BuildControlTextBox(string id, bool oculto) {
+            global::System.Web.UI.WebControls.TextBox @__ctrl;
+            @__ctrl = new global::System.Web.UI.WebControls.TextBox();
+            @__ctrl.ApplyStyleSheetSkin(this);
+            @__ctrl.ID = id;
+            if (oculto) {
+                @__ctrl.Style["display"] = "none";
+            }
+            return @__ctrl;
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        private global::System.Web.UI.WebControls.DropDownList @__BuildControlDropDownList(string id) {
+            global::System.Web.UI.WebControls.DropDownList @__ctrl;
+            @__ctrl = new global::System.Web.UI.WebControls.DropDownList();
+            @__ctrl.ApplyStyleSheetSkin(this);
+            @__ctrl.ID = id;
+            return @__ctrl;
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        private global::System.Web.UI.WebControls.Button @__BuildControlBtnCancelar() {
+            global::System.Web.UI.WebControls.Button @__ctrl;
+            @__ctrl = new global::System.Web.UI.WebControls.Button();
+            this.BtnCancelar = @__ctrl;
+            @__ctrl.ApplyStyleSheetSkin(this);
+            @__ctrl.ID = "BtnCancelar";
+            @__ctrl.Text = "Cancelar";
+            return @__ctrl;
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        private global::System.Web.UI.HtmlControls.HtmlForm @__BuildControlforma() {
+            global::System.Web.UI.HtmlControls.HtmlForm @__ctrl;
+            @__ctrl = new global::System.Web.UI.HtmlControls.HtmlForm();
+            this.forma = @__ctrl;
+            @__ctrl.ID = "forma";
+            @__ctrl.Method = "post";
+            global::System.Web.UI.IParserAccessor @__parser = ((global::System.Web.UI.IParserAccessor)(@__ctrl));
+            this.Mensaje = new global::MsgBox.MsgBox();
+            this.Mensaje.ID = "Mensaje";
+            @__parser.AddParsedSubObject(this.Mensaje);
+            this.idenvalidar = new global::System.Web.UI.HtmlControls.HtmlInputHidden();
+            this.idenvalidar.ID = "idenvalidar";
+            @__parser.AddParsedSubObject(this.idenvalidar);
+            @__parser.AddParsedSubObject(this.CNumUsuario = this.@__BuildControlTextBox("CNumUsuario", true));
+            @__parser.AddParsedSubObject(this.CBanderaCambioTipoEmpresa = this.@__BuildControlTextBox("CBanderaCambioTipoEmpresa", true));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("\r\n<table>\r\n<tr><td>Empresa</td><td>"));
+            @__parser.AddParsedSubObject(this.CNumEmpresa = this.@__BuildControlTextBox("CNumEmpresa", false));
+            this.CNumEmpresa.ReadOnly = true;
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Razon Social</td><td>"));
+            @__parser.AddParsedSubObject(this.CRazonSocial = this.@__BuildControlTextBox("CRazonSocial", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Nombre Corto</td><td>"));
+            @__parser.AddParsedSubObject(this.CSiglas = this.@__BuildControlTextBox("CSiglas", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>RFC</td><td>"));
+            @__parser.AddParsedSubObject(this.CRFC = this.@__BuildControlTextBox("CRFC", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Numero de Cuenta</td><td>"));
+            @__parser.AddParsedSubObject(this.CNumeroCuenta = this.@__BuildControlTextBox("CNumeroCuenta", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Direccion</td><td>"));
+            @__parser.AddParsedSubObject(this.CDireccion = this.@__BuildControlTextBox("CDireccion", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Colonia</td><td>"));
+            @__parser.AddParsedSubObject(this.CColonia = this.@__BuildControlTextBox("CColonia", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Ciudad</td><td>"));
+            @__parser.AddParsedSubObject(this.CCiudad = this.@__BuildControlTextBox("CCiudad", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Estado</td><td>"));
+            @__parser.AddParsedSubObject(this.CEstado = this.@__BuildControlDropDownList("CEstado"));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Codigo Postal</td><td>"));
+            @__parser.AddParsedSubObject(this.CCodigoPostal = this.@__BuildControlTextBox("CCodigoPostal", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Telefono</td><td>"));
+            @__parser.AddParsedSubObject(this.CTelefono = this.@__BuildControlTextBox("CTelefono", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Fax</td><td>"));
+            @__parser.AddParsedSubObject(this.CFax = this.@__BuildControlTextBox("CFax", false));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td>Tipo de Empresa</td><td>"));
+            @__parser.AddParsedSubObject(this.CTipoEmpresa = this.@__BuildControlDropDownList("CTipoEmpresa"));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n<tr><td></td><td>"));
+            @__parser.AddParsedSubObject(this.@__BuildControlH120());
+            @__parser.AddParsedSubObject(this.@__BuildControlH121());
+            @__parser.AddParsedSubObject(this.@__BuildControlH122());
+            @__parser.AddParsedSubObject(this.@__BuildControlH123());
+            @__parser.AddParsedSubObject(this.@__BuildControlH124());
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("</td></tr>\r\n</table>\r\n"));
+            @__parser.AddParsedSubObject(this.@__BuildControlBtnAceptar());
+            @__parser.AddParsedSubObject(this.@__BuildControlBtnCancelar());
+            return @__ctrl;
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        private void @__BuildControlTree(empresas_modifica_empresa_aspx @__ctrl) {
+            this.InitializeCulture();
+            global::System.Web.UI.IParserAccessor @__parser = ((global::System.Web.UI.IParserAccessor)(@__ctrl));
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("\r\n<html>\r\n<head><title>Modificar Empresa</title></head>\r\n<body>\r\n"));
+            @__parser.AddParsedSubObject(this.@__BuildControlforma());
+            @__parser.AddParsedSubObject(new global::System.Web.UI.LiteralControl("\r\n</body>\r\n</html>\r\n"));
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        protected override void FrameworkInitialize() {
+            base.FrameworkInitialize();
+            this.@__BuildControlTree(this);
+            this.Request.ValidateInput();
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        public override int GetTypeHashCode() {
+            return 1757430451;
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        public override void ProcessRequest(global::System.Web.HttpContext context) {
+            base.ProcessRequest(context);
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        public virtual global::System.IAsyncResult BeginProcessRequest(global::System.Web.HttpContext context, global::System.AsyncCallback cb, object data) {
+            return this.AsyncPageBeginProcessRequest(context, cb, data);
+        }
+        
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        public virtual void EndProcessRequest(global::System.IAsyncResult ar) {
+            this.AsyncPageEndProcessRequest(ar);
+        }
     }
 }
