@@ -580,3 +580,17 @@ create table TMovsOperacion (                                -- 016
 -- 018 calls PrivivanMantenimientos.SP_RegistroConductores; its schema is created here,
 -- the procedure comes with the procedures.
 create schema if not exists PrivivanMantenimientos;
+
+-- 018: a driver's vehicle, licence and exam data, as PrivivanMantenimientos.SP_RegistroConductores writes them.
+alter table TConductores
+    add column Nombre               citext not null default '',
+    add column NumVehiculo          int    not null default 0,
+    add column ABTipo               int    not null default 0,
+    add column FechaRevision        timestamp,
+    add column FechaVigenciaABI     timestamp,
+    add column FechaVigenciaChofer  timestamp,
+    add column FechaVigenciaPermiso timestamp,
+    add column NoPsicometrico       citext not null default '',
+    add column NoExamenMedico       citext not null default '',
+    add column FechaExamenMedico    timestamp,
+    add column FechaPsicometrico    timestamp;

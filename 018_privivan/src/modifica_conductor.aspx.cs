@@ -10,6 +10,8 @@ namespace privivan
 
         protected void Page_Load(object sender, EventArgs e)
         {
+            // A save comes back with its outcome in Val, which becomes the page's mode.
+            if (Request.QueryString["Val"] != null) Session["la_session"] = Request.QueryString["Val"];
           
             if (!IsPostBack)
             {
