@@ -47,7 +47,6 @@ namespace ASP {
                 global::ASP.vehiculos_alta_vehiculo_aspx.@__stringResource = this.ReadStringResource();
                 global::ASP.vehiculos_alta_vehiculo_aspx.@__initialized = true;
             }
-            this.AspCompatMode = true;
         }
 
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
@@ -86,12 +85,17 @@ namespace ASP {
 
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
         public virtual System.IAsyncResult BeginProcessRequest(System.Web.HttpContext context, System.AsyncCallback cb, object data) {
-            return this.AspCompatBeginProcessRequest(context, cb, data);
+            // Mono does not implement AspCompatBeginProcessRequest: the page is processed here and
+            // the call completes at once.
+            this.ProcessRequest(context);
+            System.Threading.Tasks.TaskCompletionSource<object> hecho = new System.Threading.Tasks.TaskCompletionSource<object>(data);
+            hecho.SetResult(null);
+            if (cb != null) cb(hecho.Task);
+            return hecho.Task;
         }
 
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
         public virtual void EndProcessRequest(System.IAsyncResult ar) {
-            this.AspCompatEndProcessRequest(ar);
         }
     }
 }
