@@ -265,8 +265,8 @@ Partial Public Class reporte_remoto
                     Movimientos = Abonos - Cargos - Ventas
 
                     Dim Archivo As String
-                    Archivo = "\privivan\temporales\MovimientosRemoto.txt"
-                    Dim FSO As Object = Server.CreateObject("Scripting.FileSystemObject")
+                    Archivo = "/privivan/temporales/MovimientosRemoto.txt"
+                    Dim FSO As Object = CreateObject("Scripting.FileSystemObject")
                     Dim Movs As Object = FSO.CreateTextFile(Server.MapPath(Archivo)) 'Abrir el archivo como salida
 
                     Str = "select numempresa,siglas,razonsocial from tempresas Where numempresa = " & NumEmpresa.ToString

@@ -133,7 +133,7 @@ Partial Public Class reporte_gasolinera
                     ' selected report is still set up below.
                     If Archivo = 1 Then
                         ' Every export writes to this same file name.
-                        Dim NumArchivo As String = "\privivan\temporales\MovimientosGasolinera.txt"
+                        Dim NumArchivo As String = "/privivan/temporales/MovimientosGasolinera.txt"
                         Dim Conn As SqlConnection = Nothing
                         Dim Cmd As New SqlCommand
                         Dim DR As SqlDataReader = Nothing
@@ -149,7 +149,7 @@ Partial Public Class reporte_gasolinera
                         End Try
                         Dim FileSystemObj As Object
                         Dim dtStream
-                        FileSystemObj = Server.CreateObject("Scripting.FileSystemObject")
+                        FileSystemObj = CreateObject("Scripting.FileSystemObject")
                         dtStream = FileSystemObj.CreateTextFile(Server.MapPath(NumArchivo))
 
                         'Encabezado del archivo
@@ -161,6 +161,7 @@ Partial Public Class reporte_gasolinera
                         dtStream.writeLine(DR("NumEs").ToString & " ," & DR("Siglas") & "  ," & DR("RazonSocial"))
                         dtStream.writeLine("-------------------------------------------------------------------------------------------------------------------------")
                         dtStream.writeLine()
+                        DR.Close()
                         dtStream.writeLine("Fecha              ,Folio  ,Vehiculo  ,Conductor      ,Descripcion    ,Producto  ,Volumen   ,Monto     ,Kilometraje,Depto         ,NumFactura,RFC Empresa")
                         ' Each line is built in SQL. Style 20 gives "yyyy-mm-dd hh:mi:ss",
                         ' str(nummov,7) right-aligns the folio in 7 characters, and

@@ -1316,10 +1316,10 @@ Namespace Global.ASP
             ' The ADO objects are late-bound through Object, so EOF, Find, movenext and close are
             ' resolved at run time and are not checked when compiling. VB late binding ignores
             ' case, which is why both EOF and eof work below.
-            cn = Server.CreateObject("Adodb.connection")
-            rsOpciones = Server.CreateObject("Adodb.recordset")
-            rsCentros = Server.CreateObject("Adodb.recordset")
-            rsConfig = Server.CreateObject("Adodb.recordset")
+            cn = CreateObject("Adodb.connection")
+            rsOpciones = CreateObject("Adodb.recordset")
+            rsCentros = CreateObject("Adodb.recordset")
+            rsConfig = CreateObject("Adodb.recordset")
             ' The connection string comes from application state.
             cn.ConnectionString = Application("ConexionAsp")
             cn.Open()

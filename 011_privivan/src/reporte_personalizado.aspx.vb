@@ -1,0 +1,3 @@
+Partial Public Class reporte_personalizado
+    Inherits System.Web.UI.Page
+End Class
