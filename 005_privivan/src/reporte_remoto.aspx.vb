@@ -7,6 +7,7 @@ Imports System.Web.UI
 
 Partial Public Class reporte_remoto
     Inherits System.Web.UI.Page
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Public Parametros As New ParameterFields
 
@@ -82,8 +83,8 @@ Partial Public Class reporte_remoto
 
             Select Case TipoReporte
                 Case 0
-                    Saldo = SaldosVentas("SaldoI", "")
-                    Saldoa = SaldosVentas("SaldoF", "")
+                    Saldo = SaldosVentas("SaldoF", "")
+                    Saldoa = SaldosVentas("SaldoI", "")
                     Abonos = SaldosVentas("TAbonos", "")
                     Cargos = SaldosVentas("TCargos", "")
                     Ventas = SaldosVentas("TVentas", "")

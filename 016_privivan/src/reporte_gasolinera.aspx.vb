@@ -361,7 +361,7 @@ Partial Public Class reporte_gasolinera
                     ' A list such as the default "1,2" is not numeric, so the balances report
                     ' falls back to type 3. A single number passes through to the procedure
                     ' unquoted.
-                    If Not IsNumeric(TipoEmpresa) Then TipoEmpresa = "3"
+                    If Not Integer.TryParse(TipoEmpresa, Nothing) Then TipoEmpresa = "3"
                     Dim SQL As String = "Set DateFormat dmy " & _
                         "Exec ReporteSaldos '" & TextoSQL(EmpresaInicial) & "','" & TextoSQL(EmpresaFinal) & "','" & FechaHasta & "'," & TipoEmpresa
                     SQL = Resumen("Procedimiento", SQL)
