@@ -38,6 +38,12 @@ create table TEstaciones (
     NumImpAutoServicio int    not null default 0,
     Estado             int    not null default 0             -- TEstados
 );
+-- 002/011: the station's header on the invoice reports.
+alter table TEstaciones add column RFC       citext not null default '';
+alter table TEstaciones add column Direccion citext not null default '';
+alter table TEstaciones add column Ciudad    citext not null default '';
+alter table TEstaciones add column Telefono  citext not null default '';
+alter table TEstaciones add column Fax       citext not null default '';
 
 create table TEstacionesTrabajo (
     Identificador citext primary key,                        -- Session("IDSession") / adaptador
