@@ -36,7 +36,11 @@ create table TEstaciones (
     Siglas             citext not null default '',
     OpcionesEstacion   citext not null default '00000000',   -- char 5 cortes PC, 6 corte page, 7, 8 desglose sin impuestos
     NumImpAutoServicio int    not null default 0,
-    RFC                citext not null default '',           -- 001 charge/credit ticket
+    RFC                citext not null default '',           -- 001 charge/credit ticket, 002/011 report header
+    Direccion          citext not null default '',           -- 002/011: the station's header on the invoice reports
+    Ciudad             citext not null default '',
+    Telefono           citext not null default '',
+    Fax                citext not null default '',
     Estado             int    not null default 0             -- TEstados
 );
 
