@@ -524,7 +524,11 @@ create table TMovsConsulta (                                 -- 004
     Producto       int,
     FechaIni       timestamp,
     Precio         numeric(18,4),
-    NumCentro      int
+    NumCentro      int,
+    Saldo          numeric(18,4),                            -- the grid's fields, from TMovs:
+    TurnoDesp      int,                                      -- NumDespachador
+    TipoProducto   int,                                      -- Producto
+    TipoVenta      int                                       -- 5 vehiculo, 1 conductor, 9 centro, 0 manual
 );
 
 create table RepInicialCorteTurno (                          -- 008

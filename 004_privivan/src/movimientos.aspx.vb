@@ -68,8 +68,9 @@ Partial Class movimientos_visual
             Sql = " if exists (select * from dbo.sysobjects where id = object_id(N'[dbo].[TMovsConsulta]') and OBJECTPROPERTY(id, N'IsUserTable') = 1) " _
              & "drop table [dbo].[TMovsConsulta] " _
              & "Select Top 8 NumMov, NumMovFact, NumPosCarga, SecDespacho, Volumen, Monto, Fecha, FechaFact, TipoMov, NumEmpresa, NumVehiculo, NumConductor, NumDespachador, NumUsuario, NumFactura, NumSerie," _
-             & " Producto, FechaIni, Precio, NumCentro into dbo.TMovsConsulta " _
+             & " Producto, FechaIni, Precio, NumCentro, Saldo = isnull(Saldo, 0), TurnoDesp = NumDespachador, TipoProducto = Producto, TipoVenta = Case When NumVehiculo > 0 Then 5 When NumConductor > 0 Then 1 When NumCentro > 0 Then 9 Else 0 End into dbo.TMovsConsulta " _
              & "From TMovs Order By Fecha Desc  "
+            Session("Sql") = Sql
             DoDataBind(Sql)
 
 
@@ -1905,7 +1906,7 @@ Partial Class movimientos_visual
         Sql = " if exists (select * from dbo.sysobjects where id = object_id(N'[dbo].[TMovsConsulta]') and OBJECTPROPERTY(id, N'IsUserTable') = 1) " _
             & "drop table [dbo].[TMovsConsulta] " _
             & "Select Top " & Integer.Parse(CNumPaginas.SelectedItem.Value.Trim(), Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture) _
-            & " NumMov, NumMovFact, NumPosCarga, SecDespacho, Volumen, Monto, Fecha, FechaFact, TipoMov, NumEmpresa, NumCentro, NumVehiculo, NumConductor, NumDespachador, NumUsuario, NumFactura, NumSerie, FechaIni, Precio, Producto into dbo.TMovsConsulta " _
+            & " NumMov, NumMovFact, NumPosCarga, SecDespacho, Volumen, Monto, Fecha, FechaFact, TipoMov, NumEmpresa, NumCentro, NumVehiculo, NumConductor, NumDespachador, NumUsuario, NumFactura, NumSerie, FechaIni, Precio, Producto, Saldo = isnull(Saldo, 0), TurnoDesp = NumDespachador, TipoProducto = Producto, TipoVenta = Case When NumVehiculo > 0 Then 5 When NumConductor > 0 Then 1 When NumCentro > 0 Then 9 Else 0 End into dbo.TMovsConsulta " _
             & "From TMovs Where Fecha Between '" & _
             Replace(Fechas.FormatoFecha(fc_1211920461.Value, "dmy"), "'", "''") & " " & Replace(Fechas.Hora5(CHoraInicial.Text), "'", "''") & "' and '" & _
             Replace(Fechas.FormatoFecha(fc_1211920532.Value, "dmy"), "'", "''") & " " & Replace(Fechas.Hora5(CHoraFinal.Text), "'", "''") & "' "
@@ -1936,6 +1937,7 @@ Partial Class movimientos_visual
 
         Sql = Sql & " Order By Fecha Desc"
         Session("Sql") = Sql
+        DatosTickets.CurrentPageIndex = 0
         DoDataBind(Sql)
 
         PanelBusqueda.Visible = True
@@ -1957,10 +1959,11 @@ Partial Class movimientos_visual
             & "drop table [dbo].[TMovsConsulta] " _
             & "Set Dateformat dmy " _
             & "Select NumMov, NumMovFact, NumPosCarga, SecDespacho, Volumen, Monto, Fecha, FechaFact, TipoMov, NumEmpresa, NumVehiculo, NumConductor, NumDespachador, NumUsuario, NumFactura, NumSerie," _
-            & " Producto, FechaIni, Precio, NumCentro into dbo.TMovsConsulta " _
+            & " Producto, FechaIni, Precio, NumCentro, Saldo = isnull(Saldo, 0), TurnoDesp = NumDespachador, TipoProducto = Producto, TipoVenta = Case When NumVehiculo > 0 Then 5 When NumConductor > 0 Then 1 When NumCentro > 0 Then 9 Else 0 End into dbo.TMovsConsulta " _
             & "From TMovs Where Fecha > DateAdd(minute, -30, GetDate()) " & _
             "Order By Fecha Desc  "
         Session("Sql") = Sql
+        DatosTickets.CurrentPageIndex = 0
         DoDataBind(Sql)
     End Sub
 End Class
