@@ -18,10 +18,10 @@ Partial Class gasolinera_operacion_cancelarnotas_cancelar_movimientos_aspx
         Dim permitido As Boolean = False
         Dim tieneCentros As Boolean = False
 
-        conexion = Server.CreateObject("Adodb.connection")
-        rsOpciones = Server.CreateObject("Adodb.recordset")
-        rsCentros = Server.CreateObject("Adodb.recordset")
-        rsEstacion = Server.CreateObject("Adodb.recordset")
+        conexion = CreateObject("Adodb.connection")
+        rsOpciones = CreateObject("Adodb.recordset")
+        rsCentros = CreateObject("Adodb.recordset")
+        rsEstacion = CreateObject("Adodb.recordset")
         conexion.ConnectionString = Application("ConexionAsp")
         conexion.Open()
         ' Single quotes are doubled so the identifier stays inside the SQL literal. The left outer
