@@ -20,7 +20,7 @@
 		<asp:Panel id="PanelBusqueda" runat="server">
 			<asp:LinkButton id="btnCincoMinutos" runat="server">Ultimos Minutos</asp:LinkButton>
 			<asp:LinkButton id="BtnBusquedaAvanzada" runat="server">Busqueda Avanzada</asp:LinkButton>
-			<asp:DataGrid id="DatosTickets" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="8">
+			<asp:DataGrid id="DatosTickets" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="5">
 				<PagerStyle Mode="NumericPages" />
 				<Columns>
 					<asp:TemplateColumn><ItemTemplate><asp:Label id="lblImg" runat="server" /></ItemTemplate></asp:TemplateColumn>
