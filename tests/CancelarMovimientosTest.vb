@@ -112,6 +112,10 @@ Public Class CancelarMovimientosTest
         Assert.Contains("Cia711 Uno", html)
         html = Pulsar(b, "Elegir", "Cia711 Uno")
         Assert.Contains(">C711<", html)
+        html = b.Enviar(New Dictionary(Of String, String) From {{"BtnRegresar2", "Regresar"}})
+        Assert.Contains("value=""Elegir""", html)
+        Assert.DoesNotContain("BtnTodas", html)
+        html = Pulsar(b, "Elegir", "Cia711 Uno")
         html = b.Enviar(New Dictionary(Of String, String) From {
             {"CFechaInicial", "15-06-2008"}, {"CHoraInicial", "0900"}, {"CFechaFinal", "15-06-2008"}, {"CHoraFinal", "0959"}, {"BtnTodas", "Buscar por Fechas"}})
 

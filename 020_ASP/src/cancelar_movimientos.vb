@@ -242,7 +242,7 @@ Namespace privivan
             LSaldoAnt1.Text = FormatCurrency(Mov("SaldoEmpresa"))
             LMonto1.Text = FormatCurrency(Cambio)
             LSaldo1.Text = FormatCurrency(Mov("SaldoEmpresa") + Cambio)
-            CMensaje.Text = Cambio.ToString(Globalization.CultureInfo.InvariantCulture)
+            ViewState("Cambio") = Cambio
             PanelBusquedaRapida.Visible = False
             PanelNota.Visible = True
         End Sub
@@ -276,7 +276,7 @@ Namespace privivan
                     Sql = "Update TEmpresas Set Saldo = Saldo + @Cambio Where NumEmpresa = @NumEmpresa"
                     Cmd.CommandText = Sql
                     Cmd.Parameters.Clear()
-                    Cmd.Parameters.AddWithValue("@Cambio", Double.Parse(CMensaje.Text, Globalization.CultureInfo.InvariantCulture))
+                    Cmd.Parameters.AddWithValue("@Cambio", ViewState("Cambio"))
                     Cmd.Parameters.AddWithValue("@NumEmpresa", CInt(CNumEmpresa2.Text))
                     Cmd.ExecuteNonQuery()
                 End If
