@@ -19,7 +19,9 @@ Public Class MovimientosTest
         Ejecutar("Insert Into TProductos (Producto, Descripcion) Values (701, 'Aceite 701')")
         Ejecutar("Delete From TVehiculos Where NumVehiculo = 701")
         Ejecutar("Insert Into TVehiculos (NumVehiculo, Placas) Values (701, 'PLA701')")
-        Ejecutar("Delete From TMovs Where NumMov between 700000 and 700099")
+        ' The page opens on the latest eight movements of all, with the details of each, and its last
+        ' half hour takes all recent ones: only this class's movements may be there.
+        Ejecutar("Delete From TMovs")
     End Sub
 
     ' A movement some minutes before 15/01/2099 10:00 (in the future, so these are the latest).

@@ -8,9 +8,9 @@ Public Class ReportesTest
 
     ' Station 601, companies 601 (credit, EMP601) and 602 (debit, EMP602), and three movements of
     ' 601 in January 2024: a payment of 1000 (balance 100 -> 1100), a sale of 250 (-> 850) and a
-    ' charge of 50 to 602.
+    ' charge of 50 to 602, the only movements of that month (the general report sums all of them).
     Friend Shared Sub Datos()
-        Ejecutar("Delete From TMovs Where NumMov between 600000 and 600999")
+        Ejecutar("Delete From TMovs Where NumMov between 600000 and 600999 or Fecha between '2024-01-01' and '2024-01-31 23:59:59'")
         Ejecutar("Delete From TEstaciones Where NumEs = 601")
         Ejecutar("Insert Into TEstaciones (NumEs, Siglas, RazonSocial, RFC) Values (601, 'E601', 'Estacion 601', 'RFCE601')")
         Ejecutar("Delete From TEmpresas Where NumEmpresa in (601, 602)")
@@ -73,11 +73,11 @@ Public Class ReportesTest
         Ejecutar("Insert Into TCortesTurnoDetalles (NumCorteTurno, NumDespachador, NumDetalleCorteTurno, R, Monto) Values (601, 601, 1, 0, 500), (601, 601, 2, 0, 100)")
         Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumCorteTurno, Producto, NumDespachador, Volumen, Monto, Cancelado) Values " & _
             "(600011, 2, 601, 601, 601, 10, 200, 0), (600012, 2, 601, 601, 601, 2.5, 50, 1), (600013, 2, 601, 601, 601, 9, 999, 2)")
-        ' The operations menu sets Session("cortesPC") from the first station's options.
-        Dim numEs = Valor("Select Top 1 NumEs From TEstaciones Where NumEs > 0")
-        Dim opciones = CStr(Valor("Select OpcionesEstacion From TEstaciones Where NumEs = @p0", numEs))
+        ' The operations menu sets Session("cortesPC") from the fifth option of a station with
+        ' NumEs > 0 (Top 1 without order), so station 601, with that option on, is the only one.
+        Ejecutar("Delete From TEstaciones Where NumEs > 0")
+        Ejecutar("Insert Into TEstaciones (NumEs, Siglas, RazonSocial, OpcionesEstacion) Values (601, 'E601', 'Estacion 601', '00001000')")
         Try
-            Ejecutar("Update TEstaciones Set OpcionesEstacion = @p1 Where NumEs = @p0", numEs, opciones.PadRight(8, "0"c).Substring(0, 4) & "1" & opciones.PadRight(8, "0"c).Substring(5))
             MenuTest.Usuario(603, "u603", 89)
             Dim b As New Navegador()
             b.Abrir("/privivan/reportes/facturas/reportes_facturas.aspx?idenvalidar2=u603")
@@ -85,7 +85,7 @@ Public Class ReportesTest
             Assert.Equal("reportesgasolinera/rep_cortes_turno_PC.rpt", Reporte(b.Abrir(Cortes)))
             Assert.Equal("reportesgasolinera/rep_cortes_turno_PC_ras.rpt", Reporte(b.Abrir(Cortes & "&Simplificado=1")))
         Finally
-            Ejecutar("Update TEstaciones Set OpcionesEstacion = @p1 Where NumEs = @p0", numEs, opciones)
+            Ejecutar("Update TEstaciones Set OpcionesEstacion = '00000000' Where NumEs = 601")
         End Try
         Dim desp = Tabla("Select R, VolumenR, MontoR From TCortesTurnoDetallesDesp Where NumCorteTurno = 601").Rows(0)
         Assert.Equal({1D, 12.5D, 250D}, {CDec(desp("R")), CDec(desp("VolumenR")), CDec(desp("MontoR"))})
