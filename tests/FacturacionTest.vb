@@ -124,6 +124,19 @@ Public Class FacturacionTest
     End Sub
 
     <Fact>
+    Public Sub RechazaLaSerieElectronicaSinFacturacionElectronica()
+        Preparar()
+        ' The operations menu (002) sets the flag from the 13th character of CodigoProducto: 0, off.
+        Ejecutar("Update TConfiguracion Set Valor = '00000000000000000000' Where Variable = 'CodigoProducto'")
+        Ejecutar("Insert Into TOpcionesAut (NumUsuario, opcion) Values (800, 89)")
+        Dim b As New Navegador()
+        b.Abrir("/privivan/reportes/facturas/reportes_facturas.aspx?idenvalidar2=u800&adaptador=ws801")
+        b.Abrir(Factura & "ws801")
+        Assert.EndsWith("/privivan/facturacion/selecciona_serie.aspx?Opcion=99", b.Redirecciones(0))
+        Assert.EndsWith("/privivan/selvoto_operacion.aspx?mensaje=1", b.Redirecciones(1))
+    End Sub
+
+    <Fact>
     Public Sub RechazaTicketsFacturadosDeEmpresaOCaducados()
         Preparar()
         Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumPosCarga, Producto, Volumen, Precio, Monto, Fecha, NumFactura, NumEmpresa) Values " &
