@@ -691,7 +691,7 @@ Public Module Facturas
                                                 Reader2.Close()
                                             Else
                                                 Vuelta = "NF:"
-                                                SQL = "Select NumMov, NumMovFact From TMovs Where NumFactura = " & NumFactura.ToString & " and NumSerie = " & NumSerie.ToString & " and TipoMov in (0, 1, 2, 3) Order By NumMov"
+                                                SQL = "Select NumMov, NumMovFact From TMovs Where NumFactura = " & NumFactura.ToString & " and NumSerie = " & NumSerie.ToString & " and TipoMov in (0, 1, 2, 3)"
                                                 Cmd2.CommandText = SQL
                                                 Reader2 = Cmd2.ExecuteReader
                                                 Do While Reader2.Read

@@ -37,7 +37,8 @@ public static class Rewriter
         return "\"" + name.ToLowerInvariant().Replace("\"", "\"\"") + "\"";
     }
 
-    public static List<PgStatement> Rewrite(string tsql, IDictionary<string, string> prms)
+    /// <param name="primaryKey">a table's primary-key columns (PostgreSQL spelling, in key order; empty when it has none)</param>
+    public static List<PgStatement> Rewrite(string tsql, IDictionary<string, string> prms, Func<string, string[]> primaryKey = null)
     {
         var parser = new TSql160Parser(false);
         var frag = parser.Parse(new StringReader(tsql), out IList<ParseError> errors);
@@ -53,11 +54,11 @@ public static class Rewriter
         }
         foreach (var batch in script.Batches)
             foreach (var st in batch.Statements)
-                result.Add(RewriteStatement(st, prms));
+                result.Add(RewriteStatement(st, prms, primaryKey));
         return result;
     }
 
-    static PgStatement RewriteStatement(TSqlStatement st, IDictionary<string, string> prms)
+    static PgStatement RewriteStatement(TSqlStatement st, IDictionary<string, string> prms, Func<string, string[]> primaryKey)
     {
         var toks = st.ScriptTokenStream;
         var ed = new Editor(toks, prms);
@@ -99,6 +100,7 @@ public static class Rewriter
         };
         ed.TokenPass(st.FirstTokenIndex, st.LastTokenIndex);
         var v = new RewriteVisitor(ed, stmt);
+        if (primaryKey != null && st is SelectStatement { Into: null, QueryExpression: QuerySpecification plain }) v.KeyOrder = (plain, primaryKey);
         st.Accept(v);
         // select-list spelling of the outermost query
         if (st is SelectStatement sel && sel.QueryExpression is QuerySpecification q)
@@ -241,7 +243,7 @@ public static class Rewriter
         public override void Visit(QuerySpecification q)
         {
             var top = q.TopRowFilter;
-            if (top == null) return;
+            if (top == null) { OrderByKey(q); return; }
             int a = top.FirstTokenIndex;
             // the TOP keyword may not be part of the fragment
             int k = a; while (k > q.FirstTokenIndex && !ed.Toks[k].Text.Equals("top", StringComparison.OrdinalIgnoreCase)) k--;
@@ -250,6 +252,19 @@ public static class Rewriter
             ed.Delete(a, top.LastTokenIndex);
             if (!top.Percent)
                 ed.AddAfter(q.LastTokenIndex, () => " LIMIT " + limit);
+            OrderByKey(q); // added after LIMIT, written before it
+        }
+
+        public (QuerySpecification q, Func<string, string[]> primaryKey) KeyOrder;
+
+        /// <summary>SQL Server scans a single table in its clustered (primary key) order: a plain select without ORDER BY gets that order.</summary>
+        void OrderByKey(QuerySpecification q)
+        {
+            if (q != KeyOrder.q || q.OrderByClause != null || q.GroupByClause != null || q.HavingClause != null || q.UniqueRowFilter == UniqueRowFilter.Distinct
+                || q.FromClause?.TableReferences.Count != 1 || q.FromClause.TableReferences[0] is not NamedTableReference t || HasAggregate(q)) return;
+            var keys = KeyOrder.primaryKey(string.Join(".", t.SchemaObject.Identifiers.Select(i => Ident(i.Value))));
+            var table = Ident(t.Alias?.Value ?? t.SchemaObject.BaseIdentifier.Value);
+            if (keys.Length > 0) ed.AddAfter(q.LastTokenIndex, () => " ORDER BY " + string.Join(", ", keys.Select(c => table + ".\"" + c.Replace("\"", "\"\"") + "\"")));
         }
 
         public override void Visit(SelectScalarExpression e)
@@ -300,6 +315,19 @@ public static class Rewriter
             if (!IsString(b.FirstExpression) || !IsString(b.SecondExpression)) return;
             for (int i = b.FirstExpression.LastTokenIndex + 1; i < b.SecondExpression.FirstTokenIndex; i++)
                 if (ed.Toks[i].TokenType == TSqlTokenType.Plus) { ed.Repl[i] = "||"; break; }
+        }
+
+        static readonly HashSet<string> Aggregates = new(StringComparer.OrdinalIgnoreCase) { "count", "count_big", "sum", "min", "max", "avg", "stdev", "stdevp", "var", "varp", "string_agg", "checksum_agg" };
+        sealed class AggregateFinder : TSqlFragmentVisitor
+        {
+            public bool Found;
+            public override void Visit(FunctionCall f) { if (f.OverClause == null && Aggregates.Contains(f.FunctionName.Value)) Found = true; }
+        }
+        static bool HasAggregate(QuerySpecification q)
+        {
+            var f = new AggregateFinder();
+            foreach (var e in q.SelectElements) e.Accept(f);
+            return f.Found;
         }
 
         bool IsString(ScalarExpression e) => e switch

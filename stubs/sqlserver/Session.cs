@@ -13,6 +13,7 @@ public sealed class Session
     bool inTx; string txName; long txId; byte[] txDesc = new byte[8];
     string database = "selvoto";
     readonly Dictionary<string, ProcInfo> procs = new(StringComparer.OrdinalIgnoreCase);
+    readonly Dictionary<string, string[]> keys = new();
 
     sealed class ProcInfo { public string Schema, Name, RetType; public char Kind; public bool RetSet; public string[] ArgNames, ArgTypes; public int Defaults; }
     sealed class ResultSet { public List<TdsColumn> Cols; public List<object[]> Rows; }
@@ -200,7 +201,7 @@ public sealed class Session
     void RunBatch(string sql, Dictionary<string, string> prms, TokenWriter w, bool inProc)
     {
         List<PgStatement> stmts;
-        try { stmts = Rewriter.Rewrite(sql, prms); }
+        try { stmts = Rewriter.Rewrite(sql, prms, PrimaryKey); }
         catch (Exception ex)
         {
             if (Program.Verbose) Console.Error.WriteLine("rewrite failed: " + ex);
@@ -397,6 +398,18 @@ public sealed class Session
         }
         procs[key] = pi;
         return pi;
+    }
+
+    /// <summary>A table's primary-key columns in key order (none for a table without one or an unknown name), looked up once.</summary>
+    string[] PrimaryKey(string table)
+    {
+        if (keys.TryGetValue(table, out var k)) return k;
+        const string q = @"select array(select a.attname::text from pg_index i cross join unnest(i.indkey) with ordinality u(n, o)
+                join pg_attribute a on a.attrelid = i.indrelid and a.attnum = u.n
+            where i.indrelid = to_regclass(@t) and i.indisprimary order by u.o)";
+        using var cmd = new NpgsqlCommand(q, pg);
+        cmd.Parameters.AddWithValue("t", table);
+        return keys[table] = (string[])cmd.ExecuteScalar();
     }
 
     sealed class ProcNotFound : Exception { public ProcNotFound(string n) : base($"Could not find stored procedure '{n}'.") { } }
