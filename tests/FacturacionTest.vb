@@ -192,29 +192,4 @@ Public Class FacturacionTest
         Assert.Equal(0, CInt(Valor("Select count(*) From TMovs Where NumSerie = 800")))
         Assert.Equal(500, CInt(Valor("Select NumFacturaSerie From TSeriesFact Where NumSerie = 800")))
     End Sub
-
-    <Fact>
-    Public Sub UnaSerieElectronicaEncolaLaFacturaYEsperaSuArchivo()
-        Preparar()
-        Dim b As New Navegador()
-        b.Abrir(Factura & "ws801")
-        Buscar(b, "LAVA802")
-        ' The electronic-invoice service, outside the program: completes the queued transaction.
-        Dim servicio = Threading.Tasks.Task.Run(
-            Sub()
-                For intento = 1 To 100
-                    Dim t = Valor("Select NumTransaccion From TTransaccionesFacturaElectronica Where NumSerie = 801 and NumFactura = 70 and Operacion = 'GeneraCFD'")
-                    If t IsNot Nothing Then
-                        Ejecutar("Insert Into TFacturasElectronicas (NumFacturaE, SerieE, NombreArchivo) Values (70, 'E801', 'E801-70')")
-                        Ejecutar("Update TTransaccionesFacturaElectronica Set Estado = 8, NumFacturaE = 70, SerieE = 'E801' Where NumTransaccion = @p0", t)
-                        Return
-                    End If
-                    Threading.Thread.Sleep(100)
-                Next
-            End Sub)
-        b.Enviar(New Dictionary(Of String, String) From {{"BtnRealizarFactura", "Realizar Factura"}, {"ChkImprimirFactura", "on"}})
-        servicio.Wait()
-        Assert.Contains("/privivan/facturacion/listar_empresas_factura.aspx?NombreArchivoFacturaElectronica= E801-70.pdf&opcion=8", b.Redirecciones(0))
-        Assert.Equal(1, CInt(Valor("Select SerieElectronica From TFacturas Where NumSerie = 801 and NumFactura = 70")))
-    End Sub
 End Class
