@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.IO
 
 ' 001 clean.aspx: releases a station's self-service pump claims.
@@ -26,31 +27,17 @@ Public Class LimpiezaTest
 
     <Fact>
     Public Sub SinBaseDeDatosVaALaPaginaDeError()
-        Dim config = Path.Combine(Sitio("privivan"), "web.config")
-        Dim original = File.ReadAllText(config)
+        ' The database stand-in, paused, answers no one: the page's connection times out in its login.
+        Dim carpeta = If(Environment.GetEnvironmentVariable("RUN_DIR"), Path.Combine(Sitio("privivan"), "../../.run"))
+        Dim pid = File.ReadAllText(Path.Combine(carpeta, "sqlserver.pid")).Trim()
         Dim b As New Navegador()
+        Process.Start("kill", "-STOP " & pid).WaitForExit()
         Try
-            File.WriteAllText(config, Text.RegularExpressions.Regex.Replace(original, "Data Source=127\.0\.0\.1,\d+", "Data Source=127.0.0.1,9;Connect Timeout=2"))
-            Assert.True(Esperar(b, "error.aspx"))
-            Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=0&ref=Base Datos: selvoto, Servidor: 127.0.0.1&error=", b.Redirecciones(0))
-            Assert.Contains("No se pudo Conectar a la Base de Datos", b.Html)
+            b.Abrir("/privivan/comunes/clean.aspx?NumEs=1&idenvalidar=K9")
         Finally
-            File.WriteAllText(config, original)
-            Esperar(New Navegador(), "selvoto_operacion.aspx")
+            Process.Start("kill", "-CONT " & pid).WaitForExit()
         End Try
+        Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=0&ref=Base Datos: selvoto, Servidor: 127.0.0.1&error=", b.Redirecciones(0))
+        Assert.Contains("No se pudo Conectar a la Base de Datos", b.Html)
     End Sub
-
-    ' The application restarts when its web.config changes: asks clean.aspx until it redirects
-    ' where expected.
-    Private Shared Function Esperar(ByVal b As Navegador, ByVal destino As String) As Boolean
-        For intento = 1 To 60
-            Try
-                b.Abrir("/privivan/comunes/clean.aspx?NumEs=0&idenvalidar=K9")
-                If b.Redirecciones.Count > 0 AndAlso b.Redirecciones(0).Contains(destino) Then Return True
-            Catch ex As AggregateException
-            End Try
-            Threading.Thread.Sleep(500)
-        Next
-        Return False
-    End Function
 End Class
