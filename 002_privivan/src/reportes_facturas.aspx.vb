@@ -86,8 +86,8 @@ Partial Public Class reportes_facturas
         If Not Page.IsValid Then Exit Sub
         Dim q As String = "?Reporte=" & TipoReporte.SelectedValue & "&NumEs=" & CNumEs.Text
         If PanelFechas.Visible Then
-            q &= "&FechaInicial=" & Server.UrlEncode(CFechaInicial.Value & " " & Hora(CHoraInicial.Text)) & _
-                 "&FechaFinal=" & Server.UrlEncode(CFechaFinal.Value & " " & Hora(CHoraFinal.Text))
+            q &= "&FechaInicial=" & Server.UrlEncode(CFechaInicial.Value & " " & Fechas.Hora5(CHoraInicial.Text)) & _
+                 "&FechaFinal=" & Server.UrlEncode(CFechaFinal.Value & " " & Fechas.Hora5(CHoraFinal.Text))
         End If
         If PanelIntervalo.Visible Then q &= "&Serie=" & CSerie.SelectedValue & "&FacturaInicial=" & CFacturaInicial.Text & "&FacturaFinal=" & CFacturaFinal.Text
         If PanelVencidas.Visible Then q &= "&NumEmpresa=" & CNumEmpresa.SelectedValue & "&Periodo1=" & CPeriodo1.Text & "&Periodo2=" & CPeriodo2.Text & "&Periodo3=" & CPeriodo3.Text
@@ -100,50 +100,14 @@ Partial Public Class reportes_facturas
         Response.Redirect(PaginaReporte & q)
     End Sub
 
-    ' "0830" -> "08:30"
-    Private Shared Function Hora(ByVal hhmm As String) As String
-        Return hhmm.Substring(0, 2) & ":" & hhmm.Substring(2, 2)
-    End Function
-
     ' The generated class runs the page in ASP compatibility mode (for the COM menu objects), which
-    ' Mono does not implement: the page is processed at once on the request's thread.
+    ' Mono does not implement.
     Protected Shadows Function AspCompatBeginProcessRequest(ByVal context As HttpContext, ByVal cb As AsyncCallback, ByVal data As Object) As IAsyncResult
-        ProcessRequest(context)
-        Dim hecho As New Hecho(data)
-        If cb IsNot Nothing Then cb(hecho)
-        Return hecho
+        Return CompatibilidadAsp.Procesar(Me, context, cb, data)
     End Function
 
     Protected Shadows Sub AspCompatEndProcessRequest(ByVal ar As IAsyncResult)
     End Sub
-
-    Private Class Hecho
-        Implements IAsyncResult
-        Private ReadOnly estado As Object
-        Public Sub New(ByVal estado As Object)
-            Me.estado = estado
-        End Sub
-        Public ReadOnly Property AsyncState As Object Implements IAsyncResult.AsyncState
-            Get
-                Return estado
-            End Get
-        End Property
-        Public ReadOnly Property AsyncWaitHandle As System.Threading.WaitHandle Implements IAsyncResult.AsyncWaitHandle
-            Get
-                Return New System.Threading.ManualResetEvent(True)
-            End Get
-        End Property
-        Public ReadOnly Property CompletedSynchronously As Boolean Implements IAsyncResult.CompletedSynchronously
-            Get
-                Return True
-            End Get
-        End Property
-        Public ReadOnly Property IsCompleted As Boolean Implements IAsyncResult.IsCompleted
-            Get
-                Return True
-            End Get
-        End Property
-    End Class
 
     Private Shared Function Elegidos(ByVal lista As ListControl) As String
         Dim valores As New List(Of String)

@@ -85,13 +85,8 @@ namespace ASP {
 
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
         public virtual System.IAsyncResult BeginProcessRequest(System.Web.HttpContext context, System.AsyncCallback cb, object data) {
-            // Mono does not implement AspCompatBeginProcessRequest: the page is processed here and
-            // the call completes at once.
-            this.ProcessRequest(context);
-            System.Threading.Tasks.TaskCompletionSource<object> hecho = new System.Threading.Tasks.TaskCompletionSource<object>(data);
-            hecho.SetResult(null);
-            if (cb != null) cb(hecho.Task);
-            return hecho.Task;
+            // Mono does not implement AspCompatBeginProcessRequest.
+            return privivan.CompatibilidadAsp.Procesar(this, context, cb, data);
         }
 
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]

@@ -29,15 +29,9 @@ Namespace privivan
         Protected WithEvents DatosEmpresa, DatosTickets As DataGrid
         Protected WithEvents Table2, Table3 As HtmlTable
 
-        ' Mono has no AspCompat processing (Page.AspCompatBeginProcessRequest throws NotImplementedException).
-        ' The generated class calls these instead: they run the page at once on the request's thread and
-        ' report it done.
+        ' The generated class runs the page in ASP compatibility mode, which Mono does not implement.
         Protected Shadows Function AspCompatBeginProcessRequest(ByVal context As HttpContext, ByVal cb As AsyncCallback, ByVal extraData As Object) As IAsyncResult
-            ProcessRequest(context)
-            Dim Hecho As New Threading.Tasks.Task(Sub(estado As Object) Return, extraData)
-            Hecho.RunSynchronously()
-            If cb IsNot Nothing Then cb(Hecho)
-            Return Hecho
+            Return CompatibilidadAsp.Procesar(Me, context, cb, extraData)
         End Function
 
         Protected Shadows Sub AspCompatEndProcessRequest(ByVal result As IAsyncResult)
