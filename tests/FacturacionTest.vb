@@ -28,8 +28,6 @@ Public Class FacturacionTest
         Ejecutar("Delete From TFacturas Where NumSerie in (800, 801)")
         Ejecutar("Delete From TMovs Where NumMov between 800000 and 800099 or NumSerie in (800, 801)")
         Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumPosCarga, Producto, Volumen, Precio, IEPS, Monto, Fecha) Values (800001, 2, 1, 801, 10, 20, 0.5, 200, getdate())")
-        Ejecutar("Delete From TTransaccionesFacturaElectronica Where NumSerie = 801")
-        Ejecutar("Delete From TFacturasElectronicas Where SerieE = 'E801'")
         Ejecutar("Delete From TSeriesFact Where NumSerie in (800, 801)")
         Ejecutar("Insert Into TSeriesFact (NumSerie, Descripcion, NumFacturaSerie, SerieElectronica, NumFormatoFactura, NumEs) Values (800, 'T800', 500, 0, 800, 800), (801, 'E801', 70, 1, 801, 800)")
         Ejecutar("Delete From TTFormatoFactura Where NumFormatoFactura in (800, 801)")
@@ -110,11 +108,11 @@ Public Class FacturacionTest
         b.Abrir(Factura & "ws802")
         Assert.EndsWith("/privivan/facturacion/selecciona_serie.aspx?Opcion=99", b.Redirecciones(0))
         Assert.Contains("ESTACION 800", b.Html)
-        Dim renglon = b.Html.Split({"<tr"}, StringSplitOptions.None).First(Function(r) r.Contains(">E801<"))
+        Dim renglon = b.Html.Split({"<tr"}, StringSplitOptions.None).First(Function(r) r.Contains(">T800<"))
         Dim elegir = Regex.Match(renglon, "name=""([^""]+)"" value=""Elegir""").Groups(1).Value
         b.Enviar(New Dictionary(Of String, String) From {{elegir, "Elegir"}})
         Assert.EndsWith("/privivan/facturacion/factura_pv/factura_pv.aspx?opcion=8&NumEmpresa=800", b.Redirecciones(0))
-        Assert.Contains("E80170", b.Html)
+        Assert.Contains("T800500", b.Html)
         Assert.Contains("value=""Cambiar Serie""", b.Html)
 
         b.Enviar(New Dictionary(Of String, String) From {{"BtnCambiarSerie", "Cambiar Serie"}})

@@ -83,7 +83,7 @@ Public Class MenuTest
     Public Sub ReporteDeFacturasDelPeriodoFiltraPorAdeudo()
         Facturas()
         Dim b As New Navegador()
-        Dim html = b.Abrir("/privivan/reportes/reportespersonalizados/reporte_personalizado.aspx?Reporte=1&NumEs=601&FechaInicial=01/01/2024%2000:00&FechaFinal=31/01/2024%2023:59&TipoEmpresa=2&TTFactura=2&Otros=2&Orden=2&EmpresaInicial=EMP601&EmpresaFinal=EMP601")
+        Dim html = b.Abrir("/privivan/reportes/reportespersonalizados/reporte_personalizado.aspx?Reporte=1&NumEs=601&FechaInicial=01/01/2024%2000:00&FechaFinal=31/01/2024%2023:59&TipoEmpresa=2&TTFactura=2,99&Otros=2&Orden=2&EmpresaInicial=EMP601&EmpresaFinal=EMP601")
         Assert.Contains(">Reporte de Facturas<", html)
         Assert.Contains("Del 01/01/2024 00:00 al 31/01/2024 23:59", html)
         Assert.Contains("<td>2</td>", html)

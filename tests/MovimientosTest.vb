@@ -64,6 +64,20 @@ Public Class MovimientosTest
     End Sub
 
     <Fact>
+    Public Sub CadaVistaCierraLasConexionesDeSusDetalles()
+        Datos()
+        For k = 1 To 8
+            Movimiento(700030 + k, 0, k, 701, 0)
+        Next
+        Dim b As New Navegador()
+        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
+        For k = 1 To 30
+            Assert.Contains("Abono a Empresa", b.Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701"))
+        Next
+        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+    End Sub
+
+    <Fact>
     Public Sub SinLaOpcion101VuelveAlMenuConElMensaje()
         Datos()
         Dim b As New Navegador()

@@ -1,6 +1,6 @@
 Imports System.Diagnostics
 
-' The error pages of both applications, coves' logout and its event viewer.
+' The error pages of both applications, coves' logout and its event viewer, privivan's budget voucher.
 Public Class PaginasComunesTest
 
     <Fact>
@@ -33,6 +33,14 @@ Public Class PaginasComunesTest
     Public Sub SalirCierraLaVentana()
         Dim html = New Navegador().Abrir("/coves/comunes/salir.aspx")
         Assert.Contains("window.close();", html)
+    End Sub
+
+    <Fact>
+    Public Sub ComprobanteDePresupuestoSeImprimeYRegresa()
+        Dim html = New Navegador().Abrir("/privivan/comunes/comprobante_presupuesto.aspx")
+        Assert.Contains("<body onload=""imprimir();"">", html)
+        Assert.Contains("window.print();", html)
+        Assert.Contains("location = ''", html)
     End Sub
 
     <Fact>

@@ -366,6 +366,8 @@ Partial Class movimientos_visual
             Usuario = Dr("Usuario")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -442,6 +444,8 @@ Partial Class movimientos_visual
             Usuario = Dr("Usuario")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -518,6 +522,8 @@ Partial Class movimientos_visual
             Usuario = Dr("Usuario")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -594,6 +600,8 @@ Partial Class movimientos_visual
             Usuario = Dr("Usuario")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -701,6 +709,8 @@ Partial Class movimientos_visual
             End If
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tabla TMovs
@@ -810,6 +820,8 @@ Partial Class movimientos_visual
             End If
 
         Catch
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tabla TMovs
@@ -919,6 +931,8 @@ Partial Class movimientos_visual
             End If
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tablas TFacturas y TMovs
@@ -1020,6 +1034,8 @@ Partial Class movimientos_visual
             End If
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tablas TFacturas y TMovs
@@ -1120,6 +1136,8 @@ Partial Class movimientos_visual
             End If
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tablas TFacturas y TMovs
@@ -1193,6 +1211,8 @@ Partial Class movimientos_visual
             Usuario = Dr("Usuario")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -1269,6 +1289,8 @@ Partial Class movimientos_visual
             Usuario = Dr("Usuario")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -1365,6 +1387,8 @@ Partial Class movimientos_visual
             Factura = Trim(Dr("Factura"))
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tabla TMovs
@@ -1469,6 +1493,8 @@ Partial Class movimientos_visual
             Factura = Trim(Dr("Factura"))
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tabla TMovs
@@ -1574,6 +1600,8 @@ Partial Class movimientos_visual
             Factura = Trim(Dr("Factura"))
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tabla TMovs
@@ -1679,6 +1707,8 @@ Partial Class movimientos_visual
             Factura = Trim(Dr("Factura"))
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
         '-----------------------------------------
         '           Fin de Tabla TMovs
@@ -1782,6 +1812,8 @@ Partial Class movimientos_visual
             Saldo = Dr("Saldo")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------
@@ -1859,6 +1891,8 @@ Partial Class movimientos_visual
             Saldo = Dr("Saldo")
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, strSQL))
+        Finally
+            Conn.Close()
         End Try
 
         '-----------------------------------------

@@ -15,8 +15,8 @@ Public Class Identificador
         Throw New ApplicationException("No hay identificador para la estacion de trabajo " & idSession)
     End Function
 
-    ' Asks the workstation at this address to print the invoice file of the series. The request to
-    ' the workstation's terminal is the rest of the program; the caller only needs a reply, which
+    ' Stand-in for the request to the workstation's printer (another machine, at this address) to
+    ' print the invoice file of the series: it sends nothing. The caller only needs a reply, which
     ' it passes on and nobody reads.
     Public Shared Function PedirImpresionFactura(ByVal ip As String, ByVal descripcionSerie As String) As String
         Return ""

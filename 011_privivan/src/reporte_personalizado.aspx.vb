@@ -146,19 +146,32 @@ Partial Public Class reporte_personalizado
         For Each clave As String In {"TipoEmpresa", "Serie", "FacturaInicial", "FacturaFinal", "NumEmpresa", "Periodo1", "Periodo2", "Periodo3", "Consumio"}
             cmd.Parameters.AddWithValue("@" & clave, CInt(Val(Request(clave))))
         Next
+        Dim tipos As List(Of Integer) = Enteros(Request("TTFactura"))
+        For k As Integer = 0 To tipos.Count - 1
+            cmd.Parameters.AddWithValue("@TTFactura" & k, tipos(k))
+        Next
         Dim t As New DataTable()
         t.Load(cmd.ExecuteReader())
         Return t
     End Function
 
-    ' Keeps only the integers of a comma list, for an "in (...)" list.
+    ' One parameter (@TTFactura0, @TTFactura1...) for each integer of a comma list, for an "in (...)"
+    ' list; Consulta gives them their values.
     Private Shared Function Lista(ByVal valores As String) As String
-        Dim numeros As New List(Of String)
-        For Each v As String In Split(valores & "", ",")
-            If IsNumeric(v) Then numeros.Add(CInt(v).ToString())
+        Dim nombres As New List(Of String)
+        For k As Integer = 0 To Enteros(valores).Count - 1
+            nombres.Add("@TTFactura" & k)
         Next
-        If numeros.Count = 0 Then Return "NULL"
-        Return Join(numeros.ToArray(), ",")
+        If nombres.Count = 0 Then Return "NULL"
+        Return Join(nombres.ToArray(), ",")
+    End Function
+
+    Private Shared Function Enteros(ByVal valores As String) As List(Of Integer)
+        Dim numeros As New List(Of Integer)
+        For Each v As String In Split(valores & "", ",")
+            If IsNumeric(v) Then numeros.Add(CInt(v))
+        Next
+        Return numeros
     End Function
 
     Private Sub LinkExcel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkExcel.Click

@@ -307,6 +307,9 @@ namespace privivan
 					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
 				}
 
+				Cnn.Close();
+				cnn1.Close();
+
 				//Actualizar Datos...
 				CBanderaCambioTipoEmpresa.Text = "SI";
 				ActualizarEmpresa();
