@@ -48,6 +48,9 @@ Public Class ProductosTest
         Dim b As New Navegador()
         b.Abrir(Devoluciones & "?idenvalidar2=u403&adaptador=ws401")
         Assert.EndsWith("/privivan/selvoto.aspx?mensaje=1", b.Redirecciones(0))
+        ' The menu shows the session's message; the configuration menu shows it the same way.
+        Dim html = b.Abrir("/privivan/selvoto_configuracion.aspx?mensaje=1")
+        Assert.Contains("mensaje1=Usuario Suspendido&mensaje2=Pongase en Contacto con&mensaje3=el Administrador del Sistema", html)
     End Sub
 
     <Fact>

@@ -11,11 +11,6 @@
 			function cambiaFocus(id) {
 				document.getElementById('CEstado').value = id;
 			}
-			// A tile chosen: its picture (PC<pump>-<state>.jpg) names the pump; show its details.
-			function elegir(celda) {
-				var m = /PC(\d+)-/.exec(celda.getElementsByTagName('img')[0].src);
-				if (m) { document.getElementById('CNumPosCarga').value = m[1]; document.getElementById('BtnActualizar').click(); }
-			}
 		</script>
 	</head>
 	<body>
@@ -33,27 +28,27 @@
 			<cc1:MsgBox id="Mensaje" runat="server"></cc1:MsgBox>
 			<table>
 				<tr>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P1" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P2" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P3" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P4" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P5" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P6" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P7" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P8" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P9" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P10" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P1" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P2" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P3" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P4" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P5" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P6" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P7" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P8" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P9" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P10" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
 				</tr><tr>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P11" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P12" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P13" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P14" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P15" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P16" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P17" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P18" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P19" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
-					<td onclick="elegir(this)"><cv:comunes_control_autoservicio_ascx id="P20" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P11" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P12" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P13" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P14" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P15" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P16" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P17" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P18" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P19" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
+					<td><cv:comunes_control_autoservicio_ascx id="P20" runat="server" Visible="False"></cv:comunes_control_autoservicio_ascx></td>
 				</tr>
 			</table>
 			<table>

@@ -29,17 +29,10 @@ Namespace CrystalDecisions.Shared
     End Class
 End Namespace
 
-Namespace CrystalDecisions.ReportSource
-    Public Interface IReportSource
-        Property FileName As String
-    End Interface
-End Namespace
-
 Namespace CrystalDecisions.CrystalReports.Engine
     ' The report a source loads: only its file name is kept (the .rpt is not read).
     Public Class ReportDocument
-        Implements CrystalDecisions.ReportSource.IReportSource
-        Public Property FileName As String = "" Implements CrystalDecisions.ReportSource.IReportSource.FileName
+        Public Property FileName As String = ""
     End Class
 End Namespace
 

@@ -6,7 +6,7 @@ Imports System.Runtime.InteropServices
 Namespace Scripting
     <ProgId("Scripting.FileSystemObject")>
     Public Class FileSystemObject
-        Public Function CreateTextFile(ByVal archivo As String, Optional ByVal sobreescribir As Boolean = True) As TextStream
+        Public Function CreateTextFile(ByVal archivo As String) As TextStream
             Return New TextStream(New StreamWriter(archivo, False))
         End Function
     End Class
@@ -20,10 +20,6 @@ Namespace Scripting
 
         Public Sub WriteLine(Optional ByVal texto As String = "")
             escritor.Write(texto & vbCrLf)
-        End Sub
-
-        Public Sub Write(ByVal texto As String)
-            escritor.Write(texto)
         End Sub
 
         Public Sub Close()

@@ -1,4 +1,5 @@
-// Stand-in for SQL Server: the T-SQL built-in functions and operators (str, convert styles, dateadd, string '+', ...)
+// Stand-in for SQL Server: the T-SQL built-in functions and operators the applications use (str, convert styles,
+// dateadd, datediff, string '+', datetime ± days)
 // written as PostgreSQL functions in schema "tds", installed once per database and found through search_path.
 namespace SqlServerStandIn;
 
@@ -9,22 +10,6 @@ public static class PgHelpers
     public const string Script = """
 CREATE SCHEMA IF NOT EXISTS tds;
 CREATE OR REPLACE FUNCTION tds.getdate() RETURNS timestamp LANGUAGE sql STABLE AS $$ select localtimestamp(3)::timestamp $$;
-CREATE OR REPLACE FUNCTION tds.getutcdate() RETURNS timestamp LANGUAGE sql STABLE AS $$ select (now() at time zone 'utc')::timestamp(3) $$;
-CREATE OR REPLACE FUNCTION tds.len(text) RETURNS int LANGUAGE sql IMMUTABLE AS $$ select length(rtrim($1)) $$;
-CREATE OR REPLACE FUNCTION tds.len(numeric) RETURNS int LANGUAGE sql IMMUTABLE AS $$ select length($1::text) $$;
-CREATE OR REPLACE FUNCTION tds.space(int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ select repeat(' ', $1) $$;
-CREATE OR REPLACE FUNCTION tds.square(double precision) RETURNS double precision LANGUAGE sql IMMUTABLE AS $$ select $1 * $1 $$;
-CREATE OR REPLACE FUNCTION tds.charindex(a text, b text, s int DEFAULT 1) RETURNS int LANGUAGE sql IMMUTABLE AS $$
-  select case when a is null or b is null then null
-              when strpos(lower(substr(b, greatest(s,1))), lower(a)) = 0 then 0
-              else strpos(lower(substr(b, greatest(s,1))), lower(a)) + greatest(s,1) - 1 end $$;
-CREATE OR REPLACE FUNCTION tds.patindex(p text, s text) RETURNS int LANGUAGE sql IMMUTABLE AS $$
-  select coalesce((select min(i) from generate_series(1, greatest(length(s),1)) i where substr(s, i) ilike p), 0) $$;
-CREATE OR REPLACE FUNCTION tds.isnumeric(text) RETURNS int LANGUAGE sql IMMUTABLE AS $$
-  select case when $1 ~ '^\s*[-+]?(\d+\.?\d*|\.\d+)([eE][-+]?\d+)?\s*$' then 1 else 0 end $$;
-CREATE OR REPLACE FUNCTION tds.round(double precision, int) RETURNS double precision LANGUAGE sql IMMUTABLE AS $$ select round($1::numeric, $2)::double precision $$;
-CREATE OR REPLACE FUNCTION tds.round(double precision, int, int) RETURNS double precision LANGUAGE sql IMMUTABLE AS $$ select case when $3 <> 0 then trunc($1::numeric, $2) else round($1::numeric, $2) end::double precision $$;
-CREATE OR REPLACE FUNCTION tds.round(numeric, int, int) RETURNS numeric LANGUAGE sql IMMUTABLE AS $$ select case when $3 <> 0 then trunc($1, $2) else round($1, $2) end $$;
 
 -- STR(x [, length [, decimals]]): right-aligned, '*' when the integer part does not fit
 CREATE OR REPLACE FUNCTION tds.str(v double precision, width int DEFAULT 10, decimals int DEFAULT 0) RETURNS text LANGUAGE plpgsql IMMUTABLE AS $$
@@ -72,7 +57,7 @@ CREATE OR REPLACE FUNCTION tds.todate(v text, style int) RETURNS timestamp LANGU
               when style in (12,112) then to_timestamp(v, 'YYYYMMDD')::timestamp
               else v::timestamp end $$;
 
--- date parts
+-- date parts (dateadd, datediff)
 CREATE OR REPLACE FUNCTION tds.part(p text) RETURNS text LANGUAGE sql IMMUTABLE AS $$
   select case lower(p) when 'yy' then 'year' when 'yyyy' then 'year' when 'qq' then 'quarter' when 'q' then 'quarter'
     when 'mm' then 'month' when 'm' then 'month' when 'dy' then 'dayofyear' when 'y' then 'dayofyear'
@@ -101,19 +86,6 @@ CREATE OR REPLACE FUNCTION tds.datediff(p text, a timestamp, b timestamp) RETURN
     when 'second' then extract(epoch from date_trunc('second', b) - date_trunc('second', a))
     when 'millisecond' then extract(epoch from b - a) * 1000
     else b::date - a::date end)::int $$;
-CREATE OR REPLACE FUNCTION tds.datepart(p text, d timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$
-  select (case tds.part(p)
-    when 'year' then extract(year from d) when 'quarter' then extract(quarter from d) when 'month' then extract(month from d)
-    when 'dayofyear' then extract(doy from d) when 'day' then extract(day from d)
-    when 'week' then (extract(doy from d)::int + extract(dow from date_trunc('year', d))::int - 1) / 7 + 1
-    when 'weekday' then extract(dow from d) + 1 when 'hour' then extract(hour from d) when 'minute' then extract(minute from d)
-    when 'second' then floor(extract(second from d)) when 'millisecond' then extract(milliseconds from d)::int % 1000
-    else extract(day from d) end)::int $$;
-CREATE OR REPLACE FUNCTION tds.datename(p text, d timestamp) RETURNS text LANGUAGE sql IMMUTABLE AS $$
-  select case tds.part(p) when 'month' then trim(to_char(d, 'TMMonth')) when 'weekday' then trim(to_char(d, 'TMDay')) else tds.datepart(p, d)::text end $$;
-CREATE OR REPLACE FUNCTION tds.day(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$ select extract(day from $1)::int $$;
-CREATE OR REPLACE FUNCTION tds.month(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$ select extract(month from $1)::int $$;
-CREATE OR REPLACE FUNCTION tds.year(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$ select extract(year from $1)::int $$;
 
 -- string '+' and datetime +/- days
 CREATE OR REPLACE FUNCTION tds.textcat(text, text) RETURNS text LANGUAGE sql IMMUTABLE AS $$ select $1 || $2 $$;

@@ -8,10 +8,8 @@ namespace SqlServerStandIn;
 public static class Program
 {
     public static string PgConn = Env("PG_CONN", "Host=127.0.0.1;Port=54330;Username=postgres;Database=selvoto;Pooling=false");
-    public static string DateFormat = Env("SQL_DATEFORMAT", "dmy").ToLowerInvariant();
-    public static bool Verbose = Env("SQL_VERBOSE", "") is "1" or "true";
+    public static string DateFormat = "dmy"; // a Spanish-language server's default date order
     static string schemaDir;
-    static DateTime schemaStamp;
     public static Dictionary<string, string> SchemaNames = new(StringComparer.OrdinalIgnoreCase);
 
     static string Env(string name, string def) => Environment.GetEnvironmentVariable(name) is { Length: > 0 } v ? v : def;
@@ -19,7 +17,7 @@ public static class Program
     public static void Main()
     {
         int port = int.Parse(Env("SQL_PORT", "14330"));
-        schemaDir = Env("SQL_SCHEMA_DIR", FindSchemaDir());
+        schemaDir = FindSchemaDir();
         LoadSchemaNames();
         var listener = new TcpListener(IPAddress.Loopback, port);
         listener.Start();
@@ -29,7 +27,6 @@ public static class Program
         {
             var client = listener.AcceptTcpClient();
             client.NoDelay = true;
-            LoadSchemaNames();
             new Thread(() => { using (client) new Session(client.GetStream()).Run(); }) { IsBackground = true }.Start();
         }
     }
@@ -44,15 +41,13 @@ public static class Program
         return "";
     }
 
-    /// <summary>Identifiers as the schema files spell them (lower case → spelling), reloaded when the files change.</summary>
+    /// <summary>Identifiers as the schema files spell them (lower case → spelling).</summary>
     static void LoadSchemaNames()
     {
         try
         {
             if (string.IsNullOrEmpty(schemaDir) || !Directory.Exists(schemaDir)) return;
             var files = Directory.GetFiles(schemaDir, "*.sql", SearchOption.AllDirectories);
-            var stamp = files.Length == 0 ? DateTime.MinValue : files.Max(f => File.GetLastWriteTimeUtc(f)).AddTicks(files.Length);
-            if (stamp == schemaStamp) return;
             var map = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             foreach (var f in files.OrderBy(f => f))
                 foreach (Match m in Regex.Matches(File.ReadAllText(f), @"""([^""]+)""|[A-Za-z_\u00C0-\u024F][A-Za-z0-9_\u00C0-\u024F]*"))
@@ -61,7 +56,6 @@ public static class Program
                     if (w.Any(char.IsUpper) && !map.ContainsKey(w)) map[w] = w;
                 }
             SchemaNames = map;
-            schemaStamp = stamp;
         }
         catch (Exception ex) { Console.Error.WriteLine("schema names: " + ex.Message); }
     }

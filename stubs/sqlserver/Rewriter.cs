@@ -7,7 +7,7 @@ using Microsoft.SqlServer.TransactSql.ScriptDom;
 
 namespace SqlServerStandIn;
 
-public enum StmtKind { Sql, Exec, Begin, Commit, Rollback, Save, DateFormat, Ignore }
+public enum StmtKind { Sql, Exec, Begin, Commit, Rollback, DateFormat, Ignore }
 
 public sealed class PgStatement
 {
@@ -15,7 +15,7 @@ public sealed class PgStatement
     public string Sql;                    // rewritten statement (Kind == Sql)
     public ushort CurCmd = TokenWriter.CmdSelect;
     public Dictionary<string, string> Names = new(StringComparer.OrdinalIgnoreCase); // column spelling from the select list
-    public string ProcSchema, ProcName, Name;   // Exec target; transaction/savepoint name; DateFormat value
+    public string ProcSchema, ProcName, Name;   // Exec target; DateFormat value
     public List<(string name, string value)> Args = new();
 }
 
@@ -33,7 +33,7 @@ public static class Rewriter
     /// <summary>Spells a T-SQL identifier for PostgreSQL (unquoted so that it folds like the schema, quoted lower case otherwise).</summary>
     public static string Ident(string name)
     {
-        if (!name.StartsWith('#') && SimpleIdent.IsMatch(name) && !PgReserved.Contains(name)) return name;
+        if (SimpleIdent.IsMatch(name) && !PgReserved.Contains(name)) return name;
         return "\"" + name.ToLowerInvariant().Replace("\"", "\"\"") + "\"";
     }
 
@@ -72,10 +72,9 @@ public static class Rewriter
                     var m = Regex.Match(Text(), @"^\s*set\s+dateformat\s+['""]?(\w+)", RegexOptions.IgnoreCase);
                     return m.Success ? new PgStatement { Kind = StmtKind.DateFormat, Name = m.Groups[1].Value.ToLowerInvariant() } : new PgStatement { Kind = StmtKind.Ignore };
                 }
-            case BeginTransactionStatement b: return new PgStatement { Kind = StmtKind.Begin, Name = b.Name?.Value };
+            case BeginTransactionStatement: return new PgStatement { Kind = StmtKind.Begin };
             case CommitTransactionStatement: return new PgStatement { Kind = StmtKind.Commit };
-            case RollbackTransactionStatement r: return new PgStatement { Kind = StmtKind.Rollback, Name = r.Name?.Value };
-            case SaveTransactionStatement s: return new PgStatement { Kind = StmtKind.Save, Name = s.Name?.Value };
+            case RollbackTransactionStatement: return new PgStatement { Kind = StmtKind.Rollback };
             case IfStatement ifs when ifs.ElseStatement == null && ifs.ThenStatement is DropTableStatement drop:
                 {
                     var names = drop.Objects.Select(o => string.Join(".", o.Identifiers.Select(i => Ident(i.Value))));
@@ -129,7 +128,7 @@ public static class Rewriter
         public void AddBefore(int i, Func<string> f) { if (!Before.TryGetValue(i, out var l)) Before[i] = l = new(); l.Add(f); }
         public void Delete(int a, int b) { for (int i = a; i <= b; i++) Repl[i] = ""; }
 
-        /// <summary>Token-level rewrites: [names], #temp, N'..', parameters, @@IDENTITY, COLLATE.</summary>
+        /// <summary>Token-level rewrites: [names], N'..', parameters, COLLATE.</summary>
         public void TokenPass(int a, int b)
         {
             for (int i = a; i <= b; i++)
@@ -140,18 +139,13 @@ public static class Rewriter
                     case TSqlTokenType.QuotedIdentifier:
                         Repl[i] = Ident(s.Substring(1, s.Length - 2).Replace("]]", "]").Replace("\"\"", "\""));
                         break;
-                    case TSqlTokenType.Identifier when s.StartsWith('#'):
-                        Repl[i] = Ident(s); break;
                     case TSqlTokenType.UnicodeStringLiteral:
                         Repl[i] = s.Substring(1); break;
                     // T-SQL ends a number at a letter ("5and"); PostgreSQL wants a space there.
                     case TSqlTokenType.Integer or TSqlTokenType.Numeric when i < b && char.IsLetter((Toks[i + 1].Text ?? " ")[0]):
                         Repl[i] = s + " "; break;
                     case TSqlTokenType.Variable:
-                        var low = s.ToLowerInvariant();
-                        if (low == "@@identity") Repl[i] = "lastval()";
-                        else if (low == "@@rowcount" || low == "@@error" || low == "@@trancount") Repl[i] = "0";
-                        else if (prms != null && prms.TryGetValue(s.TrimStart('@'), out var lit)) Repl[i] = lit;
+                        if (prms != null && prms.TryGetValue(s.TrimStart('@'), out var lit)) Repl[i] = lit;
                         break;
                     default:
                         if (s.Equals("collate", StringComparison.OrdinalIgnoreCase) && t.TokenType != TSqlTokenType.AsciiStringLiteral)
@@ -188,11 +182,8 @@ public static class Rewriter
 
     static readonly Dictionary<string, string> Renames = new(StringComparer.OrdinalIgnoreCase)
     {
-        ["isnull"] = "coalesce", ["getdate"] = "tds.getdate", ["getutcdate"] = "tds.getutcdate", ["len"] = "tds.len", ["str"] = "tds.str",
-        ["charindex"] = "tds.charindex", ["day"] = "tds.day", ["month"] = "tds.month", ["year"] = "tds.year", ["space"] = "tds.space",
-        ["replicate"] = "repeat", ["isnumeric"] = "tds.isnumeric", ["newid"] = "gen_random_uuid", ["scope_identity"] = "lastval",
-        ["dateadd"] = "tds.dateadd", ["datediff"] = "tds.datediff", ["datepart"] = "tds.datepart",
-        ["datename"] = "tds.datename", ["ceiling"] = "ceiling", ["square"] = "tds.square", ["patindex"] = "tds.patindex",
+        ["isnull"] = "coalesce", ["getdate"] = "tds.getdate", ["str"] = "tds.str",
+        ["dateadd"] = "tds.dateadd", ["datediff"] = "tds.datediff",
     };
 
     sealed class RewriteVisitor : TSqlFragmentVisitor
@@ -211,7 +202,7 @@ public static class Rewriter
                 ed.AddBefore(f.FirstTokenIndex, () => "CAST(");
                 ed.AddAfter(f.LastTokenIndex, () => " AS int)");
             }
-            if (name.ToLowerInvariant() is "dateadd" or "datediff" or "datepart" or "datename" && f.Parameters.Count > 0 && f.Parameters[0] is var part && part is not StringLiteral && part is not VariableReference && part.FirstTokenIndex == part.LastTokenIndex)
+            if (name.ToLowerInvariant() is "dateadd" or "datediff" && f.Parameters.Count > 0 && f.Parameters[0] is var part && part is not StringLiteral && part is not VariableReference && part.FirstTokenIndex == part.LastTokenIndex)
             {
                 ed.Delete(part.FirstTokenIndex, part.LastTokenIndex);
                 ed.Repl[part.FirstTokenIndex] = "'" + ed.Toks[part.FirstTokenIndex].Text.ToLowerInvariant() + "'";
@@ -220,8 +211,6 @@ public static class Rewriter
 
         public override void Visit(ConvertCall c) => Convert(c, c.DataType, c.Parameter, c.Style);
         public override void Visit(CastCall c) => Convert(c, c.DataType, c.Parameter, null);
-        public override void Visit(TryConvertCall c) => Convert(c, c.DataType, c.Parameter, c.Style);
-        public override void Visit(TryCastCall c) => Convert(c, c.DataType, c.Parameter, null);
 
         void Convert(TSqlFragment call, DataTypeReference dt, ScalarExpression x, ScalarExpression style)
         {
@@ -291,11 +280,10 @@ public static class Rewriter
             if (s.Into == null) return;
             var into = s.Into;
             var name = string.Join(".", into.Identifiers.Select(i => Ident(i.Value)));
-            bool temp = into.BaseIdentifier.Value.StartsWith('#');
             int k = into.FirstTokenIndex - 1;
             while (k > s.FirstTokenIndex && !ed.Toks[k].Text.Equals("into", StringComparison.OrdinalIgnoreCase)) k--;
             ed.Delete(k, into.LastTokenIndex);
-            ed.AddBefore(s.FirstTokenIndex, () => (temp ? "CREATE TEMP TABLE " : "CREATE TABLE ") + name + " AS ");
+            ed.AddBefore(s.FirstTokenIndex, () => "CREATE TABLE " + name + " AS ");
         }
 
         public override void Visit(DeleteSpecification d)

@@ -10,7 +10,7 @@ public sealed class Session
 {
     readonly TdsConnection tds;
     NpgsqlConnection pg;
-    bool inTx; string txName; long txId; byte[] txDesc = new byte[8];
+    bool inTx; long txId; byte[] txDesc = new byte[8];
     string database = "selvoto";
     readonly Dictionary<string, ProcInfo> procs = new(StringComparer.OrdinalIgnoreCase);
     readonly Dictionary<string, string[]> keys = new();
@@ -120,7 +120,6 @@ public sealed class Session
         try
         {
             if (inTx) { Exec("ROLLBACK"); inTx = false; }
-            Exec("DISCARD TEMP");
             SetDateFormat(Program.DateFormat);
         }
         catch { }
@@ -128,11 +127,11 @@ public sealed class Session
     }
 
     // ---- transactions ----
-    void Begin(string name, TokenWriter w)
+    void Begin(TokenWriter w)
     {
         if (inTx) return; // nested BEGIN: SQL Server only counts it
         Exec("BEGIN");
-        inTx = true; txName = name ?? "";
+        inTx = true;
         txDesc = BitConverter.GetBytes(++txId);
         w.EnvChangeBytes(8, txDesc, Array.Empty<byte>());
     }
@@ -143,30 +142,22 @@ public sealed class Session
         Exec("COMMIT");
         w.EnvChangeBytes(9, Array.Empty<byte>(), txDesc);
     }
-    void Rollback(string name, TokenWriter w)
+    void Rollback(TokenWriter w)
     {
         if (!inTx) return;
-        if (!string.IsNullOrEmpty(name) && !name.Equals(txName, StringComparison.OrdinalIgnoreCase))
-        {
-            Exec("ROLLBACK TO SAVEPOINT " + Rewriter.Ident(name));
-            return;
-        }
         inTx = false;
         Exec("ROLLBACK");
         w.EnvChangeBytes(10, Array.Empty<byte>(), txDesc);
     }
-    void Save(string name) { if (inTx) Exec("SAVEPOINT " + Rewriter.Ident(name)); }
 
     void RunTm(byte[] data, TokenWriter w)
     {
-        var (type, name) = TdsReader.ParseTm(data);
-        if (Program.Verbose) Console.Error.WriteLine($"tm {type} '{name}' " + Convert.ToHexString(data));
+        var type = TdsReader.ParseTm(data);
         switch (type)
         {
-            case 5: Begin(name, w); break;
+            case 5: Begin(w); break;
             case 7: Commit(w); break;
-            case 8: Rollback(name, w); break;
-            case 9: Save(name); break;
+            case 8: Rollback(w); break;
         }
         w.Done(0, 0, 0);
     }
@@ -204,7 +195,6 @@ public sealed class Session
         try { stmts = Rewriter.Rewrite(sql, prms, PrimaryKey); }
         catch (Exception ex)
         {
-            if (Program.Verbose) Console.Error.WriteLine("rewrite failed: " + ex);
             w.Info(102, "Incorrect syntax: " + ex.Message, true);
             if (inProc) { w.ReturnStatus(0); w.DoneProc(TokenWriter.DoneError, 0); } else w.Done(TokenWriter.DoneError, 0, 0);
             return;
@@ -229,10 +219,9 @@ public sealed class Session
                 {
                     case StmtKind.Ignore: Done(more, 0, 0); continue;
                     case StmtKind.DateFormat: SetDateFormat(st.Name); Done(more, 0, 0); continue;
-                    case StmtKind.Begin: Begin(st.Name, w); Done(more, 0, 0); continue;
+                    case StmtKind.Begin: Begin(w); Done(more, 0, 0); continue;
                     case StmtKind.Commit: Commit(w); Done(more, 0, 0); continue;
-                    case StmtKind.Rollback: Rollback(st.Name, w); Done(more, 0, 0); continue;
-                    case StmtKind.Save: Save(st.Name); Done(more, 0, 0); continue;
+                    case StmtKind.Rollback: Rollback(w); Done(more, 0, 0); continue;
                 }
                 var (sql, asCount) = st.Kind == StmtKind.Exec ? BuildExec(st) : (st.Sql, false);
                 if (string.IsNullOrWhiteSpace(sql)) { Done(more, 0, 0); continue; }
@@ -254,7 +243,6 @@ public sealed class Session
             catch (Exception ex) when (ex is not IOException && ex is not SocketException)
             {
                 var (num, text) = ErrorOf(ex);
-                if (Program.Verbose) Console.Error.WriteLine($"error {num}: {text}\n  in: {st.Sql ?? st.ProcName}");
                 w.Info(num, text, true);
                 if (inProc) { w.DoneInProc((ushort)(TokenWriter.DoneError | TokenWriter.DoneMore), 0, 0); w.ReturnStatus(0); w.DoneProc(TokenWriter.DoneError, 0); }
                 else w.Done(TokenWriter.DoneError, 0, 0);
@@ -291,7 +279,6 @@ public sealed class Session
 
     (ResultSet, int) Query(string sql, Dictionary<string, string> names)
     {
-        if (Program.Verbose) Console.Error.WriteLine("pg: " + sql);
         using var cmd = new NpgsqlCommand(sql, pg) { CommandTimeout = 0 };
         using var r = cmd.ExecuteReader();
         ResultSet rs = null;

@@ -265,19 +265,7 @@ public static class TdsReader
     }
 
     /// <summary>Transaction manager request: (request type, name).</summary>
-    public static (ushort type, string name) ParseTm(byte[] d)
-    {
-        int p = SkipHeaders(d);
-        ushort type = BinaryPrimitives.ReadUInt16LittleEndian(d.AsSpan(p)); p += 2;
-        string name = "";
-        if (type == 5) { p++; } // isolation level
-        if (p < d.Length)
-        {
-            int len = d[p++];
-            if (len > 0 && p + len <= d.Length) name = Encoding.Unicode.GetString(d, p, len); // length in bytes here
-        }
-        return (type, name);
-    }
+    public static ushort ParseTm(byte[] d) => BinaryPrimitives.ReadUInt16LittleEndian(d.AsSpan(SkipHeaders(d)));
 
     public sealed class Rpc { public string ProcName; public int ProcId; public List<RpcParam> Params = new(); }
 
