@@ -60,8 +60,8 @@ CREATE OR REPLACE FUNCTION tds.todate(v text, style int) RETURNS timestamp LANGU
 -- date parts (dateadd, datediff)
 CREATE OR REPLACE FUNCTION tds.part(p text) RETURNS text LANGUAGE sql IMMUTABLE AS $$
   select case lower(p) when 'yy' then 'year' when 'yyyy' then 'year' when 'qq' then 'quarter' when 'q' then 'quarter'
-    when 'mm' then 'month' when 'm' then 'month' when 'dy' then 'dayofyear' when 'y' then 'dayofyear'
-    when 'dd' then 'day' when 'd' then 'day' when 'wk' then 'week' when 'ww' then 'week' when 'dw' then 'weekday' when 'w' then 'weekday'
+    when 'mm' then 'month' when 'm' then 'month'
+    when 'dd' then 'day' when 'd' then 'day' when 'wk' then 'week' when 'ww' then 'week'
     when 'hh' then 'hour' when 'mi' then 'minute' when 'n' then 'minute' when 'ss' then 'second' when 's' then 'second'
     when 'ms' then 'millisecond' else lower(p) end $$;
 CREATE OR REPLACE FUNCTION tds.dateadd(p text, n double precision, d timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$

@@ -8,7 +8,7 @@ namespace SqlServerStandIn;
 public static class Program
 {
     public static string PgConn = Env("PG_CONN", "Host=127.0.0.1;Port=54330;Username=postgres;Database=selvoto;Pooling=false");
-    public static string DateFormat = "dmy"; // a Spanish-language server's default date order
+    public const string DateFormat = "dmy"; // a Spanish-language server's default date order
     static string schemaDir;
     public static Dictionary<string, string> SchemaNames = new(StringComparer.OrdinalIgnoreCase);
 
