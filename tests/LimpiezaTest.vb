@@ -16,12 +16,12 @@ Public Class LimpiezaTest
     End Sub
 
     <Fact>
-    Public Sub UnaEstacionQueNoEsNumeroNoCambiaNadaYVuelveAlMenu()
+    Public Sub UnaEstacionQueNoEsNumeroNoCambiaNadaYVaALaPaginaDeError()
         Ejecutar("Delete From TPosCarga Where NumEs = 903")
         Ejecutar("Insert Into TPosCarga (NumEs, NumPosCarga, IdPrePago) Values (903, 1, 'D3')")
         Dim b As New Navegador()
         b.Abrir("/privivan/comunes/clean.aspx?NumEs=abc&idenvalidar=K8")
-        Assert.EndsWith("/privivan/selvoto_operacion.aspx?idenvalidar=K8", b.Redirecciones(0))
+        Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=-1&error=", b.Redirecciones(0))
         Assert.Equal("D3", Valor("Select IdPrePago From TPosCarga Where NumEs = 903"))
     End Sub
 

@@ -35,6 +35,7 @@ Public Class clean
             comando.Parameters.AddWithValue("@NumEs", Request("NumEs"))
             comando.ExecuteNonQuery()
         Catch
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, Lquery))
         Finally
             Conexion.Close()
             Conexion = Nothing

@@ -59,12 +59,13 @@ Public Class redirigir_a_centro
                 c.Parameters.AddWithValue("@NumCentro", Request("NumCentro").ToString)
                 dr = c.ExecuteReader
                 ' Only the first matching row is used. If none matches, reading the column
-                ' throws and the session values keep what they held before.
+                ' throws and the error page is shown.
                 dr.Read()
                 Session("al") = "http://" + dr("IPClientes").ToString.Trim + "/centro/remotogas/movil_remotogas.aspx"
                 Session("ad") = Session("idenvalidar")
             Catch
-
+                Cn.Close()
+                Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 ' The first reader must be closed before the same command and connection run
                 ' the next query, because a connection allows only one open reader.
@@ -81,7 +82,7 @@ Public Class redirigir_a_centro
                 ' The first row with NumEs above zero gives the station number.
                 Session("na") = dr("NumEs")
             Catch
-
+                Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 dr.Close()
                 Cn.Close()
