@@ -36,6 +36,20 @@ Public Class ConductoresTest
         Assert.Contains("alert('Sesión inválida');location.href='/privivan/login.aspx';", b.Html)
     End Sub
 
+    ' The session ends while the page is open (the form is posted without it): nothing is written.
+    <Fact>
+    Public Sub ActualizarSinSesionNoGuarda()
+        Ejecutar("Delete From Conductores Where id_conductor = '1004'")
+        Ejecutar("Insert Into Conductores (id_conductor, nombre, observaciones, activo) Values ('1004', 'Luis', '', 1)")
+        Dim b As New Navegador()
+        Sesion.Poner(b, "login=u1004")
+        b.Abrir("/privivan/conductores/modifica_conductores.aspx?id_conductor=6559")
+        Dim sinSesion As New Navegador() With {.Html = b.Html, .Url = b.Url}
+        sinSesion.Enviar(Datos("nombre", "Otro", "btnActualizar", "Actualizar"))
+        Assert.Contains("alert('Sesión inválida');", sinSesion.Html)
+        Assert.Equal("Luis", Valor("Select nombre From Conductores Where id_conductor = '1004'"))
+    End Sub
+
     ' The driver is deleted while the page is open: nothing is written and the page says so.
     <Fact>
     Public Sub UnaActualizacionFallidaMuestraElMensaje()

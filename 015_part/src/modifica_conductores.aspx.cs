@@ -53,7 +53,8 @@ public partial class conductores_modifica_conductores : System.Web.UI.Page
 
     protected void btnActualizar_Click(object sender, EventArgs e)
     {
-        
+        if (Cajon.ValidaSesion(Session["login"]))
+        {
             Conductores cond = new Conductores();
             cond.Clave = id_conductor.Text;
             // Name and notes are saved trimmed and in upper case.
@@ -76,7 +77,7 @@ public partial class conductores_modifica_conductores : System.Web.UI.Page
                 msg.Url = String.Empty;
                 msg.ShowMsgBox(this.Page);
             }
-        
+        }
     }
     protected void btnCancelar_Click(object sender, EventArgs e)
     {
