@@ -37,6 +37,11 @@ Public Class ReportesTest
         Return Text.RegularExpressions.Regex.Match(html, "<div class=""reporte"">([^<]*)</div>").Groups(1).Value
     End Function
 
+    ' The exported file that the page's script sends the browser to.
+    Private Shared Function Archivo(ByVal html As String) As String
+        Return Text.RegularExpressions.Regex.Match(html, "location='/privivan/radecexe/wfm.dll/Archivo\?archivo=([^']*)'").Groups(1).Value
+    End Function
+
     <Fact>
     Public Sub GasolineraMuestraElReporteGeneralConLosTotalesDelPeriodo()
         Datos()
@@ -51,12 +56,10 @@ Public Class ReportesTest
     <Fact>
     Public Sub GasolineraExportaLosMovimientosATextoYMandaAlArchivo()
         Datos()
-        Dim archivo = Path.Combine(Sitio("privivan"), "temporales", "MovimientosGasolinera.txt")
-        File.Delete(archivo)
         Dim html = New Navegador().Abrir(Gasolinera & "&TipoReporte=0&Archivo=1&EmpresaInicial=EMP601&EmpresaFinal=EMP601")
-        Assert.Contains("location='/privivan/radecexe/wfm.dll/Archivo?archivo=" & archivo.Replace("\", "/") & "'", html)
+        Assert.StartsWith(Path.Combine(Sitio("privivan"), "temporales", "MovimientosGasolinera").Replace("\", "/"), Archivo(html))
         Assert.Equal("reportesgasolinera/Resumen_Ventas_Empresas.rpt", Reporte(html))
-        Dim lineas = File.ReadAllLines(archivo)
+        Dim lineas = File.ReadAllLines(Archivo(html))
         Assert.Equal("601 ,E601  ,Estacion 601", lineas(0))
         Assert.Equal(6, lineas.Length)
         Assert.Equal("2024-01-05 10:00:00, 600002,ABC601,Juan,Venta,Magna,     12.50,    250.00,      1000,Ventas,      7,RFC601", lineas(5))
@@ -84,6 +87,8 @@ Public Class ReportesTest
             Const Cortes As String = "/privivan/reportes/repgasolinera/reporte_gasolinera.aspx?TipoReporte=20&FechaInicial=15/03/2020&FechaFinal=15/03/2020%2023:59&NumEs=601"
             Assert.Equal("reportesgasolinera/rep_cortes_turno_PC.rpt", Reporte(b.Abrir(Cortes)))
             Assert.Equal("reportesgasolinera/rep_cortes_turno_PC_ras.rpt", Reporte(b.Abrir(Cortes & "&Simplificado=1")))
+            ' With no cut in the period the window closes, and no report is bound.
+            Assert.DoesNotContain("crystalreport", b.Abrir(Cortes.Replace("2020", "2019") & "&Simplificado=1"))
         Finally
             Ejecutar("Update TEstaciones Set OpcionesEstacion = '00000000' Where NumEs = 601")
         End Try
@@ -110,15 +115,36 @@ Public Class ReportesTest
     <Fact>
     Public Sub RemotoExportaLosSaldosYMovimientosDeLaEmpresa()
         Datos()
-        Dim archivo = Path.Combine(Sitio("privivan"), "temporales", "MovimientosRemoto.txt")
-        File.Delete(archivo)
         Dim html = New Navegador().Abrir(Remoto & "&TipoReporte=13&Detallado=1")
-        Assert.Contains("location='/privivan/radecexe/wfm.dll/Archivo?archivo=" & archivo.Replace("\", "/") & "'", html)
-        Dim texto = File.ReadAllText(archivo)
+        Assert.StartsWith(Path.Combine(Sitio("privivan"), "temporales", "MovimientosRemoto").Replace("\", "/"), Archivo(html))
+        Dim texto = File.ReadAllText(Archivo(html))
         Assert.StartsWith("601 ,EMP601  ,Empresa 601", texto)
         Assert.Contains("2024-01-05 10:00:00, 600002,ABC601,Juan,Venta,Magna,     12.50,    250.00,      1000,Ventas,      7", texto)
         Assert.Contains("   Saldo Inicial              $100.00  Total Abonos            $1,000.00    Total de Movimientos              $750.00", texto)
         Assert.Contains("   Saldo Final                $850.00", texto)
+    End Sub
+
+    ' The export only sends the browser to its file: no report is bound after it.
+    <Fact>
+    Public Sub RemotoExportaSinUnReporteVacio()
+        Datos()
+        Dim html = New Navegador().Abrir(Remoto & "&TipoReporte=13&Detallado=0")
+        Assert.StartsWith("601 ,EMP601", File.ReadAllText(Archivo(html)))
+        Assert.DoesNotContain("crystalreport", html)
+    End Sub
+
+    ' Two exports in a row, the first not yet downloaded: each keeps its own file.
+    <Fact>
+    Public Sub CadaExportacionTieneSuArchivo()
+        Datos()
+        Dim primero = Archivo(New Navegador().Abrir(Remoto & "&TipoReporte=13&Detallado=1"))
+        Dim segundo = Archivo(New Navegador().Abrir(Remoto.Replace("NumEmpresa=601", "NumEmpresa=602") & "&TipoReporte=13&Detallado=1"))
+        Assert.StartsWith("601 ,EMP601", File.ReadAllText(primero))
+        Assert.StartsWith("602 ,EMP602", File.ReadAllText(segundo))
+        primero = Archivo(New Navegador().Abrir(Gasolinera & "&TipoReporte=0&Archivo=1&EmpresaInicial=EMP601&EmpresaFinal=EMP601"))
+        segundo = Archivo(New Navegador().Abrir(Gasolinera & "&TipoReporte=0&Archivo=1&EmpresaInicial=EMP602&EmpresaFinal=EMP602"))
+        Assert.Equal(6, File.ReadAllLines(primero).Length)
+        Assert.Equal(5, File.ReadAllLines(segundo).Length)
     End Sub
 
     <Fact>

@@ -266,7 +266,7 @@ Partial Public Class reporte_remoto
                     Movimientos = Abonos - Cargos - Ventas
 
                     Dim Archivo As String
-                    Archivo = "/privivan/temporales/MovimientosRemoto.txt"
+                    Archivo = "/privivan/temporales/MovimientosRemoto" & Guid.NewGuid().ToString("N") & ".txt"
                     Dim FSO As Object = CreateObject("Scripting.FileSystemObject")
                     Dim Movs As Object = FSO.CreateTextFile(Server.MapPath(Archivo)) 'Abrir el archivo como salida
 
@@ -315,6 +315,7 @@ Partial Public Class reporte_remoto
                     Conn = Nothing
 
                     Response.Write("<script>location='/privivan/radecexe/wfm.dll/Archivo?archivo=" & Replace(Server.MapPath(Archivo), "\", "/") & "';</script>")
+                    Response.End()
                 Case 14
                     SaldosVentas("Procedimiento", "Set Dateformat dmy Exec dbo.BitacoraCombinada @FechaInicial, @FechaFinal, " & NumEmpresa.ToString & ", @BitacoraCombinada")
                     Reporte = "reportesremoto/Bitacora_remoto.rpt"

@@ -132,8 +132,8 @@ Partial Public Class reporte_gasolinera
                     ' The export runs before the report is chosen and does not end the page. The
                     ' selected report is still set up below.
                     If Archivo = 1 Then
-                        ' Every export writes to this same file name.
-                        Dim NumArchivo As String = "/privivan/temporales/MovimientosGasolinera.txt"
+                        ' Every export writes to a file of its own.
+                        Dim NumArchivo As String = "/privivan/temporales/MovimientosGasolinera" & Guid.NewGuid().ToString("N") & ".txt"
                         Dim Conn As SqlConnection = Nothing
                         Dim Cmd As New SqlCommand
                         Dim DR As SqlDataReader = Nothing
@@ -520,8 +520,8 @@ Partial Public Class reporte_gasolinera
                                         End If
                                         ReporteP = "reportesgasolinera/rep_cortes_turno_PC_ras.rpt"
                                     Else
-                                        ' In both closing branches ReporteP stays empty, yet the
-                                        ' parameter binding and viewer setup below still run.
+                                        ' In both closing branches ReporteP stays empty, and the
+                                        ' page ends after the script, before any report is bound.
                                         Response.Write("<script>window.close();</script>")
                                     End If
                                 Else
@@ -529,6 +529,7 @@ Partial Public Class reporte_gasolinera
                                 End If
                                 Conn.Close()
                                 Conn = Nothing
+                                If ReporteP = "" Then Response.End()
                             Else
                                 ReporteP = "reportesgasolinera/rep_cortes_turno_PC.rpt"
                             End If
