@@ -269,7 +269,7 @@ Partial Class gasolinera_operacion_cancelarnotas_cancelar_movimientos_aspx
         sql = "Select Descripcion, IPClientes, NumCentro from TCentrosSelvoto Where NumCentro > 0 and Descripcion <> 'BORRADO.'"
         rsCentros.Open(sql, conexion, 2, 3)
         Do While Not rsCentros.EOF
-            menuCentros = menuCentros & "aI(""text=" & Trim(rsCentros("Descripcion").Value) & ";url=/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx?NumCentro=" & Trim(rsCentros("NumCentro").Value) & ";"");"
+            menuCentros = menuCentros & "aI(""text=" & Server.HtmlEncode(Trim(rsCentros("Descripcion").Value)) & ";url=/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx?NumCentro=" & Trim(rsCentros("NumCentro").Value) & ";"");"
             rsCentros.movenext()
             ' This is set only inside the loop, so it is True only when at least one center row
             ' came back. It gates the "a Centros" items at 280 and 284.

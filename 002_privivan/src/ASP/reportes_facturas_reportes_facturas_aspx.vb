@@ -1479,9 +1479,9 @@ Namespace Global.ASP
                 ' Adds one menu item per centre. For example, Descripcion "Norte " with NumCentro
                 ' 3 gives
                 ' aI("text=Norte;url=/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx?NumCentro=3;");
-                ' because Trim drops the padding. Apart from Trim, the description enters the
-                ' script text unchanged.
-                menuCentros = menuCentros & "aI(""text=" & Trim(rsCentros("Descripcion").Value) & ";url=/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx?NumCentro=" & Trim(rsCentros("NumCentro").Value) & ";"");"
+                ' because Trim drops the padding. The description is also HTML-encoded, so a
+                ' quote or a tag in it cannot break the script text.
+                menuCentros = menuCentros & "aI(""text=" & Server.HtmlEncode(Trim(rsCentros("Descripcion").Value)) & ";url=/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx?NumCentro=" & Trim(rsCentros("NumCentro").Value) & ";"");"
                 rsCentros.movenext()
                 ' Set only when at least one centre row exists. It gates the two centre items in
                 ' the Operacion menu.
