@@ -100,6 +100,7 @@ Public Class devoluciones_productos
                 CNumEs.Text = dr.Item("NumEs")
                 dr.Close()
             Catch
+                conn.Close()
                 Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, SQL))
             End Try
             Try
@@ -146,6 +147,7 @@ Public Class devoluciones_productos
             comando.Connection = conn
             comando.Transaction = trans
         Catch
+            Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application.Item("BD") + ", Servidor: " + Application.Item("Servidor") + "&error=" + Codificar.QuitarCambioDeLinea(Err.Description, ""))
         End Try
         'Corte
         Try
@@ -159,7 +161,7 @@ Public Class devoluciones_productos
             NumExhibidorProductos = 0
             Fecha = ""
         Finally
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
         End Try
         'Verificar capacidad
         If CInt(CCantidad.Text) > 0 Then
@@ -175,6 +177,7 @@ Public Class devoluciones_productos
             Catch
                 If Not dr Is Nothing Then dr.Close()
                 trans.Rollback()
+                conn.Close()
                 Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, SQL))
             End Try
             Try
@@ -207,6 +210,7 @@ Public Class devoluciones_productos
             Catch
                 dr.Close()
                 trans.Rollback()
+                conn.Close()
                 Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, SQL))
             End Try
             'InventariosEntradasSalidas
@@ -241,6 +245,7 @@ Public Class devoluciones_productos
                 comando.ExecuteNonQuery()
             Catch
                 trans.Rollback()
+                conn.Close()
                 Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, SQL))
             End Try
             Session.Item("MensajeInventario") = Session.Item("MensajeInventario") + "1: " + a.ToString() + "\n"

@@ -88,6 +88,7 @@ Partial Class compras_productos
                 CNumEs.Text = lrsAux("NumEs")
                 lrsAux.Close()
             Catch
+                SqlConn2.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & Codificar.QuitarCambioDeLinea(Err.Description, lsqlAux))
             End Try
 
@@ -134,7 +135,7 @@ Partial Class compras_productos
             Cmd.Connection = SqlConn
             Cmd.Transaction = Tran
         Catch
-
+            Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
         Dim Item As Integer
@@ -158,7 +159,7 @@ Partial Class compras_productos
             NumCorteTurno = 0
             FechaActual = ""
         Finally
-            lrsAux.Close()
+            If Not lrsAux Is Nothing Then lrsAux.Close()
         End Try
 
         For Item = 0 To DatosProductos.Items.Count - 1
@@ -198,6 +199,7 @@ Partial Class compras_productos
                 Catch
                     lrsAux.Close()
                     Tran.Rollback()
+                    SqlConn.Close()
                     Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & Codificar.QuitarCambioDeLinea(Err.Description, lsqlAux))
                 Finally
                     lrsAux.Close()
@@ -256,6 +258,7 @@ Partial Class compras_productos
                     Cmd.ExecuteNonQuery()
                 Catch
                     Tran.Rollback()
+                    SqlConn.Close()
                     Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & Codificar.QuitarCambioDeLinea(Err.Description, lsqlAux))
                 End Try
             End If
