@@ -79,6 +79,13 @@ Public Class AutoservicioVisualTest
     End Sub
 
     <Fact>
+    Public Sub PrepagoAUnaBombaQueNoEstaVaALaPaginaDeError()
+        Dim b = Panel()
+        b.Enviar(Boton("BtnPrepago", "529", "100"))
+        Assert.Contains("/coves/comunes/error.aspx?back=-1&err=-1&error=", b.Redirecciones(0))
+    End Sub
+
+    <Fact>
     Public Sub CambioDevuelveElPrepagoTrasConfirmar()
         Dim b = Panel()
         Estado(520, 8, 40)

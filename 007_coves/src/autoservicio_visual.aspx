@@ -57,7 +57,7 @@
 				<tr><td colspan="3"><asp:Label id="LDisplayR1" runat="server"></asp:Label><br><asp:Label id="LDisplayR2" runat="server"></asp:Label></td></tr>
 				<tr><td><asp:Label id="LEmpresa" runat="server" Visible="False">Empresa</asp:Label></td><td colspan="2"><asp:Label id="LRazonSocial" runat="server" Visible="False"></asp:Label></td></tr>
 				<tr><td><asp:Label id="LCondVehi" runat="server" Visible="False"></asp:Label></td><td colspan="2"><asp:Label id="LCondVehiDato" runat="server" Visible="False"></asp:Label></td></tr>
-				<tr><td><asp:Label id="LMontoAutDatoS" runat="server" Visible="False">Monto Autorizado</asp:Label></td><td colspan="2"><asp:Label id="LMontoAut" runat="server" Visible="False"></asp:Label></td></tr>
+				<tr><td><asp:Label id="LMontoAut" runat="server" Visible="False">Monto Autorizado</asp:Label></td><td colspan="2"><asp:Label id="LMontoAutDatoS" runat="server" Visible="False"></asp:Label></td></tr>
 				<tr><td>Prepago</td><td colspan="2"><asp:TextBox id="CMontoPrepago" runat="server"></asp:TextBox></td></tr>
 			</table>
 			<asp:ImageButton id="BtnPrepago" runat="server" AlternateText="Prepago" ImageUrl="/coves/design/imgautoservicio/prepago.gif"></asp:ImageButton>

@@ -110,6 +110,7 @@ Partial Class autoservicio_visual
                                 Comm.Parameters.AddWithValue("@NumEs", Me.CNumEs.Text)
                                 Comm.ExecuteNonQuery()
                             Catch
+                                Response.Redirect(CStr(Application("PaginaError")) & "?back=-1&err=-1&error=" & encripta.QuitarCambioDeLinea(Err.Description, Cadena))
                             Finally
                                 Conn.Close()
                             End Try
@@ -397,6 +398,10 @@ Partial Class autoservicio_visual
             End If
             Reader.Close()
         Catch
+            If Not Bandera Then
+                Conn.Close()
+                Response.Redirect(CStr(Application("PaginaError")) & "?back=-1&err=-1&error=" & encripta.QuitarCambioDeLinea(Err.Description, Cadena))
+            End If
         End Try
 
         If Not Bandera Then
@@ -775,9 +780,10 @@ Partial Class autoservicio_visual
         End Try
 
         Try
-            Cadena = "Select DisplayR1, DisplayR2, MontoAut, SecDespacho, Empresa   = (Select RazonSocial From TEmpresas Where NumEmpresa = TPosCarga.NumEmpresa), Conductor = (Select SobreNombre From TConductores Where NumConductor = TPosCarga.NumConductor), Vehiculo  = (Select Placas From TVehiculos Where NumVehiculo = TPosCarga.NumVehiculo) From TPosCarga Where NumPosCarga = @NumPosCarga"
+            Cadena = "Select DisplayR1, DisplayR2, MontoAut, SecDespacho, Empresa   = (Select RazonSocial From TEmpresas Where NumEmpresa = TPosCarga.NumEmpresa), Conductor = (Select SobreNombre From TConductores Where NumConductor = TPosCarga.NumConductor), Vehiculo  = (Select Placas From TVehiculos Where NumVehiculo = TPosCarga.NumVehiculo) From TPosCarga Where NumPosCarga = @NumPosCarga and NumEs = @NumEs"
             Comm.CommandText = Cadena
             Comm.Parameters.AddWithValue("@NumPosCarga", Me.CNumPosCarga.Text)
+            Comm.Parameters.AddWithValue("@NumEs", Me.CNumEs.Text)
             Reader = Comm.ExecuteReader
             Reader.Read()
             'Obtenemos Datos
@@ -791,7 +797,7 @@ Partial Class autoservicio_visual
                     Me.LRazonSocial.Visible = True
                     Me.LCondVehiDato.Text = CStr(Reader.Item("Conductor"))
                     Me.LCondVehiDato.Visible = True
-                    Me.LMontoAut.Text = FormatCurrency(Reader.Item("MontoAut"), 2)
+                    Me.LMontoAutDatoS.Text = FormatCurrency(Reader.Item("MontoAut"), 2)
                     Me.LCondVehi.Visible = True
                     Me.LCondVehi.Text = "Conductor"
                     Me.LEmpresa.Visible = True
@@ -802,7 +808,7 @@ Partial Class autoservicio_visual
                     Me.LRazonSocial.Visible = True
                     Me.LCondVehiDato.Text = CStr(Reader.Item("Vehiculo"))
                     Me.LCondVehiDato.Visible = True
-                    Me.LMontoAut.Text = FormatCurrency(Reader.Item("MontoAut"), 2)
+                    Me.LMontoAutDatoS.Text = FormatCurrency(Reader.Item("MontoAut"), 2)
                     Me.LCondVehi.Visible = True
                     Me.LEmpresa.Visible = True
                     Me.LCondVehi.Text = "Vehiculo"
