@@ -86,6 +86,14 @@ Public Class ConductoresTest
         Assert.Contains("ERROR: EL CONDUCTOR  NO FUE MODIFICADO", b.Html)
     End Sub
 
+    ' With no mode in the session (it expired) the page only shows the driver.
+    <Fact>
+    Public Sub SinSesionSoloMuestraElConductor()
+        Dim html = New Navegador().Abrir("/privivan/conductores/modifica_conductor.aspx")
+        Assert.Contains("id=""Label2""", html)
+        Assert.DoesNotContain("name=""BtnModificaConductor""", html)
+    End Sub
+
     <Fact>
     Public Sub CancelarVaALaPaginaDeLimpieza()
         Dim b As New Navegador()

@@ -106,9 +106,10 @@ Public Class corte_turno_pc2
             Dr.Read()
             OpcCorte = Dr("OpcionesEstacion")
         Catch
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=19&ref=" & Session("adaptador") & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, StrSQL))
         Finally
-            Dr.Close()
+            If Not Dr Is Nothing Then Dr.Close()
         End Try
         ' OpcCorte is a three-bit mask: 4 turns on DetallesPosCarga, 2 turns on DetallesDesp and 1
         ' turns on Detalles. For example, 5 = 4 + 1 switches on DetallesPosCarga and Detalles
@@ -268,6 +269,7 @@ Public Class corte_turno_pc2
             Dr.Close()
         Catch
             Tran.Rollback()
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & Codificar.QuitarCambioDeLinea(Err.Description, StrSQL))
         End Try
 
@@ -280,6 +282,7 @@ Public Class corte_turno_pc2
             Cm.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & Codificar.QuitarCambioDeLinea(Err.Description, StrSQL))
         End Try
 
@@ -293,6 +296,7 @@ Public Class corte_turno_pc2
             Cm.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & Codificar.QuitarCambioDeLinea(Err.Description, StrSQL))
         End Try
 
@@ -305,6 +309,7 @@ Public Class corte_turno_pc2
             Cm.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & Codificar.QuitarCambioDeLinea(Err.Description, StrSQL))
         End Try
 
@@ -316,6 +321,7 @@ Public Class corte_turno_pc2
             Cm.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & Codificar.QuitarCambioDeLinea(Err.Description, StrSQL))
         End Try
 

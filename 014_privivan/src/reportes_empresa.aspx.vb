@@ -312,7 +312,9 @@ Partial Class listar_empresas
             R = dr("RFC")
             dr.Close()
         Catch
+            If Not dr Is Nothing Then dr.Close()
             tx.Rollback()
+            ObjConexion.Close()
             Response.Redirect(Application("PaginaError") & "?err=" & "160" & "&ref=" & Key.ToString)
         End Try
 
@@ -323,6 +325,7 @@ Partial Class listar_empresas
             cmd.ExecuteNonQuery()
         Catch
             tx.Rollback()
+            ObjConexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-2&err=-1&error=" & Codificar.QuitarCambioDeLinea(Err.Description, sql))
         End Try
 
@@ -335,6 +338,7 @@ Partial Class listar_empresas
             cmd.ExecuteNonQuery()
         Catch
             tx.Rollback()
+            ObjConexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-2&err=" & "118" & "&ref=" & "Baja de Empresa: " & RS & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, sql))
         End Try
 
@@ -417,6 +421,7 @@ Partial Class listar_empresas
             MensajeSusp.ShowMessage(Bitacora)
         Catch
             tx.Rollback()
+            ObjConexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=" & punto.ToString & "&ref=" & CNumEmpresa.Text & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, SqlSusp))
         End Try
 
@@ -425,6 +430,7 @@ Partial Class listar_empresas
             cmd.ExecuteNonQuery()
         Catch
             tx.Rollback()
+            ObjConexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=" & "118" & "&ref=" & "Suspender o Activar de Empresa: " & CRazonSocial.Text & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, SqlBit))
         End Try
 

@@ -16,7 +16,7 @@ namespace privivan
             if (!IsPostBack)
             {
             
-               switch (Session["la_session"].ToString())
+               switch (Convert.ToString(Session["la_session"]))
                 {
 
 
@@ -83,7 +83,7 @@ namespace privivan
             {
 
 
-                switch (Session["la_session"].ToString())
+                switch (Convert.ToString(Session["la_session"]))
                 {
 
 
