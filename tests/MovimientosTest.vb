@@ -114,4 +114,57 @@ Public Class MovimientosTest
         Assert.Contains("700021", Folios(html))
         Assert.DoesNotContain("700022", Folios(html))
     End Sub
+    <Fact>
+    Public Sub ElDetalleMuestraNombresYDescripcionesComoTexto()
+        Datos()
+        Ejecutar("Update TEmpresas Set RazonSocial = 'Gas & Diesel <Norte>' Where NumEmpresa = 701")
+        Movimiento(700041, 0, 1, 701, 0)
+        Ejecutar("Update TMovs Set Descripcion = 'Abono <enero>' Where NumMov = 700041")
+        Dim html = New Navegador().Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701")
+        Assert.Contains("<td>Gas &amp; Diesel &lt;Norte&gt;</td>", html)
+        Assert.Contains("<td>Abono &lt;enero&gt;</td>", html)
+    End Sub
+
+    <Fact>
+    Public Sub LosPagosDeFacturaMuestranSuFechaDeEmision()
+        Datos()
+        Ejecutar("Delete From TSeriesFact Where NumSerie = 701")
+        Ejecutar("Insert Into TSeriesFact (NumSerie, Descripcion) Values (701, 'S701')")
+        Ejecutar("Delete From TFacturas Where NumSerie = 701")
+        Ejecutar("Insert Into TFacturas (NumSerie, NumFactura, NumEmpresa, TipoFactura, Fecha_Emision, Monto) Values (701, 1, 701, 1, '2098-11-20', 20)")
+        Movimiento(700051, 7, 1, 701, 0)
+        Movimiento(700052, 9, 2, 701, 0)
+        Ejecutar("Update TMovs Set NumSerie = 701, NumFactura = 1 Where NumMov in (700051, 700052)")
+        Dim html = New Navegador().Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701")
+        Assert.Contains("Pago Factura Contado", html)
+        Assert.Equal(2, Regex.Matches(html, "<td>Fecha Emision</td><td>20/11/2098</td>").Count)
+    End Sub
+
+    <Fact>
+    Public Sub DosUsuariosALaVezVenCadaUnoSusMovimientos()
+        Datos()
+        For k = 1 To 8
+            Movimiento(700060 + k, 0, k, 701, 0)
+        Next
+        For k = 1 To 4
+            Movimiento(700070 + k, 3, 100 + k, 701, 701, NumVehiculo:=701, Producto:=701)
+        Next
+        Dim otro = Task.Run(Sub()
+                                For k = 1 To 15
+                                    Assert.Equal({"700061", "700062", "700063", "700064", "700065"}, Folios(New Navegador().Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701")))
+                                Next
+                            End Sub)
+        Dim b As New Navegador()
+        b.Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701")
+        Dim avanzada = b.PostBack("BtnBusquedaAvanzada", ""), url = b.Url
+        For k = 1 To 15
+            b.Html = avanzada
+            b.Url = url
+            Dim html = b.Enviar(New Dictionary(Of String, String) From {
+                {"fc_1211920461", "2099-01-15"}, {"CHoraInicial", "0800"}, {"fc_1211920532", "2099-01-15"}, {"CHoraFinal", "0900"},
+                {"DropTipoMov", "3"}, {"CNumPaginas", "10"}, {"btnAceptar", "Aceptar"}})
+            Assert.Equal({"700071", "700072", "700073", "700074"}, Folios(html))
+        Next
+        otro.Wait()
+    End Sub
 End Class

@@ -104,8 +104,9 @@ Partial Class movimientos_visual
                 CNumPosCarga.DataBind()
                 CNumPosCarga.Items.Insert(0, "Todas")
             Catch
+                Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
-                Dr.Close()
+                If Not Dr Is Nothing Then Dr.Close()
             End Try
 
             Try             'Creando Tabla Despachadores
@@ -131,6 +132,7 @@ Partial Class movimientos_visual
                 CNumUsuario.DataBind()
                 CNumUsuario.Items.Insert(0, "Todos")
             Catch
+                Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 Dr.Close()
                 Conn.Close()
@@ -150,12 +152,15 @@ Partial Class movimientos_visual
         Dim Conn As SqlConnection = Nothing     'Abro la coneccion
         Dim Cmd As New SqlCommand               'Creo el comando
         Dim Adap As SqlDataAdapter = Nothing
+        Dim Tran As SqlTransaction = Nothing
         Dim strConexion As String = Application("Conexion")
 
         Try
             Conn = New SqlConnection(strConexion)
             Conn.Open()
+            Tran = Conn.BeginTransaction 'TMovsConsulta es de todos: nadie la cambia entre que se llena y se lee
             Cmd.Connection = Conn
+            Cmd.Transaction = Tran
         Catch ex As Exception
             Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + Codificar.QuitarCambioDeLinea(Err.Description, ""))
         End Try
@@ -164,15 +169,18 @@ Partial Class movimientos_visual
             Cmd.CommandText = Sql
             Cmd.ExecuteNonQuery()
         Catch
+            Conn.Close() 'Deshace la transaccion: la tabla queda libre para los demas
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
         Try
             Sql = "Select * From dbo.TMovsConsulta "
             Adap = New SqlDataAdapter(Sql, Conn)
+            Adap.SelectCommand.Transaction = Tran
             Dim Tabla As New DataSet
 
             Adap.Fill(Tabla, "TMovs")
+            Tran.Commit()
 
             DatosTickets.DataSource = Tabla.Tables("TMovs").DefaultView
             DatosTickets.DataBind()
@@ -383,10 +391,10 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial & _
-                        "</td></tr><tr><td>Descripcion</td><td>" & Descripcion & _
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) & _
+                        "</td></tr><tr><td>Descripcion</td><td>" & Server.HtmlEncode(Descripcion) & _
                         "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
@@ -461,10 +469,10 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial & _
-                        "</td></tr><tr><td>Descripcion</td><td>" & Descripcion & _
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) & _
+                        "</td></tr><tr><td>Descripcion</td><td>" & Server.HtmlEncode(Descripcion) & _
                         "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
@@ -539,10 +547,10 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Despachador</td><td>" & Despachador & _
-                        "</td></tr><tr><td>Descripcion</td><td>" & Descripcion & _
+            "<table><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) & _
+                        "</td></tr><tr><td>Descripcion</td><td>" & Server.HtmlEncode(Descripcion) & _
                         "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
@@ -617,10 +625,10 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Despachador</td><td>" & Despachador & _
-                        "</td></tr><tr><td>Descripcion</td><td>" & Descripcion & _
+            "<table><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) & _
+                        "</td></tr><tr><td>Descripcion</td><td>" & Server.HtmlEncode(Descripcion) & _
                         "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
@@ -676,17 +684,17 @@ Partial Class movimientos_visual
         '-----------------------------------------
         Try
             strSQL = "Select NumPosCarga, FechaIni, Fecha, Volumen, Precio, Monto, " & _
-                "Producto=(Select Descripcion From TProductos Where Producto = dbo.TMovsConsulta.Producto), " & _
-                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = dbo.TMovsConsulta.NumDespachador), " & _
+                "Producto=(Select Descripcion From TProductos Where Producto = TMovs.Producto), " & _
+                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = TMovs.NumDespachador), " & _
                 "Factura = Case When NumFactura > 0 then (Select Descripcion " & _
-                "From TSeriesFact Where NumSerie = dbo.TMovsConsulta.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
+                "From TSeriesFact Where NumSerie = TMovs.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
                 "EmpresaFactura = (Select RazonSocial From TEmpresas Where NumEmpresa = " & _
-                "(Select NumEmpresa From TFacturas Where NumFactura = dbo.TMovsConsulta.NumFactura and " & _
-                "NumSerie = dbo.TMovsConsulta.NumSerie)), " & _
-                "NumMovAsignado = isnull((Select NumMov From TMovs as TM Where TM.NumMovFact = dbo.TMovsConsulta.NumMov), 0), " & _
+                "(Select NumEmpresa From TFacturas Where NumFactura = TMovs.NumFactura and " & _
+                "NumSerie = TMovs.NumSerie)), " & _
+                "NumMovAsignado = isnull((Select NumMov From TMovs as TM Where TM.NumMovFact = TMovs.NumMov), 0), " & _
                 "EmpresaReasignado = (Select RazonSocial From TEmpresas Where NumEmpresa = " & _
-                "(Select NumEmpresa From TMovs as TM Where TM.NumMovFact = dbo.TMovsConsulta.NumMov)) " & _
-                "From dbo.TMovsConsulta Where NumMov = " & NumMov.ToString
+                "(Select NumEmpresa From TMovs as TM Where TM.NumMovFact = TMovs.NumMov)) " & _
+                "From TMovs Where NumMov = " & NumMov.ToString
             Cmd.CommandText = strSQL
             Dr = Cmd.ExecuteReader()
             Dr.Read()
@@ -720,20 +728,20 @@ Partial Class movimientos_visual
             "<table bgcolor='#e9ebaa' border='1' cellspacing='0' width='749' height='144' name='T" & _
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " & _
             "<tr><td><table width='100%'><tr><td rowspan='2' valign='center' width='80' align='middle'><img src='/privivan/design/iconosmovs/VentaContado.gif'><br>" & _
-            Producto & "</td><td align='middle' colspan='2'><b>VENTA CONTADO</b></td></tr><tr><td><table><tr><td>Volumen</td><td align='right'>" & _
+            Server.HtmlEncode(Producto) & "</td><td align='middle' colspan='2'><b>VENTA CONTADO</b></td></tr><tr><td><table><tr><td>Volumen</td><td align='right'>" & _
             FormatNumber(Volumen) & "</td></tr><tr><td>Precio</td><td align='right'>" & Precio.ToString & "</td></tr><tr><td>Monto</td><td align='right'>" & FormatCurrency(Monto) & "</td></tr></table></td>" & _
             ControlChars.Cr & "<td><table><tr><td>Fecha Inicio</td><td>" & Fechas.FechaHora(FechaIni) & "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-            "</td></tr><tr><td>Despachador</td><td>" & Despachador & "</td></tr><tr><td>Pos. Carga</td><td>" & PosCarga.ToString & "</td></tr></table></td></tr><tr><td></td><td colspan='2'>"
+            "</td></tr><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) & "</td></tr><tr><td>Pos. Carga</td><td>" & PosCarga.ToString & "</td></tr></table></td></tr><tr><td></td><td colspan='2'>"
 
         '-----------------------------------------
         'Si esta Facturado Agregarle la Tabla de Factura
         '-----------------------------------------
         If Facturado Then
-            strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Facturado a:</td></tr><tr><td>Razon Social</td><td>" & Empresa & "</td></tr><tr><td>Factura</td><td>" & Factura & "</td></tr></table></td></tr></table>"
+            strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Facturado a:</td></tr><tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr><tr><td>Factura</td><td>" & Server.HtmlEncode(Factura) & "</td></tr></table></td></tr></table>"
         End If
 
         If Asignado Then
-            strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Asignado a:</td></tr><tr><td>Razon Social</td><td>" & Empresa & "</td></tr><tr><td>Factura</td><td>" & NumMovAsignado.ToString & "</td></tr></table></td></tr></table>"
+            strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Asignado a:</td></tr><tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr><tr><td>Factura</td><td>" & NumMovAsignado.ToString & "</td></tr></table></td></tr></table>"
         End If
 
         strHTML = strHTML & "</td></tr></table></td></tr></table></FONT>"
@@ -831,23 +839,23 @@ Partial Class movimientos_visual
             "<table bgcolor='#e9ebaa' border='1' cellspacing='0' width='749' height='144' name='T" &
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " &
             "<tr><td><table width='100%'><tr><td rowspan='2' valign='center' width='80' align='middle'><img src='/privivan/design/iconosmovs/VentaContadoAceite.gif'><br>" &
-            Producto & "</td><td align='middle' colspan='2'><STRONG>VENTA PRODUCTOS CONTADO</STRONG></td></tr><tr><td><table><tr><td>Volumen</td><td align='right'>" &
+            Server.HtmlEncode(Producto) & "</td><td align='middle' colspan='2'><STRONG>VENTA PRODUCTOS CONTADO</STRONG></td></tr><tr><td><table><tr><td>Volumen</td><td align='right'>" &
             FormatNumber(Volumen) & "</td></tr><tr><td>Precio</td><td align='right'>" & Precio.ToString &
             "</td></tr><tr><td>Monto</td><td align='right'>" & FormatCurrency(Monto) &
             "</td></tr></table></td><td><table><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) &
-            "</td></tr><tr><td colspan='2'>" & Despachador &
+            "</td></tr><tr><td colspan='2'>" & Server.HtmlEncode(Despachador) &
             "</td></tr></table></td></tr><tr><td></td><td colspan='2'>"
 
         '-----------------------------------------
         'Si esta Facturado Agregarle la Tabla de Factura
         '-----------------------------------------
         If Facturado Then
-            strHTML = strHTML & "<table><tr><td colspan='2'>Facturado a:</td></tr><tr><td>Razon Social</td><td>" & Empresa & "</td></tr><tr><td>Factura</td><td>" & Factura & "</td></tr></table></td></tr></table>"
+            strHTML = strHTML & "<table><tr><td colspan='2'>Facturado a:</td></tr><tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr><tr><td>Factura</td><td>" & Server.HtmlEncode(Factura) & "</td></tr></table></td></tr></table>"
         End If
 
         If Asignado Then
             strHTML = strHTML & "<table><tr><td colspan='2'>Asignado a:</td></tr>" & _
-            "<tr><td>Razon Social</td><td>" & Empresa & "</td></tr>" & _
+            "<tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr>" & _
             "<tr><td>Factura</td><td>" & NumMovAsignado.ToString & "</td></tr></table></td></tr></table>"
         End If
 
@@ -942,14 +950,14 @@ Partial Class movimientos_visual
             "<table bgcolor='#e9ebaa' border='1' cellspacing='0' width='749' height='144' name='T" & i.ToString &
             "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " &
             "<tr><td><table width='100%'><tr><td rowspan='2' width='80' valign='center' align='middle'>" &
-            "<img src='/privivan/design/iconosmovs/PagoFacturaContado.gif'><br>" & Factura &
+            "<img src='/privivan/design/iconosmovs/PagoFacturaContado.gif'><br>" & Server.HtmlEncode(Factura) &
             "<br>" & Cancelada &
             "</td><td align='middle' colspan='2'><STRONG>Pago Factura Contado</STRONG></td></tr>" &
             "<tr><td>" &
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial &
-                        "</td></tr><tr><td>Concepto</td><td>" & Concepto &
-                        "</td></tr><tr><td>Fecha Emision</td><td>" & FormatDateTime(Now, DateFormat.ShortDate) &
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario &
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) &
+                        "</td></tr><tr><td>Concepto</td><td>" & Server.HtmlEncode(Concepto) &
+                        "</td></tr><tr><td>Fecha Emision</td><td>" & FormatDateTime(CDate(Fecha_Emision), DateFormat.ShortDate) &
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) &
                         "</td></tr><tr><td>MontoPago</td><td>" & FormatCurrency(MontoPago) &
                         "</td></tr><tr><td>MontoFactura</td><td>" & FormatCurrency(MontoFactura) &
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
@@ -1045,13 +1053,13 @@ Partial Class movimientos_visual
             "<table bgcolor='#e9ebaa' border='1' cellspacing='0' width='749' height='144' name='T" & _
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " & _
             "<tr><td><table width='100%'><tr><td rowspan='2' width='80' valign='center' align='middle'>" & _
-            "<img src='/privivan/design/iconosmovs/Pago.gif'><br>" & Factura & "<br>" & Cancelada & _
+            "<img src='/privivan/design/iconosmovs/Pago.gif'><br>" & Server.HtmlEncode(Factura) & "<br>" & Cancelada & _
             "</td><td align='middle' colspan='2'><STRONG>Pago Factura</STRONG></td></tr>" & _
             "<tr><td>" & _
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial & _
-                        "</td></tr><tr><td width='20%'>Concepto</td><td width='80%'>" & Concepto & _
-                        "</td></tr><tr><td>Fecha Emision</td><td>" & FormatDateTime(Now, DateFormat.ShortDate) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) & _
+                        "</td></tr><tr><td width='20%'>Concepto</td><td width='80%'>" & Server.HtmlEncode(Concepto) & _
+                        "</td></tr><tr><td>Fecha Emision</td><td>" & FormatDateTime(CDate(Fecha_Emision), DateFormat.ShortDate) & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto Pago</td><td>" & FormatCurrency(MontoPago) & _
                         "</td></tr><tr><td>Monto Factura</td><td>" & FormatCurrency(MontoFactura) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
@@ -1147,13 +1155,13 @@ Partial Class movimientos_visual
             "<table bgcolor='#e9ebaa' border='1' cellspacing='0' width='749' height='144' name='T" & _
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " & _
             "<tr><td><table width='100%'><tr><td rowspan='2' width='80' valign='center' align='middle'>" & _
-            "<img src='/privivan/design/iconosmovs/CancPago.gif'><br>" & Factura & "<br>" & Cancelada & _
+            "<img src='/privivan/design/iconosmovs/CancPago.gif'><br>" & Server.HtmlEncode(Factura) & "<br>" & Cancelada & _
             "</td><td align='middle' colspan='2'><STRONG>Cancelacion de Pago Factura</STRONG></td></tr>" & _
             "<tr><td>" & _
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial & _
-                        "</td></tr><tr><td>Concepto</td><td>" & Concepto & _
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) & _
+                        "</td></tr><tr><td>Concepto</td><td>" & Server.HtmlEncode(Concepto) & _
                         "</td></tr><tr><td>Fecha Emision</td><td>" & FormatDateTime(CDate(Fecha_Emision), DateFormat.ShortDate) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto Cancelacion</td><td>" & FormatCurrency(MontoPago) & _
                         "</td></tr><tr><td>Monto Factura</td><td>" & FormatCurrency(MontoFactura) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
@@ -1228,10 +1236,10 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial & _
-                        "</td></tr><tr><td>Descripcion</td><td>" & Descripcion & _
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) & _
+                        "</td></tr><tr><td>Descripcion</td><td>" & Server.HtmlEncode(Descripcion) & _
                         "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
@@ -1306,10 +1314,10 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Razon Social</td><td>" & RazonSocial & _
-                        "</td></tr><tr><td>Descripcion</td><td>" & Descripcion & _
+            "<table><tr><td>Razon Social</td><td>" & Server.HtmlEncode(RazonSocial) & _
+                        "</td></tr><tr><td>Descripcion</td><td>" & Server.HtmlEncode(Descripcion) & _
                         "</td></tr><tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-                        "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
+                        "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
@@ -1364,13 +1372,13 @@ Partial Class movimientos_visual
         '-----------------------------------------
         Try
             strSQL = "Select NumPosCarga, FechaIni, Fecha, Volumen, Precio, Monto, " & _
-                "Producto=(Select Descripcion From TProductos Where Producto = dbo.TMovsConsulta.Producto), " & _
-                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = dbo.TMovsConsulta.NumDespachador), " & _
+                "Producto=(Select Descripcion From TProductos Where Producto = TMovs.Producto), " & _
+                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = TMovs.NumDespachador), " & _
                 "Factura = Case When NumFactura > 0 then (Select Descripcion " & _
-                "From TSeriesFact Where NumSerie = dbo.TMovsConsulta.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
-                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = dbo.TMovsConsulta.NumEmpresa), " & _
-                "Vehiculo = (Select Placas From TVehiculos Where NumVehiculo = dbo.TMovsConsulta.NumVehiculo) " & _
-                "From dbo.TMovsConsulta Where NumMov = " & NumMov.ToString
+                "From TSeriesFact Where NumSerie = TMovs.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
+                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = TMovs.NumEmpresa), " & _
+                "Vehiculo = (Select Placas From TVehiculos Where NumVehiculo = TMovs.NumVehiculo) " & _
+                "From TMovs Where NumMov = " & NumMov.ToString
             Cmd.CommandText = strSQL
             Dr = Cmd.ExecuteReader()
             Dr.Read()
@@ -1399,22 +1407,22 @@ Partial Class movimientos_visual
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " &
             "<tr><td><table width='100%'><tr><td rowspan='2' valign='center' width='80' " &
             "align='middle'><img src='/privivan/design/iconosmovs/VentaCreditoVehiculo.gif'><br>" &
-            Producto & "</td><td align='middle' colspan='2'><b>VENTA CREDITO A VEHICULO</b></td></tr>" &
+            Server.HtmlEncode(Producto) & "</td><td align='middle' colspan='2'><b>VENTA CREDITO A VEHICULO</b></td></tr>" &
             "<tr><td><table><tr><td>Volumen</td><td align='right'>" &
             FormatNumber(Volumen) & "</td></tr><tr><td>Precio</td><td align='right'>" & Precio.ToString &
             "</td></tr><tr><td>Monto</td><td align='right'>" & FormatCurrency(Monto) &
             "</td></tr></table></td>" &
             ControlChars.Cr & "<td><table><tr><td>Fecha Inicio</td><td>" & Fechas.FechaHora(FechaIni) & "</td></tr>" &
             "<tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) &
-            "</td></tr><tr><td>Despachador</td><td>" & Despachador &
+            "</td></tr><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) &
             "</td></tr><tr><td>Pos. Carga</td><td>" & PosCarga.ToString &
             "</td></tr></table></td></tr><tr><td></td><td colspan='2'>"
 
-        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Empresa:</td></tr><tr><td>Razon Social</td><td>" & Empresa & "</td></tr>" &
-            "<tr><td>Vehiculo</td><td>" & Vehiculo & "</td></tr>"
+        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Empresa:</td></tr><tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr>" &
+            "<tr><td>Vehiculo</td><td>" & Server.HtmlEncode(Vehiculo) & "</td></tr>"
 
         If Factura <> "0" Then
-            strHTML = strHTML & "<tr><td>Factura</td><td>" & Factura & "</td></tr>"
+            strHTML = strHTML & "<tr><td>Factura</td><td>" & Server.HtmlEncode(Factura) & "</td></tr>"
         End If
 
         strHTML = strHTML & "</table></td></tr></table>"
@@ -1470,13 +1478,13 @@ Partial Class movimientos_visual
         '-----------------------------------------
         Try
             strSQL = "Select NumPosCarga, FechaIni, Fecha, Volumen, Precio, Monto, " & _
-                "Producto=(Select Descripcion From TProductos Where Producto = dbo.TMovsConsulta.Producto), " & _
-                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = dbo.TMovsConsulta.NumDespachador), " & _
+                "Producto=(Select Descripcion From TProductos Where Producto = TMovs.Producto), " & _
+                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = TMovs.NumDespachador), " & _
                 "Factura = Case When NumFactura > 0 then (Select Descripcion " & _
-                "From TSeriesFact Where NumSerie = dbo.TMovsConsulta.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
-                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = dbo.TMovsConsulta.NumEmpresa), " & _
-                "Conductor = (Select SobreNombre From TConductores Where NumConductor = dbo.TMovsConsulta.NumConductor) " & _
-                "From dbo.TMovsConsulta Where NumMov = " & NumMov.ToString
+                "From TSeriesFact Where NumSerie = TMovs.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
+                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = TMovs.NumEmpresa), " & _
+                "Conductor = (Select SobreNombre From TConductores Where NumConductor = TMovs.NumConductor) " & _
+                "From TMovs Where NumMov = " & NumMov.ToString
             Cmd.CommandText = strSQL
             Dr = Cmd.ExecuteReader()
             Dr.Read()
@@ -1505,23 +1513,23 @@ Partial Class movimientos_visual
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " &
             "<tr><td><table width='100%'><tr><td rowspan='2' valign='center' width='80' " &
             "align='middle'><img src='/privivan/design/iconosmovs/VentaCreditoConductor.gif'><br>" &
-            Producto & "</td><td align='middle' colspan='2'><b>VENTA CREDITO A CONDUCTOR</b></td></tr>" &
+            Server.HtmlEncode(Producto) & "</td><td align='middle' colspan='2'><b>VENTA CREDITO A CONDUCTOR</b></td></tr>" &
             "<tr><td><table><tr><td>Volumen</td><td align='right'>" &
             FormatNumber(Volumen) & "</td></tr><tr><td>Precio</td><td align='right'>" & Precio.ToString &
             "</td></tr><tr><td>Monto</td><td align='right'>" & FormatCurrency(Monto) &
             "</td></tr></table></td>" &
             ControlChars.Cr & "<td><table><tr><td>Fecha Inicio</td><td>" & Fechas.FechaHora(FechaIni) & "</td></tr>" &
             "<tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) &
-            "</td></tr><tr><td>Despachador</td><td>" & Despachador &
+            "</td></tr><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) &
             "</td></tr><tr><td>Pos. Carga</td><td>" & PosCarga.ToString &
             "</td></tr></table></td></tr><tr><td></td><td colspan='2'>"
 
-        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Empresa:</td></tr><tr><td>Razon Social</td><td>" & Empresa & "</td></tr>" &
-            "<tr><td>Conductor</td><td>" & Conductor & "</td></tr>" &
+        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Empresa:</td></tr><tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr>" &
+            "<tr><td>Conductor</td><td>" & Server.HtmlEncode(Conductor) & "</td></tr>" &
             "<tr><td>&nbsp;</td><td></td></tr>"
 
         If Factura <> "0" Then
-            strHTML = strHTML & "<tr><td>Factura</td><td>" & Factura & "</td></tr>"
+            strHTML = strHTML & "<tr><td>Factura</td><td>" & Server.HtmlEncode(Factura) & "</td></tr>"
         End If
 
         strHTML = strHTML & "</table></td></tr></table>"
@@ -1577,13 +1585,13 @@ Partial Class movimientos_visual
         '-----------------------------------------
         Try
             strSQL = "Select NumPosCarga, FechaFact, Fecha, Volumen, Precio, Monto, " & _
-                "Producto=(Select Descripcion From TProductos Where Producto = dbo.TMovsConsulta.Producto), " & _
-                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = dbo.TMovsConsulta.NumDespachador), " & _
+                "Producto=(Select Descripcion From TProductos Where Producto = TMovs.Producto), " & _
+                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = TMovs.NumDespachador), " & _
                 "Factura = Case When NumFactura > 0 then (Select Descripcion " & _
-                "From TSeriesFact Where NumSerie = dbo.TMovsConsulta.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
-                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = dbo.TMovsConsulta.NumEmpresa), " & _
-                "Usuario = (Select SobreNombre From TUsuarios Where NumUsuario = dbo.TMovsConsulta.NumUsuario) " & _
-                "From dbo.TMovsConsulta Where NumMov = " & NumMov.ToString
+                "From TSeriesFact Where NumSerie = TMovs.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
+                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = TMovs.NumEmpresa), " & _
+                "Usuario = (Select SobreNombre From TUsuarios Where NumUsuario = TMovs.NumUsuario) " & _
+                "From TMovs Where NumMov = " & NumMov.ToString
             Cmd.CommandText = strSQL
             Dr = Cmd.ExecuteReader()
             Dr.Read()
@@ -1612,18 +1620,18 @@ Partial Class movimientos_visual
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " & _
             "<tr><td><table width='100%'><tr><td rowspan='2' valign='center' width='80' " & _
             "align='middle'><img src='/privivan/design/iconosmovs/VentaManual.gif'><br>" & _
-            Producto & "</td><td align='middle' colspan='2'><b>VENTA MANUAL CREDITO</b></td></tr>" & _
+            Server.HtmlEncode(Producto) & "</td><td align='middle' colspan='2'><b>VENTA MANUAL CREDITO</b></td></tr>" & _
             "<tr><td><table><tr><td>Volumen</td><td align='right'>" & _
             FormatNumber(Volumen) & "</td></tr><tr><td>Precio</td><td align='right'>" & Precio.ToString & _
             "</td></tr><tr><td>Monto</td><td align='right'>" & FormatCurrency(Monto) & _
             "</td></tr></table></td>" & _
             ControlChars.Cr & "<td><table><tr><td>Fecha Facturacion</td><td>" & Fechas.FechaHora(FechaIni) & "</td></tr>" & _
             "<tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-            "</td></tr><tr><td>Usuario</td><td>" & Usuario & _
-            "</td></tr><tr><td colspan='2'>" & Factura & _
+            "</td></tr><tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
+            "</td></tr><tr><td colspan='2'>" & Server.HtmlEncode(Factura) & _
             "</td></tr></table></td></tr><tr><td></td><td colspan='2'>"
 
-        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Empresa:</td></tr><tr><td>Razon Social</td><td>" & Empresa & "</td></tr>"
+        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Empresa:</td></tr><tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr>"
 
         If Factura <> "0" Then
             strHTML = strHTML & "<tr><td></td><td></td></tr>"
@@ -1682,14 +1690,14 @@ Partial Class movimientos_visual
         '-----------------------------------------
         Try
             strSQL = "Select NumPosCarga, FechaIni, Fecha, Volumen, Precio, Monto, " & _
-                "Producto=(Select Descripcion From TProductos Where Producto = dbo.TMovsConsulta.Producto), " & _
-                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = dbo.TMovsConsulta.NumDespachador), " & _
+                "Producto=(Select Descripcion From TProductos Where Producto = TMovs.Producto), " & _
+                "Despachador=(Select SobreNombre From TDespachadores Where NumDesp = TMovs.NumDespachador), " & _
                 "Factura = Case When NumFactura > 0 then (Select Descripcion " & _
-                "From TSeriesFact Where NumSerie = dbo.TMovsConsulta.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
-                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = dbo.TMovsConsulta.NumEmpresa), " & _
-                "CentroSelvoto = (Select Descripcion From TCentrosSelvoto Where NumCentro = dbo.TMovsConsulta.NumCentro), " & _
-                "Despachador = (Select SobreNombre From TDespachadores Where NumDesp = dbo.TMovsConsulta.NumDespachador) " & _
-                "From dbo.TMovsConsulta Where NumMov = " & NumMov.ToString
+                "From TSeriesFact Where NumSerie = TMovs.NumSerie)+Str(NumFactura) Else Str(NumFactura) End, " & _
+                "Empresa = (Select RazonSocial From TEmpresas Where NumEmpresa = TMovs.NumEmpresa), " & _
+                "CentroSelvoto = (Select Descripcion From TCentrosSelvoto Where NumCentro = TMovs.NumCentro), " & _
+                "Despachador = (Select SobreNombre From TDespachadores Where NumDesp = TMovs.NumDespachador) " & _
+                "From TMovs Where NumMov = " & NumMov.ToString
             Cmd.CommandText = strSQL
             Dr = Cmd.ExecuteReader()
             Dr.Read()
@@ -1719,21 +1727,21 @@ Partial Class movimientos_visual
             i.ToString & "' id='T" & i.ToString & "' style='display:none' style='LEFT: 1px; POSITION: absolute; TOP: 50px'> " & _
             "<tr><td><table width='100%'><tr><td rowspan='2' valign='center' width='80' " & _
             "align='middle'><img src='/privivan/design/iconosmovs/VentaCreditoCentro2.gif'><br>" & _
-            Producto & "</td><td align='middle' colspan='2'><b>VENTA A CENTRO SELVOTO</b></td></tr>" & _
+            Server.HtmlEncode(Producto) & "</td><td align='middle' colspan='2'><b>VENTA A CENTRO SELVOTO</b></td></tr>" & _
             "<tr><td><table><tr><td>Volumen</td><td align='right'>" & _
             FormatNumber(Volumen) & "</td></tr><tr><td>Precio</td><td align='right'>" & Precio.ToString & _
             "</td></tr><tr><td>Monto</td><td align='right'>" & FormatCurrency(Monto) & _
             "</td></tr></table></td>" & _
             ControlChars.Cr & "<td><table><tr><td>Fecha Ini</td><td>" & Fechas.FechaHora(FechaIni) & "</td></tr>" & _
             "<tr><td>Fecha</td><td>" & Fechas.FechaHora(Fecha) & _
-            "</td></tr><tr><td>Despachador</td><td>" & Despachador & _
+            "</td></tr><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) & _
             "</td></tr><tr><td colspan='2'></td></tr></table></td></tr><tr><td></td><td colspan='2'>"
 
-        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Centro Selvoto:</td></tr><tr><td>Descripcion Centro</td><td>" & CentroSelvoto & "</td></tr>" & _
-            "<tr><td>Razon Social</td><td>" & Empresa & "</td></tr>"
+        strHTML = strHTML & ControlChars.Cr & "<table><tr><td colspan='2'>Centro Selvoto:</td></tr><tr><td>Descripcion Centro</td><td>" & Server.HtmlEncode(CentroSelvoto) & "</td></tr>" & _
+            "<tr><td>Razon Social</td><td>" & Server.HtmlEncode(Empresa) & "</td></tr>"
 
         If Factura <> "0" Then
-            strHTML = strHTML & "<tr><td>Factura</td><td>" & Factura & "</td></tr>"
+            strHTML = strHTML & "<tr><td>Factura</td><td>" & Server.HtmlEncode(Factura) & "</td></tr>"
         End If
 
         strHTML = strHTML & "</table></td></tr></table>"
@@ -1826,7 +1834,7 @@ Partial Class movimientos_visual
             "<tr><td><table width='100%'><tr><td rowspan='2' width='80' valign='center' align='middle'>" & _
             "<img src='/privivan/design/iconosmovs/CorteTurno.gif'><br>" & _
             "</td><td align='middle' colspan='2'><STRONG>Corte de Turno</STRONG></td>" & _
-            "</tr><tr><td><table><tr><td>Despachador</td><td>" & Despachador & "</td>" & _
+            "</tr><tr><td><table><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) & "</td>" & _
             "<td>Fecha Inicio</td><td>" & FechaIni & "</td>" & _
             "<td>Fecha Fin</td><td>" & Fecha & "</td></tr>" & _
             "<tr><td>Monto</td>" & "<td>" + Monto + "</td>" & _
@@ -1835,7 +1843,7 @@ Partial Class movimientos_visual
             "<tr><td>Saldo</td>" & "<td>" + Saldo + "</td>" & _
             "<td>Venta Debito</td>" & "<td>" + VentaDebito + "</td>" & _
             "<td>Vales</td>" & "<td>" + Vales + "</td>" & "</tr>" & _
-            "<tr><td>Usuario</td>" & "<td>" & Usuario & "</td>" & _
+            "<tr><td>Usuario</td>" & "<td>" & Server.HtmlEncode(Usuario) & "</td>" & _
             "<td>Venta Contado</td>" & "<td>" + VentaContado + "</td>" & _
             "<td>Tarjeta</td>" & "<td>" + Tarjeta + "</td>" & "</tr>" & _
             "<tr><td></td><td></td><td></td><td></td>" & _
@@ -1908,13 +1916,13 @@ Partial Class movimientos_visual
             "</tr>" & _
             "<tr>" & _
             "<td>" & _
-            "<table><tr><td>Despachador</td><td>" & Despachador & _
+            "<table><tr><td>Despachador</td><td>" & Server.HtmlEncode(Despachador) & _
                         "</td><td>Fecha </td><td>" & Fechas.FechaHora(Fecha) & _
                         "</td></tr><tr><td>Monto</td><td>" & Monto.ToString & _
                         "</td><td></td><td></td></tr>" & _
                         "<tr><td>Saldo</td><td>" & Saldo.ToString & _
                         "</td><td></td><td></td></tr>" & _
-                        "<tr><td>Usuario</td><td>" & Usuario & _
+                        "<tr><td>Usuario</td><td>" & Server.HtmlEncode(Usuario) & _
                         "</td><td></td><td></td></tr>" & _
                         "<tr><td></td><td></td><td></td><td></td></tr>" & _
                         "</table></td></tr></table></td></tr></table></FONT>"
