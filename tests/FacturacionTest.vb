@@ -190,4 +190,65 @@ Public Class FacturacionTest
         Assert.Equal(0, CInt(Valor("Select count(*) From TMovs Where NumSerie = 800")))
         Assert.Equal(500, CInt(Valor("Select NumFacturaSerie From TSeriesFact Where NumSerie = 800")))
     End Sub
+    <Fact>
+    Public Sub SinLeerLosTiposDelUsuarioNoFacturaProductos()
+        Preparar()
+        ' The user's expiry is not set: the user's row is not read.
+        Ejecutar("Update TUsuarios Set FechaCadMovs = Null, TiposProductos = '0000' Where NumUsuario = 800")
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        Buscar(b, "7500800")
+        Assert.Contains("Usuario no tiene Autorizado a Facturar Productos", b.Html)
+        Assert.Equal(0, Renglones(b))
+    End Sub
+
+    <Fact>
+    Public Sub QuitarUnRenglonYAgregarOtroNoRepiteSuID()
+        Preparar()
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        Buscar(b, "LAVA802")
+        Buscar(b, "7500800")
+        Buscar(b, "800001 ")
+        Dim quitar = Regex.Matches(b.Html, "name=""([^""]+)"" value=""Quitar""")
+        b.Enviar(New Dictionary(Of String, String) From {{quitar(0).Groups(1).Value, "Quitar"}})
+        Buscar(b, "LAVA802")
+        Assert.Equal(3, Renglones(b))
+        quitar = Regex.Matches(b.Html, "name=""([^""]+)"" value=""Quitar""")
+        b.Enviar(New Dictionary(Of String, String) From {{quitar(2).Groups(1).Value, "Quitar"}})
+        Assert.Equal(2, Renglones(b))
+        Assert.Contains("ACEITE 800", b.Html)
+        Assert.Contains("MAGNA 800", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub QuitarUnTicketDejaLosDemasAgregados()
+        Preparar()
+        ' Ticket 80001's number is part of ticket 800012's.
+        Ejecutar("Delete From TMovs Where NumMov = 80001")
+        Ejecutar("Insert Into TMovs (NumMov, TipoMov, NumPosCarga, Producto, Volumen, Precio, Monto, Fecha) Values " &
+                 "(800012, 2, 1, 801, 1, 21, 21, getdate()), (80001, 2, 1, 801, 1, 22, 22, getdate())")
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        Buscar(b, "800012 ")
+        Buscar(b, "80001 ")
+        Assert.Equal(2, Renglones(b))
+        Dim quitar = Regex.Matches(b.Html, "name=""([^""]+)"" value=""Quitar""")(1).Groups(1).Value
+        b.Enviar(New Dictionary(Of String, String) From {{quitar, "Quitar"}})
+        Buscar(b, "800012 ")
+        Assert.Contains("Este Movimiento ya a sido agregado a esta Factura", b.Html)
+        Assert.Equal(1, Renglones(b))
+    End Sub
+
+    <Fact>
+    Public Sub SinLaEstacionDeTrabajoLaFacturaAbre()
+        Preparar()
+        Dim b As New Navegador()
+        b.Abrir(Factura & "ws800")
+        ' The workstation is taken out while its series stays chosen in the session.
+        Ejecutar("Delete From TEstacionesTrabajo Where Identificador = 'ws800'")
+        b.Abrir(Factura & "ws800")
+        Assert.Empty(b.Redirecciones)
+        Assert.Contains("CLIENTE OCHOCIENTOS", b.Html)
+    End Sub
 End Class

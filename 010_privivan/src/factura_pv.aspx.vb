@@ -215,6 +215,10 @@ Partial Class factura_pv
 
 
             Catch
+                CProductos.Text = "False"
+                CCombustibles.Text = "False"
+                CVales.Text = "False"
+                CServicios.Text = "False"
             Finally
                 DatosDR.Close()
             End Try
@@ -233,6 +237,8 @@ Partial Class factura_pv
 
                 DatosDR.Close()
             Catch
+            Finally
+                DatosDR.Close()
             End Try
 
 
@@ -396,7 +402,8 @@ Partial Class factura_pv
         'Valores de las filas para el GridView
         Dim i As Integer
         Dim NoAgregarFila As Boolean = True 'Booleana que asegurara si se insertara una nueva fila con la informacion del producto ha facturar o actualizara una previamente insertada
-        Session("ID") = DatosFactura.Items.Count.ToString
+        Session("ID") = "0" 'El renglon nuevo toma el ID siguiente al del ultimo renglon
+        If DatosFactura.Items.Count > 0 Then Session("ID") = (CInt(DatosFactura.Items(DatosFactura.Items.Count - 1).Cells(12).Text) + 1).ToString
 
         For i = 0 To DatosFactura.Items.Count - 1
             'Verificando que el Prodcuto y su Precio sea diferente al que esta en el grid actual
@@ -426,7 +433,7 @@ Partial Class factura_pv
                     dr(11) = DatosFactura.Items(i).Cells(12).Text
                     'Agregando Fila
                     dt.Rows.Add(dr)
-                    Session("ID") = i.ToString
+                    Session("ID") = DatosFactura.Items(i).Cells(12).Text
                 Else
 
                     'Se verifica si el Precio es igual o Promedio para saber si se actualiza en el grid o se agrega una nueva fila
@@ -457,7 +464,7 @@ Partial Class factura_pv
                         CTicketsAgregados.Text = CTicketsAgregados.Text & "," & CNumMov.Text
                         'Agregando Fila
                         dt.Rows.Add(dr)
-                        Session("ID") = i.ToString
+                        Session("ID") = DatosFactura.Items(i).Cells(12).Text
                     Else
                         NoAgregarFila = True
                     End If
@@ -1152,7 +1159,7 @@ LlenoCampos:
         Dim i As Integer
 
         For i = 0 To UBound(Arreglo) 'Quita los tickets que se seleccionen a quitar
-            Tickets = Replace(Tickets, Trim(Arreglo(i)), "")
+            Tickets = Replace("," & Tickets & ",", "," & Trim(Arreglo(i)) & ",", ",")
         Next
 
         ArregloTemporal = Split(Tickets, ",")
