@@ -48,10 +48,13 @@ Public Module Empresas
                 CP = ElementoEmp(6).ToString
                 NombreCorto = ElementoEmp(7).ToString
                 RFC = ElementoEmp(8).ToString
-                If VerificaEmpresaRazonSocial(Cnn, RazonSocial) = True Then
+                ' The lookups run inside the import's transaction, so they see the rows already
+                ' inserted by this import.
+                Siglas = BuscaSiglas(Cnn, NombreCorto, txs)
+                If VerificaEmpresaRazonSocial(Cnn, RazonSocial, txs) = True Then
                     RazonSocial = RazonSocial & Siglas
                 End If
-                If VerificaEmpresaRFC(Cnn, RFC) = True Then
+                If VerificaEmpresaRFC(Cnn, RFC, txs) = True Then
                     RFC = RFC & Siglas
                 End If
                 ' BuscaEstado returns an Integer, so only a number is spliced into the SQL text;
@@ -80,9 +83,11 @@ Public Module Empresas
             txs.Commit()
         Catch
             txs.Rollback()
+            Conexiona.Close()
             ImportarEmpresasX = "-1"
             Exit Function
         End Try
+        Conexiona.Close()
         ImportarEmpresasX = Error1
     End Function
 
@@ -91,7 +96,7 @@ Public Module Empresas
     ''' result into a String throws and lands in the outer Catch. Returns "0" when the connection
     ''' fails.
     ''' </summary>
-    Function BuscaSiglas(ByVal StrConexion As String, ByVal Siglas As String) As String
+    Function BuscaSiglas(ByVal StrConexion As String, ByVal Siglas As String, Optional ByVal Txs As SqlTransaction = Nothing) As String
         Dim Conexiona As SqlConnection = Nothing
         Dim Sqlquery As New SqlCommand
         Dim DatosA As SqlDataReader = Nothing
@@ -102,8 +107,13 @@ Public Module Empresas
         num2 = 0
         Cnn = StrConexion
         Try
-            Conexiona = New SqlConnection(Cnn)
-            Conexiona.Open()
+            If Txs Is Nothing Then
+                Conexiona = New SqlConnection(Cnn)
+                Conexiona.Open()
+            Else
+                Conexiona = Txs.Connection
+                Sqlquery.Transaction = Txs
+            End If
             Sqlquery.Connection = Conexiona
         Catch
             BuscaSiglas = "0"
@@ -139,12 +149,13 @@ Public Module Empresas
                 End While
             End If
         Catch
-            Conexiona.Close()
+            If Not DatosA Is Nothing Then DatosA.Close()
+            If Txs Is Nothing Then Conexiona.Close()
             Conexiona = Nothing
             BuscaSiglas = Siglas
             Exit Function
         End Try
-        Conexiona.Close()
+        If Txs Is Nothing Then Conexiona.Close()
         Conexiona = Nothing
         BuscaSiglas = Siglas2
     End Function
@@ -154,7 +165,7 @@ Public Module Empresas
     ''' True only when exactly one company has this name. No match, several matches or any query
     ''' error all give False, and a failed connection returns "0", which converts to False.
     ''' </summary>
-    Function VerificaEmpresaRazonSocial(ByVal StrConexion As String, ByVal RazonSocial As String) As Boolean
+    Function VerificaEmpresaRazonSocial(ByVal StrConexion As String, ByVal RazonSocial As String, Optional ByVal Txs As SqlTransaction = Nothing) As Boolean
         Dim Conexiona As SqlConnection = Nothing
         Dim Sqlquery As New SqlCommand
         Dim DatosA As SqlDataReader = Nothing
@@ -162,8 +173,13 @@ Public Module Empresas
         Sql = ""
         Cnn = StrConexion
         Try
-            Conexiona = New SqlConnection(Cnn)
-            Conexiona.Open()
+            If Txs Is Nothing Then
+                Conexiona = New SqlConnection(Cnn)
+                Conexiona.Open()
+            Else
+                Conexiona = Txs.Connection
+                Sqlquery.Transaction = Txs
+            End If
             Sqlquery.Connection = Conexiona
         Catch
             VerificaEmpresaRazonSocial = "0"
@@ -176,20 +192,22 @@ Public Module Empresas
             DatosA = Sqlquery.ExecuteReader
             DatosA.Read()
             If IsNumeric(DatosA("RazonSocial")) Then
-                Conexiona.Close()
+                DatosA.Close()
+                If Txs Is Nothing Then Conexiona.Close()
                 Conexiona = Nothing
                 VerificaEmpresaRazonSocial = True
                 Exit Function
             End If
         Catch
         End Try
-        Conexiona.Close()
+        If Not DatosA Is Nothing Then DatosA.Close()
+        If Txs Is Nothing Then Conexiona.Close()
         Conexiona = Nothing
         VerificaEmpresaRazonSocial = False
     End Function
 
 
-    Function VerificaEmpresaRFC(ByVal StrConexion As String, ByVal RFC As String) As Boolean
+    Function VerificaEmpresaRFC(ByVal StrConexion As String, ByVal RFC As String, Optional ByVal Txs As SqlTransaction = Nothing) As Boolean
         Dim Conexiona As SqlConnection = Nothing
         Dim Sqlquery As New SqlCommand
         Dim DatosA As SqlDataReader = Nothing
@@ -197,8 +215,13 @@ Public Module Empresas
         Sql = ""
         Cnn = StrConexion
         Try
-            Conexiona = New SqlConnection(Cnn)
-            Conexiona.Open()
+            If Txs Is Nothing Then
+                Conexiona = New SqlConnection(Cnn)
+                Conexiona.Open()
+            Else
+                Conexiona = Txs.Connection
+                Sqlquery.Transaction = Txs
+            End If
             Sqlquery.Connection = Conexiona
         Catch
             VerificaEmpresaRFC = "0"
@@ -209,19 +232,24 @@ Public Module Empresas
         Sqlquery.Parameters.AddWithValue("@RFC", RFC)
         ' Nothing here is caught, so a query error reaches the caller; in ImportarEmpresasX it
         ' marks that row as failed.
-        DatosA = Sqlquery.ExecuteReader
-        DatosA.Read()
-        If IsNumeric(DatosA("RFC")) Then
-            VerificaEmpresaRFC = True
-        Else
-            Try
-                DatosA.Close()
-                Conexiona.Close()
-                Conexiona = Nothing
-            Catch
-            End Try
-            VerificaEmpresaRFC = False
-        End If
+        Try
+            DatosA = Sqlquery.ExecuteReader
+            DatosA.Read()
+            If IsNumeric(DatosA("RFC")) Then
+                VerificaEmpresaRFC = True
+            Else
+                Try
+                    DatosA.Close()
+                    If Txs Is Nothing Then Conexiona.Close()
+                    Conexiona = Nothing
+                Catch
+                End Try
+                VerificaEmpresaRFC = False
+            End If
+        Finally
+            If Not DatosA Is Nothing Then DatosA.Close()
+            If Txs Is Nothing And Not Conexiona Is Nothing Then Conexiona.Close()
+        End Try
     End Function
 
     ''' <summary>
