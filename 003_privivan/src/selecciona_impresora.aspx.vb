@@ -11,7 +11,7 @@ Partial Public Class selecciona_impresora
         'CODEGEN: El Diseñador de Web Forms requiere esta llamada de método
         InitializeComponent()
     End Sub
-    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load, Me.Load
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Introducir aquí el código de usuario para inicializar la página
         Try
             Session("CadenaLID") = Identificador.ObtenerCadenaLID(Request.ServerVariables("REMOTE_ADDR"))
@@ -69,6 +69,7 @@ Partial Public Class selecciona_impresora
             CRazonSocialES.Text = Trim(rs("RazonSocial"))
             rs.Close()
         Catch
+            Cn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=19&ref=" & Session("adaptador") & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, SQL))
         End Try
         Try

@@ -64,11 +64,13 @@ Public Module Facturas
             Reader.Read()
             SerieElectronica = Reader("SerieElectronica")
         Catch ex As Exception
+            Conn.Close()
             ImprimirFactura = "0"
             Exit Function
         End Try
         Reader.Close()
         Reader = Nothing
+        Conn.Close()
         Conn = Nothing
         If SerieElectronica = 0 Then
             'Facturacion Convencional
@@ -845,8 +847,9 @@ termina:
 
     ''' <summary>
     ''' Return codes: "0" no connection, "1" insert or polling failure, "2" no identity, "00
-    ''' &lt;name&gt;.pdf" when Estado reaches 8, "01 Error WS: ..." when it reaches 3, and "unknow"
-    ''' after one minute. Callers compare these exact texts.
+    ''' &lt;name&gt;.pdf" when Estado reaches 8 ("01 " and the error when the name cannot be read),
+    ''' "01 Error WS: ..." when it reaches 3, and "unknow" after one minute. Callers compare these
+    ''' exact texts.
     ''' </summary>
     Private Function ImprimirFacturaElectronica(ByVal SQLserver As String,  _
     ByVal NumFactura As Integer, ByVal NumSerie As Integer, ByVal IVA As Double,  _
@@ -916,7 +919,8 @@ termina:
                         Return "00 " & Archivo & ".pdf"
 
                     Catch ex As Exception
-                        Return "00 " & Err.Description & " " & SQL
+                        Conn.Close()
+                        Return "01 " & Err.Description & " " & SQL
                     End Try
                 End If
                 If Reader("Estado") = 3 Then
@@ -949,8 +953,8 @@ termina:
     End Function
 
     ''' <summary>
-    ''' Reads the PDF name already linked to the invoice through NumFacturaE and SerieE. No
-    ''' transaction is queued.
+    ''' Reads the PDF name already linked to the invoice through NumFacturaE and SerieE, or returns
+    ''' "01 " and the error. No transaction is queued.
     ''' </summary>
     Function ReImprimirFacturaElectronica(ByVal SQLServer As String, ByVal NumFactura As Integer, ByVal NumSerie As Integer) As String
         Dim Conn As SqlClient.SqlConnection = Nothing
@@ -976,14 +980,16 @@ termina:
             Return "00 " & ID & ".pdf"
 
         Catch ex As Exception
-            Return "00 " & Err.Description & " " & SQL
+            Conn.Close()
+            Return "01 " & Err.Description & " " & SQL
         End Try
     End Function
 
     ''' <summary>
-    ''' Queues a CancelaCFD transaction and returns "OK" as soon as Estado holds any nonzero value.
-    ''' Other returns: "0" no connection, "1" insert or polling failure, "2" no identity, and
-    ''' "unknokw" after one minute. Failures are written to the log.
+    ''' Queues a CancelaCFD transaction and returns "OK" as soon as Estado holds any nonzero value
+    ''' but 3, the error state, which returns "01 Error WS: " and the answer. Other returns: "0" no
+    ''' connection, "1" insert or polling failure, "2" no identity, and "unknokw" after one minute.
+    ''' Failures are written to the log.
     ''' </summary>
     Function CancelarFacturaElectronica(ByVal SQLserver As String, ByVal NumFactura As Integer, ByVal NumSerie As Integer) As String
         Dim Conn As SqlClient.SqlConnection = Nothing
@@ -1007,6 +1013,7 @@ termina:
             Cmd.ExecuteNonQuery()
         Catch ex As Exception
             EscribirENBitacora(ex.Message & " SQL:" & SQL)
+            Conn.Close()
             Return "1"
         End Try
 
@@ -1019,27 +1026,36 @@ termina:
             Reader.Close()
         Catch ex As Exception
             EscribirENBitacora(ex.Message & " SQL:" & SQL)
+            Conn.Close()
             Return "2"
         End Try
 
         PrimerInicio = Now()
         Do While DateAdd(DateInterval.Minute, 1, PrimerInicio) > Now()
             Try
-                SQL = "Select Estado From TTransaccionesFacturaElectronica Where NumTransaccion = " & Cont.ToString
+                SQL = "Select Estado, Respuesta From TTransaccionesFacturaElectronica Where NumTransaccion = " & Cont.ToString
                 Cmd.CommandText = SQL
                 Reader = Cmd.ExecuteReader
                 Reader.Read()
+                If Reader("Estado") = 3 Then
+                    Dim Respuesta As String = Reader("Respuesta").ToString.Trim
+                    Conn.Close()
+                    Return "01 Error WS: " & Respuesta
+                End If
                 If Reader("Estado") <> 0 Then
                     PrimerInicio = DateAdd(DateInterval.Minute, -1, Now())
+                    Conn.Close()
                     Return "OK"
                 End If
                 Reader.Close()
                 System.Threading.Thread.Sleep(500)
             Catch ex As Exception
                 EscribirENBitacora(ex.Message & " SQL:" & SQL)
+                Conn.Close()
                 Return "1"
             End Try
         Loop
+        Conn.Close()
         Return "unknokw"
     End Function
 
@@ -1101,6 +1117,8 @@ termina:
             End Try
             Reader.Close()
         Catch
+            Conn.Close()
+            Cmd2.Connection.Close()
             Return "1"
         End Try
         Try
