@@ -79,4 +79,14 @@ Public Class AutoservicioTest
         Assert.EndsWith("/privivan/selvoto_operacion.aspx?mensaje=1", b.Redirecciones(0))
         Assert.Equal(0, CInt(Valor("Select count(*) From TPosCarga Where NumEs = 530 and IdPrePago <> ''")))
     End Sub
+    <Fact>
+    Public Sub UnPrepagoQueNoSePuedeGuardarVaAlError()
+        Estacion()
+        Dim b As New Navegador()
+        b.Abrir(Pagina & "?idenvalidar2=u530&adaptador=ws530")
+        ' More than the prepayment column holds.
+        Fila(b, "Prepago", "100000000000000")
+        Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=-1", b.Redirecciones(0))
+        Assert.Equal(0D, PrePago())
+    End Sub
 End Class

@@ -78,12 +78,14 @@ Public Class autoservicio
         ' and 1 shows the user's nickname. Any other value falls through with no redirect.
         Select Case clasePermiso.Permiso(CType(Application("Conexion"), String), CStr(Session("idenvalidar")), 67)
             Case 0
+                conn.Close()
                 'Abre la Pagina de Error
                 Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + Codificar.QuitarCambioDeLinea(Err.Description, ""), String))
             Case -1
                 Session("mensaje1") = "Usuario no tiene Privilegios"
                 Session("mensaje2") = "Privilegio Denegado: Autoservicio"
                 Session("mensaje3") = "Opcion: Operar modo Autoservicio"
+                conn.Close()
                 'Abre la Pagina de Error
                 Response.Redirect("/privivan/selvoto_operacion.aspx?mensaje=1")
             Case 1
@@ -92,6 +94,7 @@ Public Class autoservicio
                 Session("mensaje1") = "Usuario Suspendido"
                 Session("mensaje2") = "Pongase en Contacto con"
                 Session("mensaje3") = "el Administrador del Sistema"
+                conn.Close()
                 'Abre la Pagina de Error
                 Response.Redirect("/privivan/selvoto_operacion.aspx?mensaje=1")
         End Select
@@ -109,6 +112,7 @@ Public Class autoservicio
             CRazonSocialES.Text = Trim(CStr(DStmp("RazonSocial")))
             DStmp.Close()
         Catch
+            conn.Close()
             Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=19&ref=" + Session("adaptador") + "&error=" + Codificar.QuitarCambioDeLinea(Err.Description, s), String))
         End Try
 
@@ -156,6 +160,7 @@ Public Class autoservicio
                             LDespachador.Text = CType(DStmp("SobreNombre"), String)
                             DStmp.Close()
                         Catch
+                            conn.Close()
                             'Abre la Pagina de Error
                             Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, s), String))
                         End Try
@@ -177,6 +182,7 @@ Public Class autoservicio
                             Session("mensaje1") = "Despachador no Valido"
                             Session("mensaje2") = "Conecte un Identificador"
                             Session("mensaje3") = "que pertenezca a un Despachador"
+                            conn.Close()
                             'Abre la Pagina de Error
                             Response.Redirect("/privivan/selvoto_operacion.aspx?mensaje=1")
                         End Try
@@ -251,6 +257,7 @@ Public Class autoservicio
             cm.Parameters.AddWithValue("@NumEs", CNumEs.Value)
             cm.ExecuteNonQuery()
         Catch
+            Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, s), String))
         Finally
             conn.Close()
             conn = Nothing
@@ -297,6 +304,7 @@ Public Class autoservicio
                     cm.Parameters.AddWithValue("@NumEs", CNumEs.Value)
                     cm.ExecuteNonQuery()
                 Catch
+                    Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, s), String))
                 Finally
                     conn.Close()
                     conn = Nothing
