@@ -45,10 +45,11 @@ Public Class _error
         ' Both values come from the query string and are HTML-encoded before display.
         LError.Text = Server.HtmlEncode(Request("error"))
         LSQL.Text = Server.HtmlEncode(Request("sql"))
-        ' err is matched as a number. 0 is what the pump control sends when the connection fails.
+        ' err is matched as a number, but 0 as text, so a missing err is not taken for 0. 0 is
+        ' what the pump control sends when the connection fails.
         Select Case Err
 
-            Case 0 'no se pudo conectar
+            Case "0" 'no se pudo conectar
                 Label1.Text = "No se pudo Conectar a la Base de Datos"
                 Label2.Text = Server.HtmlEncode(Ref)
                 ' No query ran, so any sql text passed in is dropped.

@@ -99,7 +99,7 @@ Public Class control_autoservicio_chico
         Catch
             LNoAut.Text = Err.Description
         Finally
-            Reader.Close()
+            If Not Reader Is Nothing Then Reader.Close()
             Conn.Close()
 
         End Try

@@ -102,6 +102,7 @@ Public Class listar_modo_operacion
             LRazonSocialES.Text = dr.Item("RazonSocial")
             dr.Close()
         Catch
+            Conn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQLAuxiliar))
         End Try
 
@@ -211,6 +212,7 @@ Public Class listar_modo_operacion
             sqlcmd.ExecuteNonQuery()
         Catch
             trans.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=251&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQLAuxiliar))
         End Try
 
@@ -281,6 +283,7 @@ Public Class listar_modo_operacion
                         Next
                     Catch
                         trans.Rollback()
+                        Conn.Close()
                         Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQLAuxiliar))
                     End Try
                 End If
@@ -297,6 +300,7 @@ Public Class listar_modo_operacion
             sqlcmd.ExecuteNonQuery()
         Catch
             trans.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=118&ref=Cambio Modo Operacion: " + Request("Descripcion") + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQLAuxiliar))
         End Try
 

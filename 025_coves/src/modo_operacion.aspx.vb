@@ -92,6 +92,7 @@ Partial Class modo_operacion
             NumEs = drReporte("NumEs")
             drReporte.Close()
         Catch
+            cReporte.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=19&ref=" + "&error=" +
                               encripta.QuitarCambioDeLinea(Err.Description, strSql))
         End Try
@@ -108,7 +109,9 @@ Partial Class modo_operacion
             drReporte.Read()
             cDescripcion = "Cambio Modo Operacion: " & Trim(drReporte("ModoOperPc"))
         Catch
+            drReporte.Close()
             TranReporte.Rollback()
+            cReporte.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=Cambio Modo Operacion: " + Request("Descripcion") + "&error=" +
                               encripta.QuitarCambioDeLinea(Err.Description, strSql))
         Finally
@@ -125,6 +128,7 @@ Partial Class modo_operacion
             dcReporte.ExecuteNonQuery()
         Catch
             TranReporte.Rollback()
+            cReporte.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=251&ref=" + "&error=" +
                               encripta.QuitarCambioDeLinea(Err.Description, strSql))
         End Try
@@ -171,7 +175,9 @@ Partial Class modo_operacion
                 End If
 
             Catch
+                drReporte.Close()
                 TranReporte.Rollback()
+                cReporte.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=" + "&error=" +
                                   encripta.QuitarCambioDeLinea(Err.Description, strSql))
             End Try
@@ -185,7 +191,9 @@ Partial Class modo_operacion
             drReporte.Read()
             cDescripcion = cDescripcion & "-" & Trim(drReporte("ModoOperPc"))
         Catch
+            drReporte.Close()
             TranReporte.Rollback()
+            cReporte.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=Cambio Modo Operacion: " + Request("Descripcion") + "&error=" +
                               encripta.QuitarCambioDeLinea(Err.Description, strSql))
         Finally
@@ -203,6 +211,7 @@ Partial Class modo_operacion
             dcReporte.ExecuteNonQuery()
         Catch
             TranReporte.Rollback()
+            cReporte.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=118&ref=Cambio Modo Operacion: " + Request("Descripcion") + "&error=" +
                               encripta.QuitarCambioDeLinea(Err.Description, strSql))
         End Try
