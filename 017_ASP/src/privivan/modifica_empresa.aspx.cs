@@ -197,7 +197,7 @@ namespace privivan
 				}
 				catch (Exception ex)
 				{
-					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(ex.Message, Sql));
 				}
 
 				try
@@ -208,7 +208,7 @@ namespace privivan
 				}
 				catch (Exception ex)
 				{
-					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(ex.Message, Sql));
 				}
 
 				try
@@ -225,7 +225,7 @@ namespace privivan
 				}
 				catch (Exception er)
 				{
-					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(er.Message, Sql));
 				}
 
 				//Facturas Pagadas
@@ -244,13 +244,13 @@ namespace privivan
 						}
 						catch (Exception er)
 						{
-							Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+							Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(er.Message, Sql));
 						}
 					}
 				}
 				catch (Exception er)
 				{
-					Response.Redirect(Application["PaginaError"] + "?back=-1&err=-1&ref=" + CNumEmpresa.Text + "&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?back=-1&err=-1&ref=" + CNumEmpresa.Text + "&error=" + Codificar.QuitarCambioDeLinea(er.Message, Sql));
 				}
 				finally
 				{
@@ -268,7 +268,7 @@ namespace privivan
 				}
 				catch (Exception er)
 				{
-					Response.Redirect(Application["PaginaError"] + "?back=-1&err=-1&ref=" + CNumEmpresa.Text + "&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?back=-1&err=-1&ref=" + CNumEmpresa.Text + "&error=" + Codificar.QuitarCambioDeLinea(er.Message, Sql));
 				}
 				finally
 				{
@@ -292,7 +292,7 @@ namespace privivan
 				}
 				catch (Exception er)
 				{
-					Response.Redirect(Application["PaginaError"] + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(er.Message, Sql));
 				}
 
 				//Cerrar Movimientos
@@ -304,7 +304,7 @@ namespace privivan
 				}
 				catch (Exception er)
 				{
-					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(Information.Err().Description, Sql));
+					Response.Redirect(Application["PaginaError"] + "?err=-1&error=" + Codificar.QuitarCambioDeLinea(er.Message, Sql));
 				}
 
 				Cnn.Close();
