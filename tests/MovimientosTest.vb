@@ -114,6 +114,7 @@ Public Class MovimientosTest
         Assert.Contains("700021", Folios(html))
         Assert.DoesNotContain("700022", Folios(html))
     End Sub
+
     <Fact>
     Public Sub ElDetalleMuestraNombresYDescripcionesComoTexto()
         Datos()
