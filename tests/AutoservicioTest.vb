@@ -79,6 +79,7 @@ Public Class AutoservicioTest
         Assert.EndsWith("/privivan/selvoto_operacion.aspx?mensaje=1", b.Redirecciones(0))
         Assert.Equal(0, CInt(Valor("Select count(*) From TPosCarga Where NumEs = 530 and IdPrePago <> ''")))
     End Sub
+
     <Fact>
     Public Sub UnPrepagoQueNoSePuedeGuardarVaAlError()
         Estacion()

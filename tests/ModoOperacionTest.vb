@@ -70,6 +70,7 @@ Public Class ModoOperacionTest
         Assert.EndsWith("/coves/coves.aspx?mensaje=1", b.Redirecciones(0))
         Assert.Equal(0, CInt(Valor("Select count(*) From TPosCarga Where NumEs = 510 and ModoOperacion = 4")))
     End Sub
+
     <Fact>
     Public Sub UnaBombaQueNoEstaVaAlErrorYCierraLaConexion()
         Bombas()
