@@ -86,6 +86,13 @@ Public Class AutoservicioVisualTest
     End Sub
 
     <Fact>
+    Public Sub ActualizarSinBombaElegidaVaALaPaginaDeError()
+        Dim b = Panel()
+        b.Enviar(New Dictionary(Of String, String) From {{"CNumPosCarga", ""}, {"BtnActualizar", "Actualizar"}})
+        Assert.Contains("/coves/comunes/error.aspx?back=-1&err=-1&ref=&error=", b.Redirecciones(0))
+    End Sub
+
+    <Fact>
     Public Sub CambioDevuelveElPrepagoTrasConfirmar()
         Dim b = Panel()
         Estado(520, 8, 40)

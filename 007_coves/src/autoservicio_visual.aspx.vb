@@ -816,9 +816,9 @@ Partial Class autoservicio_visual
                     Me.LMontoAutDatoS.Visible = True
             End Select
         Catch
-            Response.Redirect(CStr(Application("PaginaError")) & "?back=-1&err=-1&ref=&4error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
+            Response.Redirect(CStr(Application("PaginaError")) & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
         Finally
-            Reader.Close()
+            If Not Reader Is Nothing Then Reader.Close()
             Conn.Close()
         End Try
 
