@@ -92,6 +92,20 @@ Public Module Empresas
     End Function
 
     ''' <summary>
+    ''' The connection a look-up runs on: the import's own, in its transaction, when one is given;
+    ''' else a new one, opened here.
+    ''' </summary>
+    Private Function Conectar(ByVal StrConexion As String, ByVal Sqlquery As SqlCommand, ByVal Txs As SqlTransaction) As SqlConnection
+        If Txs Is Nothing Then
+            Conectar = New SqlConnection(StrConexion)
+            Conectar.Open()
+        Else
+            Conectar = Txs.Connection
+            Sqlquery.Transaction = Txs
+        End If
+    End Function
+
+    ''' <summary>
     ''' Returns the given abbreviation when no company uses it, because reading the NULL lookup
     ''' result into a String throws and lands in the outer Catch. Returns "0" when the connection
     ''' fails.
@@ -107,13 +121,7 @@ Public Module Empresas
         num2 = 0
         Cnn = StrConexion
         Try
-            If Txs Is Nothing Then
-                Conexiona = New SqlConnection(Cnn)
-                Conexiona.Open()
-            Else
-                Conexiona = Txs.Connection
-                Sqlquery.Transaction = Txs
-            End If
+            Conexiona = Conectar(Cnn, Sqlquery, Txs)
             Sqlquery.Connection = Conexiona
         Catch
             BuscaSiglas = "0"
@@ -173,13 +181,7 @@ Public Module Empresas
         Sql = ""
         Cnn = StrConexion
         Try
-            If Txs Is Nothing Then
-                Conexiona = New SqlConnection(Cnn)
-                Conexiona.Open()
-            Else
-                Conexiona = Txs.Connection
-                Sqlquery.Transaction = Txs
-            End If
+            Conexiona = Conectar(Cnn, Sqlquery, Txs)
             Sqlquery.Connection = Conexiona
         Catch
             VerificaEmpresaRazonSocial = "0"
@@ -215,13 +217,7 @@ Public Module Empresas
         Sql = ""
         Cnn = StrConexion
         Try
-            If Txs Is Nothing Then
-                Conexiona = New SqlConnection(Cnn)
-                Conexiona.Open()
-            Else
-                Conexiona = Txs.Connection
-                Sqlquery.Transaction = Txs
-            End If
+            Conexiona = Conectar(Cnn, Sqlquery, Txs)
             Sqlquery.Connection = Conexiona
         Catch
             VerificaEmpresaRFC = "0"
