@@ -36,6 +36,16 @@ Public Module BaseDatos
         Return cmd
     End Function
 
+    ' Runs a step the given number of times (passing its round, from 1) and checks that it leaves no
+    ' database connection open: PostgreSQL's count of them has not grown.
+    Public Sub SinConexionesDeMas(ByVal veces As Integer, ByVal paso As Action(Of Integer))
+        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
+        For k = 1 To veces
+            paso(k)
+        Next
+        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+    End Sub
+
     ' The published application folder (site/<app>), for tests that change its settings.
     Public Function Sitio(ByVal app As String) As String
         Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../site", app))

@@ -143,15 +143,13 @@ Public Class EmpresasTest
     <Fact>
     Public Sub ElCambioDeTipoCierraSusConexiones()
         Dim b As New Navegador()
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 6
+        SinConexionesDeMas(6, Sub(k)
             b.Abrir(Modifica & "?NumEmpresa=901&idenvalidar2=u901&adaptador=ws901")
             b.Enviar(New Dictionary(Of String, String) From {{"CTipoEmpresa", If(k Mod 2 = 1, "2", "1")}, {"BtnAceptar", "Aceptar"}})
             b.PostBack("Mensaje", "Primero")
             b.PostBack("Mensaje", "")
             Assert.EndsWith(Lista & "?opcion=12&idenvalidar=u901", b.Redirecciones(0))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
     End Sub
 
     <Fact>

@@ -257,22 +257,18 @@ Public Class FacturacionTest
     Public Sub SinEstacionDeTrabajoElSelectorVaAlErrorYCierraLaConexion()
         Preparar()
         Ejecutar("Delete From TEstacionesTrabajo Where Identificador = 'ws809'")
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 10
+        SinConexionesDeMas(10, Sub(k)
             Dim b As New Navegador()
             b.Abrir("/privivan/facturacion/selecciona_serie.aspx?Opcion=99&idenvalidar2=u800&adaptador=ws809")
             Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=19&ref=ws809", b.Redirecciones(0))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ImprimirUnaFacturaQueNoExisteCierraLaConexion()
         Preparar()
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 10
+        SinConexionesDeMas(10, Sub(k)
             Assert.Equal("0", privivan.Facturas.ImprimirFactura(Conexion, 999, 800, 0.16, Now, True))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
     End Sub
 End Class

@@ -47,12 +47,10 @@ Public Class ImportarEmpresasTest
     Public Sub BuscarUnRFCQueYaExisteCierraLaConexion()
         Ejecutar("Delete From TEmpresas Where RFC like 'IMP83%'")
         Ejecutar("Insert Into TEmpresas (RazonSocial, RFC) Values ('IMPORTADA 831', 'IMP831010AAA'), ('IMPORTADA 832', 'IMP832010AAA'), ('IMPORTADA 833', 'IMP832010AAA')")
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 10
+        SinConexionesDeMas(10, Sub(k)
             Assert.True(privivan.Empresas.VerificaEmpresaRFC(Conexion, "IMP831010AAA"))
             ' Two companies share this one: the lookup fails and its error reaches the caller.
             Assert.ThrowsAny(Of Exception)(Sub() privivan.Empresas.VerificaEmpresaRFC(Conexion, "IMP832010AAA"))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
     End Sub
 End Class

@@ -76,12 +76,10 @@ Public Class ModoOperacionTest
         Bombas()
         Dim b As New Navegador()
         Entrar(b, 510, 510)
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 10
+        SinConexionesDeMas(10, Sub(k)
             b.Abrir("/coves/gasolinera/modooperacion/modo_operacion.aspx?PosCargaModo=519-4&Descripcion=Bomba%20519")
             Assert.Contains("/coves/comunes/error.aspx?back=-1&err=-1&ref=Cambio Modo Operacion: Bomba 519", b.Redirecciones(0))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
         Assert.Equal(0, CInt(Valor("Select count(*) From TBitacoraCoves Where NumEs = 510")))
     End Sub
 End Class

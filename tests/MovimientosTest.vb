@@ -70,11 +70,9 @@ Public Class MovimientosTest
             Movimiento(700030 + k, 0, k, 701, 0)
         Next
         Dim b As New Navegador()
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 30
+        SinConexionesDeMas(30, Sub(k)
             Assert.Contains("Abono a Empresa", b.Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701"))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
     End Sub
 
     <Fact>

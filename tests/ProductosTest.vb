@@ -96,12 +96,10 @@ Public Class ProductosTest
     <Fact>
     Public Sub UnaEstacionDeTrabajoDesconocidaNoDejaConexionesAbiertas()
         Dim b As New Navegador()
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 20
+        SinConexionesDeMas(20, Sub(k)
             b.Abrir(Devoluciones & "?idenvalidar2=u401&adaptador=ws499")
             Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=-1&error=", b.Redirecciones(0))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
     End Sub
 
     ' Product 403 was never stocked: its return fails and goes to the error page.
@@ -110,14 +108,12 @@ Public Class ProductosTest
         Ejecutar("Delete From TProductos Where Producto = 403")
         Ejecutar("Insert Into TProductos (Producto, Codigo, Descripcion, Tipo, ManejoInventario) Values (403, 'P403', 'Grasa 403', 0, 1)")
         Dim b As New Navegador()
-        Dim antes = CInt(Valor("Select count(*) From pg_stat_activity"))
-        For k = 1 To 20
+        SinConexionesDeMas(20, Sub(k)
             b.Abrir(Devoluciones & "?idenvalidar2=u401&adaptador=ws401")
             b.Enviar(New Dictionary(Of String, String) From {
                 {"CProducto", "403"}, {"CCantidad", "1"}, {"CDescripcion", "Devolucion 403"}, {"BtnAceptar", "Aceptar"}})
             Assert.Contains("/privivan/comunes/error.aspx?back=-1&err=-1&error=", b.Redirecciones(0))
-        Next
-        Assert.InRange(CInt(Valor("Select count(*) From pg_stat_activity")), 0, antes + 2)
+        End Sub)
         Assert.Equal(0, CInt(Valor("Select count(*) From TEntradasSalidas Where NumEs = 401")))
     End Sub
 
