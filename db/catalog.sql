@@ -1,8 +1,8 @@
 -- Catalog rows the code relies on (no sample data).
 set search_path = dbo, public;
 
--- Movement types: 004 movimientos (popups), 005 and 016 (abonos 0,7,11; cargos 1,8,12;
--- ventas 2,3,4; cortes 5), 010 (2 = venta de contado), 017 (0,1,3,11,12 facturables).
+-- Movement types: movimientos (popups), reporte_remoto and reporte_gasolinera (abonos 0,7,11; cargos 1,8,12;
+-- ventas 2,3,4; cortes 5), factura_pv (2 = venta de contado), modifica_empresa (0,1,3,11,12 facturables).
 insert into TTipoMov (TipoMov, Descripcion) values
     (0,  'Abono'),
     (1,  'Cargo'),
@@ -17,9 +17,9 @@ insert into TTipoMov (TipoMov, Descripcion) values
     (11, 'Pago a la Cuenta'),
     (12, 'Cancelacion de Pago a la Cuenta');
 
--- Pump states: 007 autoservicio_visual (1 Esperando, 7 Despachando, 8 Fin de Despacho /
+-- Pump states: autoservicio_visual (1 Esperando, 7 Despachando, 8 Fin de Despacho /
 -- Regresar Cambio, 10 Error linea de comunicaciones, 11 Leva Levantada; icon groups
--- 1,8,9,12,14 / 2-5 / 6 / 7 / 10 / 11,13) and 023 (6 and 7 dispatching).
+-- 1,8,9,12,14 / 2-5 / 6 / 7 / 10 / 11,13) and control_autoservicio_chico (6 and 7 dispatching).
 insert into TTEstadoPC (EstadoPC, Descripcion) values
     (0,  'Sin Estado'),
     (1,  'Esperando'),
@@ -37,14 +37,14 @@ insert into TTEstadoPC (EstadoPC, Descripcion) values
     (13, 'Leva Levantada con Cambio'),
     (14, 'Fin de Despacho con Cambio');
 
--- Operation modes: 025 offers 2, 3, 4; 3 = autoservicio (007, 022, 023);
--- 4 = fuera de servicio (025 also sets ModoActual and writes 'FUERA SERV').
+-- Operation modes: modo_operacion offers 2, 3, 4; 3 = autoservicio (autoservicio_visual, autoservicio, control_autoservicio_chico);
+-- 4 = fuera de servicio (modo_operacion also sets ModoActual and writes 'FUERA SERV').
 insert into TTModoOperPc (ModoOperPc, Descripcion) values
     (2, 'Normal'),
     (3, 'Autoservicio'),
     (4, 'Fuera de Servicio');
 
--- Payment types (010 binds Descripcion / TipoPago and preselects the third item).
+-- Payment types (factura_pv binds Descripcion / TipoPago and preselects the third item).
 insert into TTPago (TipoPago, Descripcion) values
     (1, 'Efectivo'),
     (2, 'Cheque'),
@@ -53,7 +53,7 @@ insert into TTPago (TipoPago, Descripcion) values
     (5, 'Tarjeta de Debito'),
     (6, 'No Identificado');
 
--- Invoice types (004 shows the description; 027 lists vales for types 5 and 6).
+-- Invoice types (movimientos shows the description; Facturas lists vales for types 5 and 6).
 insert into TTFactura (TipoFactura, Descripcion) values
     (1, 'Contado'),
     (2, 'Credito'),
@@ -62,15 +62,15 @@ insert into TTFactura (TipoFactura, Descripcion) values
     (5, 'Vales'),
     (6, 'Vales Credito');
 
--- Company types: 002 (1 Debito, 2 Credito), 014 (0,1,2 listed; cargo/abono only 1,2),
--- 027 (imports 1..3 by number or by prefix, 3 by default).
+-- Company types: reportes_facturas (1 Debito, 2 Credito), listar_empresas (0,1,2 listed; cargo/abono only 1,2),
+-- Facturas (imports 1..3 by number or by prefix, 3 by default).
 insert into TTipoEmpresa (TipoEmpresa, Descripcion) values
     (0, 'Publico en General'),
     (1, 'Debito'),
     (2, 'Credito'),
     (3, 'Contado');
 
--- Mexican states 1..32 (027 BuscaEstado takes 1..32 as the number, else matches the name).
+-- Mexican states 1..32 (Facturas BuscaEstado takes 1..32 as the number, else matches the name).
 insert into TEstados (Estado, Descripcion) values
     (1,  'Aguascalientes'),
     (2,  'Baja California'),
@@ -105,15 +105,15 @@ insert into TEstados (Estado, Descripcion) values
     (31, 'Yucatan'),
     (32, 'Zacatecas');
 
--- 002/020: the 13th character of Valor is the electronic-invoicing flag ('0' = off).
+-- reportes_facturas/cancelar_movimientos: the 13th character of Valor is the electronic-invoicing flag ('0' = off).
 insert into TConfiguracion (Variable, Valor) values
     ('CodigoProducto', '00000000000000000000');
 
--- 008 signals the outside program with this row after a shift cut.
+-- corte_turno_pc2 signals the outside program with this row after a shift cut.
 insert into TProcesos (Programa, TipoProceso, ResultadoUP) values (3, 3, 0);
 
--- Invoice layout elements the code recognises by name (003 reads 'Numeros de Folio';
--- 027 handles these Tipo 2 elements). Layouts (TPosFactura) and Tipo 1/3/4 elements
+-- Invoice layout elements the code recognises by name (selecciona_serie reads 'Numeros de Folio';
+-- Facturas handles these Tipo 2 elements). Layouts (TPosFactura) and Tipo 1/3/4 elements
 -- are data.
 insert into TElementosFact (NumElementoFact, Descripcion, Tipo) values
     (1,  'Numeros de Folio', 2),
@@ -144,6 +144,6 @@ insert into TElementosFact (NumElementoFact, Descripcion, Tipo) values
     (26, 'Cantidad Letra 11', 2),
     (27, 'Cantidad Letra 22', 2);
 
--- Voucher layout element the code recognises by name (027 ImprimirVale).
+-- Voucher layout element the code recognises by name (Facturas ImprimirVale).
 insert into TElementosVale (NumElementoVale, Descripcion, Tipo) values
     (1, 'Codigo Barras', 2);

@@ -1,5 +1,5 @@
 -- Schema of the back-office database, in PostgreSQL 15's dialect.
--- Written from the SQL the code sends (parts 001-028). Conventions:
+-- Written from the SQL the code sends. Conventions:
 --   text                -> citext (SQL Server compares text regardless of case)
 --   integers, flags     -> int (flags are compared with = 0 / = 1 or read as "1")
 --   money, amounts      -> numeric(18,4) (SQL Server money keeps 4 decimals)
@@ -36,8 +36,8 @@ create table TEstaciones (
     Siglas             citext not null default '',
     OpcionesEstacion   citext not null default '00000000',   -- char 5 cortes PC, 6 corte page, 7, 8 desglose sin impuestos
     NumImpAutoServicio int    not null default 0,
-    RFC                citext not null default '',           -- 001 charge/credit ticket, 002/011 report header
-    Direccion          citext not null default '',           -- 002/011: the station's header on the invoice reports
+    RFC                citext not null default '',           -- the charge/credit ticket, reportes_facturas/reporte_personalizado report header
+    Direccion          citext not null default '',           -- reportes_facturas/reporte_personalizado: the station's header on the invoice reports
     Ciudad             citext not null default '',
     Telefono           citext not null default '',
     Fax                citext not null default '',
@@ -168,7 +168,7 @@ create table TBitacora (
     Descripcion citext not null default ''
 );
 
--- 015: drivers' register (not TConductores); key id_conductor is text.
+-- modifica_conductores: drivers' register (not TConductores); key id_conductor is text.
 create table Conductores (
     id_conductor  citext primary key,
     nombre        citext not null default '',
@@ -344,7 +344,7 @@ create table TCortesTurnoExistencias (
     primary key (NumCorteTurno, Producto)
 );
 
--- 004 (dead code only)
+-- movimientos (dead code only)
 create table TCortesTurno (
     NumCorteTurno int primary key,
     FechaIni      timestamp,
@@ -437,7 +437,7 @@ create table TFacturas (
     Concepto         citext not null default '',
     Monto            numeric(18,4) not null default 0,
     MontoPagado      numeric(18,4) not null default 0,
-    TipoPago         int not null default 0,                 -- TTPago (010 FacturaRapida)
+    TipoPago         int not null default 0,                 -- TTPago (factura_pv FacturaRapida)
     Cancelada        int not null default 0,
     SerieElectronica int not null default 0,
     FolioInicial     int not null default 0,
@@ -527,7 +527,7 @@ create table TPosVale (
 -- Work tables. The pages drop them and re-create them with SELECT ... INTO; they
 -- are defined here too so that the first read and the procedures find them.
 ------------------------------------------------------------------------------
-create table TMovsConsulta (                                 -- 004
+create table TMovsConsulta (                                 -- movimientos
     NumMov         int,
     NumMovFact     int,
     NumPosCarga    int,
@@ -554,7 +554,7 @@ create table TMovsConsulta (                                 -- 004
     TipoVenta      int                                       -- 5 vehiculo, 1 conductor, 9 centro, 0 manual
 );
 
-create table RepInicialCorteTurno (                          -- 008
+create table RepInicialCorteTurno (                          -- corte_turno_pc2
     Descripcion        citext,
     PC                 int,
     P                  int,
@@ -567,7 +567,7 @@ create table RepInicialCorteTurno (                          -- 008
     FechaCorte         timestamp
 );
 
-create table TPosCargaASP (                                  -- 008 (6 columns), 016 (4 of them)
+create table TPosCargaASP (                                  -- corte_turno_pc2 (6 columns), reporte_gasolinera (4 of them)
     NumEs          int,
     NumPosCarga    int,
     NumDispensario int,
@@ -576,7 +576,7 @@ create table TPosCargaASP (                                  -- 008 (6 columns),
     DescProd       citext
 );
 
-create table TMovsOperacion (                                -- 016
+create table TMovsOperacion (                                -- reporte_gasolinera
     Producto       int,
     TipoMov        int,
     Fecha          timestamp,
@@ -587,12 +587,12 @@ create table TMovsOperacion (                                -- 016
     NumDespachador int
 );
 
--- 018 calls PrivivanMantenimientos.SP_RegistroConductores; its schema is created here,
+-- modifica_conductor calls PrivivanMantenimientos.SP_RegistroConductores; its schema is created here,
 -- the procedure comes with the procedures.
 create schema if not exists PrivivanMantenimientos;
 
 ------------------------------------------------------------------------------
--- Connections (024 conexiones.aspx): the state of the centres, dispensers and
+-- Connections (conexiones.aspx): the state of the centres, dispensers and
 -- printers, and the program versions (the grids' column names)
 ------------------------------------------------------------------------------
 alter table TCentrosSelvoto add column EstadoConexion citext not null default '';
@@ -615,7 +615,7 @@ create table TVersiones (
     Programa citext primary key,
     Version  citext not null default ''
 );
--- 018: a driver's vehicle, licence and exam data, as PrivivanMantenimientos.SP_RegistroConductores writes them.
+-- modifica_conductor: a driver's vehicle, licence and exam data, as PrivivanMantenimientos.SP_RegistroConductores writes them.
 alter table TConductores
     add column Nombre               citext not null default '',
     add column NumVehiculo          int    not null default 0,

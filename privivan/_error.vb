@@ -1,4 +1,4 @@
-' privivan's error page: coves' error page plus the dg grid that 001's page adds.
+' privivan's error page: coves' error page plus the dg grid that its page adds.
 Public Class _error
     Inherits coves._error
 

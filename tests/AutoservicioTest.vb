@@ -1,4 +1,4 @@
-' 022 autoservicio (privivan): the station's self-service pumps, their prepayments and sales.
+' autoservicio (privivan): the station's self-service pumps, their prepayments and sales.
 Public Class AutoservicioTest
     Private Const Pagina As String = "/privivan/gasolinera/operacion/autoservicio/autoservicio.aspx"
 

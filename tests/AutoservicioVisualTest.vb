@@ -1,4 +1,4 @@
-' 007 autoservicio_visual: the coves self-service panel, with 023's pump tiles.
+' autoservicio_visual: the coves self-service panel, with its pump tiles.
 Public Class AutoservicioVisualTest
     Private Const Pagina As String = "/coves/gasolinera/autoservicio/autoservicio_visual.aspx?Bandera=152&idenvalidar=d520"
 

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-' 020 cancelar_movimientos: finding a movement and cancelling it.
+' cancelar_movimientos: finding a movement and cancelling it.
 Public Class CancelarMovimientosTest
     Private Const Pagina As String = "/privivan/gasolinera/operacion/cancelarnotas/cancelar_movimientos.aspx"
 

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-' 019 hand-off to a centre, 024 configuration menu and connections page, 026 subir_vellaro1.
+' The hand-off to a centre, the configuration menu and connections page, subir_vellaro1.
 Public Class CentrosYConfiguracionTest
 
     Private Const Redirigir As String = "/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx"

@@ -1,4 +1,4 @@
-' 015 modifica_conductores (drivers' register) and 018 modifica_conductor (a vehicle's driver).
+' modifica_conductores (drivers' register) and modifica_conductor (a vehicle's driver).
 Public Class ConductoresTest
 
     Private Shared Function Datos(ParamArray pares() As String) As Dictionary(Of String, String)

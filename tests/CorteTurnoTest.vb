@@ -1,4 +1,4 @@
-' 008 corte_turno_pc2: the shift cut of chosen pumps, gated by option 53.
+' corte_turno_pc2: the shift cut of chosen pumps, gated by option 53.
 Public Class CorteTurnoTest
     Private Const Pagina As String = "/privivan/gasolinera/administracion/corteturno/corte_turno_pc2.aspx"
     Private Const Consulta As String = "?PosAut=401,402&NumEs=402&FechaHasta=10/01/2024 12:00&adaptador=ws402&idenvalidar2="

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-' 014 company list, 017 company edit (C#), 013 company statement, 001 charge/credit ticket.
+' The company list, company edit (C#), company statement, charge/credit ticket.
 Public Class EmpresasTest
     Private Const Lista As String = "/privivan/empresas/listar_empresas.aspx"
     Private Const Modifica As String = "/privivan/empresas/modifica_empresa.aspx"

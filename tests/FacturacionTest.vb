@@ -1,8 +1,8 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
 
-' 003 the series chooser (/privivan/facturacion/selecciona_serie.aspx), 010 the counter invoice
-' (/privivan/facturacion/factura_pv/factura_pv.aspx) and 027's invoice printing.
+' The series chooser (/privivan/facturacion/selecciona_serie.aspx), the counter invoice
+' (/privivan/facturacion/factura_pv/factura_pv.aspx) and its invoice printing (Facturas).
 Public Class FacturacionTest
     Private Const Factura As String = "/privivan/facturacion/factura_pv/factura_pv.aspx?opcion=8&NumEmpresa=800&idenvalidar2=u800&adaptador="
 
@@ -124,7 +124,7 @@ Public Class FacturacionTest
     <Fact>
     Public Sub RechazaLaSerieElectronicaSinFacturacionElectronica()
         Preparar()
-        ' The operations menu (002) sets the flag from the 13th character of CodigoProducto: 0, off.
+        ' The operations menu (reportes_facturas) sets the flag from the 13th character of CodigoProducto: 0, off.
         Ejecutar("Update TConfiguracion Set Valor = '00000000000000000000' Where Variable = 'CodigoProducto'")
         Ejecutar("Insert Into TOpcionesAut (NumUsuario, opcion) Values (800, 89)")
         Dim b As New Navegador()

@@ -1,6 +1,6 @@
 Imports System.Web.UI.WebControls
 
-' 027 Empresas: importing companies from a ListBox (no page calls it).
+' Empresas: importing companies from a ListBox (no page calls it).
 Public Class ImportarEmpresasTest
 
     <Fact>

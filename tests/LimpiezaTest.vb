@@ -1,7 +1,7 @@
 Imports System.Diagnostics
 Imports System.IO
 
-' 001 clean.aspx: releases a station's self-service pump claims.
+' clean.aspx: releases a station's self-service pump claims.
 Public Class LimpiezaTest
 
     <Fact>

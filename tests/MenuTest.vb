@@ -1,5 +1,5 @@
-' 002 reportes_facturas: the operations menu its render draws, the request form, and 011's
-' invoice reports that its Aceptar shows.
+' reportes_facturas: the operations menu its render draws, the request form, and the
+' invoice reports (reporte_personalizado) that its Aceptar shows.
 Public Class MenuTest
     Private Const Pagina As String = "/privivan/reportes/facturas/reportes_facturas.aspx"
 

@@ -1,4 +1,4 @@
-' 025 listar_modo_operacion / modo_operacion: a coves user changes pumps' operation modes.
+' listar_modo_operacion / modo_operacion: a coves user changes pumps' operation modes.
 Public Class ModoOperacionTest
     Private Const Lista As String = "/coves/gasolinera/modooperacion/listar_modo_operacion.aspx"
 

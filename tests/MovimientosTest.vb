@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-' 004 movimientos: the movements browser.
+' movimientos: the movements browser.
 Public Class MovimientosTest
     Private Const Pagina As String = "/privivan/gasolinera/operacion/movimientos/movimientos.aspx"
 

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-' 028: purchases and returns of shop products, gated by option 69.
+' Purchases and returns of shop products, gated by option 69.
 Public Class ProductosTest
     Private Const Compras As String = "/privivan/gasolinera/administracion/productos/compras_productos.aspx"
     Private Const Devoluciones As String = "/privivan/gasolinera/administracion/productos/devoluciones_productos.aspx"

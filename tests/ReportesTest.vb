@@ -1,6 +1,6 @@
 Imports System.IO
 
-' 016 reporte_gasolinera and 005 reporte_remoto: the Crystal viewer stand-in shows the report file
+' reporte_gasolinera and reporte_remoto: the Crystal viewer stand-in shows the report file
 ' and the parameters the pages compute; the text exports; the report procedures.
 Public Class ReportesTest
     Private Const Gasolinera As String = "/privivan/reportes/repgasolinera/reporte_gasolinera.aspx?FechaInicial=01/01/2024&FechaFinal=31/01/2024%2023:59&NumEs=601"

@@ -1,4 +1,4 @@
-' 006 modifica_vehiculo and 012 alta_vehiculo.
+' modifica_vehiculo and alta_vehiculo.
 Public Class VehiculosTest
 
     ' Cancelar runs only the script the page gives it, on the first request and after a postback.

@@ -7,7 +7,7 @@ Imports System.Web.UI.WebControls
 Namespace privivan
 
     ' The company statement: with RM=1 in the page (ReporteASPX), otherwise through Crystal Reports
-    ' (ReporteCrystal). NumEmpresa and the period (FechaInicial, FechaFinal, as 005 reads them;
+    ' (ReporteCrystal). NumEmpresa and the period (FechaInicial, FechaFinal, as reporte_remoto reads them;
     ' by default the current month) come in the query.
     Partial Public Class reporte_empresa
         Inherits System.Web.UI.Page

@@ -1,4 +1,4 @@
--- dbo.AbonoEmpresaMasivo NumEs, NumEmpresa, NumUsuario, 'Fecha', Importe, 'Descripcion' (017
+-- dbo.AbonoEmpresaMasivo NumEs, NumEmpresa, NumUsuario, 'Fecha', Importe, 'Descripcion' (modifica_empresa
 -- modifica_empresa brings a negative balance to zero). Records the credit (TipoMov 0) in TMovs with
 -- the company's balance before and after, and raises the balance by Importe. Returns 1.
 create or replace function dbo.AbonoEmpresaMasivo(NumEs int, NumEmpresa int, NumUsuario int, Fecha timestamp, Importe numeric, Descripcion citext)

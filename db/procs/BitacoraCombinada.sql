@@ -1,4 +1,4 @@
--- 005 reporte_remoto, TipoReporte 14 (Bitacora_remoto.rpt):
+-- reporte_remoto, TipoReporte 14 (Bitacora_remoto.rpt):
 --   Exec dbo.BitacoraCombinada @FechaInicial, @FechaFinal, <NumEmpresa>, @BitacoraCombinada
 -- The company's log for the period: its movements with driver, vehicle, product and mileage,
 -- those whose description holds the given text (all when it is empty).

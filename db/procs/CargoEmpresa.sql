@@ -1,4 +1,4 @@
--- dbo.CargoEmpresa NumEs, NumEmpresa, NumUsuario, 'Fecha', Importe, 'Descripcion' (017
+-- dbo.CargoEmpresa NumEs, NumEmpresa, NumUsuario, 'Fecha', Importe, 'Descripcion' (modifica_empresa
 -- modifica_empresa brings a positive balance to zero). Records the charge (TipoMov 1) in TMovs with
 -- the company's balance before and after, and lowers the balance by Importe. Returns 1.
 create or replace function dbo.CargoEmpresa(NumEs int, NumEmpresa int, NumUsuario int, Fecha timestamp, Importe numeric, Descripcion citext)

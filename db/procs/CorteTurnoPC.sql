@@ -1,4 +1,4 @@
--- dbo.CorteTurnoPC NumEs, NumUsuario, 'Descripcion', 'FechaHasta' (008 corte_turno_pc2, Aplicar
+-- dbo.CorteTurnoPC NumEs, NumUsuario, 'Descripcion', 'FechaHasta' (corte_turno_pc2, Aplicar
 -- Corte). The page has just put the pumps to cut, one row per pump and product with the pump's last
 -- cut date, in TPosCargaASP, inside the same transaction. The procedure records the shift cut (open,
 -- CorteCerrado = 0, until its dispatchers are settled), its details per dispatcher (money) and per

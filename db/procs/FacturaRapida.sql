@@ -1,6 +1,6 @@
--- FacturaRapida: issues a counter invoice (010 factura_pv, in its transaction, after the articles
+-- FacturaRapida: issues a counter invoice (factura_pv, in its transaction, after the articles
 -- and movements are stored). Creates the TFacturas row of the series and number for the company
--- with its total, payment type and the header the printing reads (027 Facturas: SerieElectronica
+-- with its total, payment type and the header the printing reads (Facturas: SerieElectronica
 -- of the series, TipoFactura, folios, InfoAdicional), and moves the series on to its next number.
 -- Returns the rows written (the count ExecuteNonQuery gets).
 create or replace function dbo.FacturaRapida(

@@ -1,5 +1,5 @@
 -- dbo.NumManguera(NumPosCarga, NumEs, Producto): the hose of the pump that serves the product
--- (007 autoservicio_visual lists it beside each self-service pump); NULL when none does.
+-- (autoservicio_visual lists it beside each self-service pump); NULL when none does.
 create or replace function dbo.NumManguera(NumPosCarga int, NumEs int, Producto int) returns int
 language sql stable as $$
     select case $3 when p.Producto1 then p.NumManguera1

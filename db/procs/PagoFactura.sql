@@ -1,4 +1,4 @@
--- dbo.PagoFactura NumEs, NumUsuario, NumSerie, NumFactura, Importe, 'Descripcion', 'Fecha' (017
+-- dbo.PagoFactura NumEs, NumUsuario, NumSerie, NumFactura, Importe, 'Descripcion', 'Fecha' (modifica_empresa
 -- modifica_empresa pays each open invoice of a company whose type changes). Pays Importe of the
 -- invoice (MontoPagado) and records the payment (TipoMov 7) in TMovs on the invoice's company,
 -- whose balance it raises, with the balance before and after. Returns 1 (the row count).

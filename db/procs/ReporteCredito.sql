@@ -1,4 +1,4 @@
--- 016 reporte_gasolinera, TipoReporte 5 (Relacion_Creditos.rpt):
+-- reporte_gasolinera, TipoReporte 5 (Relacion_Creditos.rpt):
 --   Exec ReporteCredito '<EmpresaInicial>', '<EmpresaFinal>', '<FechaHasta>'
 -- The credit companies (TipoEmpresa 2) whose Siglas lie between the bounds, with their balance on
 -- FechaHasta and the date of their last charge (cargo or sale) up to then.

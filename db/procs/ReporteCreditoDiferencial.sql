@@ -1,4 +1,4 @@
--- 016 reporte_gasolinera, TipoReporte 31 (Relacion_Creditos_Diferencial.rpt, "Creditos y Debitos
+-- reporte_gasolinera, TipoReporte 31 (Relacion_Creditos_Diferencial.rpt, "Creditos y Debitos
 -- de la misma empresa"):
 --   Exec ReporteCreditoDiferencial '<EmpresaInicial>', '<EmpresaFinal>', '<FechaInicial>', '<FechaFinal>'
 -- For every company whose Siglas lie between the bounds and that moved in the period: its payments

@@ -1,4 +1,4 @@
--- 016 reporte_gasolinera, TipoReporte 6 (Relacion_Debitos.rpt / Relacion_Debitos_UNAM.rpt):
+-- reporte_gasolinera, TipoReporte 6 (Relacion_Debitos.rpt / Relacion_Debitos_UNAM.rpt):
 --   Exec ReporteDebito '<EmpresaInicial>', '<EmpresaFinal>', '<FechaInicial>', '<FechaFinal>', <SepararCargosdeConsumos>
 -- The debit companies (TipoEmpresa 1) whose Siglas lie between the bounds: balance before the
 -- period, payments (0, 7, 11), charges (1, 8, 12), consumption (sales, 3) and final balance. With

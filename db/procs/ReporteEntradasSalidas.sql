@@ -1,7 +1,7 @@
--- 016 reporte_gasolinera, TipoReporte 28 summary (EntradasSalidas_res.rpt):
+-- reporte_gasolinera, TipoReporte 28 summary (EntradasSalidas_res.rpt):
 --   Exec ReporteEntradasSalidas '<FechaInicial>', '<FechaFinal>'
 -- Per product, the stock that came in (purchases, TipoEntradaSalida 3) and went out (returns, 4)
--- in the period, from TEntradasSalidas (written by 028's purchases and returns).
+-- in the period, from TEntradasSalidas (written by the shop's purchases and returns).
 create or replace function dbo.ReporteEntradasSalidas(FechaInicial timestamp, FechaFinal timestamp)
 returns table (Producto int, Descripcion citext, Entradas numeric, Salidas numeric)
 language sql as $$

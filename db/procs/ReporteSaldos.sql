@@ -1,4 +1,4 @@
--- 016 reporte_gasolinera, TipoReporte 12 (rep_saldos.rpt):
+-- reporte_gasolinera, TipoReporte 12 (rep_saldos.rpt):
 --   Exec ReporteSaldos '<EmpresaInicial>', '<EmpresaFinal>', '<FechaHasta>', <TipoEmpresa>
 -- The balance on FechaHasta (Saldo of the company's last movement up to then, 0 with none) of
 -- every company of that type whose Siglas lie between the two bounds.

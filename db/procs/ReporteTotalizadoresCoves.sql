@@ -1,4 +1,4 @@
--- 016 reporte_gasolinera, TipoReporte 1 / Resumen 3 and TipoReporte 17 (Resumen_Operacion.rpt,
+-- reporte_gasolinera, TipoReporte 1 / Resumen 3 and TipoReporte 17 (Resumen_Operacion.rpt,
 -- rep_totalizador.rpt): Exec ReporteTotalizadoresCoves '<FechaInicial>', '<FechaFinal>'
 -- runs right after the page fills TPosCargaASP with the station's positions and their products.
 -- For each of those position/product rows: the first and last totalizer read in the period and

@@ -1,4 +1,4 @@
--- 016 reporte_gasolinera, TipoReporte 1 / Resumen 1 (res_gas.rpt):
+-- reporte_gasolinera, TipoReporte 1 / Resumen 1 (res_gas.rpt):
 --   Exec ResumenGasolinera <NumEs>, '<FechaInicial>', '<FechaFinal>'
 -- The station's summary for the period: per movement type, how many movements, volume and amount.
 create or replace function dbo.ResumenGasolinera(NumEs int, FechaInicial timestamp, FechaFinal timestamp)

@@ -1,6 +1,6 @@
 -- PrivivanMantenimientos.SP_RegistroConductores vehiculo, idConductor, abTipo, nombre, fechaRevision,
 -- fechaVigenciaABI, 1, fechaVigenciaChofer, fechaVigenciaPermiso, noPsicometrico, noExamenMedico,
--- fechaExamenMedico, fechaPsicometrico, 0 (018 modifica_conductor, Modificar). Updates that driver's
+-- fechaExamenMedico, fechaPsicometrico, 0 (modifica_conductor, Modificar). Updates that driver's
 -- vehicle, name, licence type (the list's position) and licence and exam data; the dates come as
 -- d/m/y text, and a date left empty (FechaRevision is disabled on the page) keeps its stored value.
 -- The caller's two literal arguments (1 and 0) are taken and not used. Returns the rows updated
