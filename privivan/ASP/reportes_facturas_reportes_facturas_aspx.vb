@@ -1135,8 +1135,8 @@ Namespace Global.ASP
         End Function
 
         ''' <summary>
-        ''' CausesValidation is not turned off here either, so the same validators run before
-        ''' Cancelar posts.
+        ''' CausesValidation is not turned off here either; the code-behind's Page_Load turns it
+        ''' off, so Cancelar posts without running the validators.
         ''' </summary>
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlBtnCancelar() As System.Web.UI.WebControls.Button
