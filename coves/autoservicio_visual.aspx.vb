@@ -186,7 +186,7 @@ Partial Class autoservicio_visual
                     Case 1
                         EstadoPC = "Esperando"
                         If Reader.Item("Prepago") > 0 Then
-                            EstadoPC &= "<br />PrePago:" & FormatCurrency(Reader.Item("Prepago"), 2).ToString
+                            EstadoPC &= "<br />PrePago:" & FormatCurrency(Reader.Item("Prepago"), 2)
                         Else
                             EstadoPC &= "<br />&nbsp;"
                         End If
@@ -194,7 +194,7 @@ Partial Class autoservicio_visual
                         EstadoPC = "Despachando<br />&nbsp;"
                     Case 8
                         If Reader.Item("Prepago") > 0 Then
-                            EstadoPC = "Regresar Cambio:<br /><font color='#FF0000'>" & FormatCurrency(Reader.Item("Prepago"), 2).ToString & "</font>"
+                            EstadoPC = "Regresar Cambio:<br /><font color='#FF0000'>" & FormatCurrency(Reader.Item("Prepago"), 2) & "</font>"
                         Else
                             EstadoPC = "Fin de Despacho<br />&nbsp;"
                         End If
