@@ -130,7 +130,7 @@ Public Class autoservicio
                     s = "Select IdPrePago From TPosCarga Where 	NumEs = @NumEs and ModoOperacion = 3 "
                     cm.CommandText = s
                     cm.Parameters.Clear()
-                    cm.Parameters.AddWithValue("@NumEs", CNumEs.Value.ToString)
+                    cm.Parameters.AddWithValue("@NumEs", CNumEs.Value)
                     DStmp = cm.ExecuteReader()
                     DStmp.Read()
                     CIdPrePago.Text = Trim(CType(DStmp("IdPrePago"), String))
@@ -319,7 +319,7 @@ Public Class autoservicio
 
     Private Sub BtnCancela_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancela.Click
         ' Sends the station and the user key to clean.aspx when leaving the page.
-        Response.Redirect("/privivan/comunes/clean.aspx?NumEs=" + CNumEs.Value.ToString + "&idenvalidar=" + CType(Session("idenvalidar"), String))
+        Response.Redirect("/privivan/comunes/clean.aspx?NumEs=" + CNumEs.Value + "&idenvalidar=" + CType(Session("idenvalidar"), String))
     End Sub
 
     Private Sub BtnActualizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnActualizar.Click
@@ -396,7 +396,7 @@ Public Class autoservicio
             'Actualizar al PrePago a cero
             s = "Update TPosCarga set PrePago = 0 Where NumPosCarga = @NumPosCarga and NumEs = @NumEs"
             cm.CommandText = s
-            cm.Parameters.AddWithValue("@NumPosCarga", Key.ToString)
+            cm.Parameters.AddWithValue("@NumPosCarga", Key)
             cm.Parameters.AddWithValue("@NumEs", CNumEs.Value)
             cm.ExecuteNonQuery()
         Catch
