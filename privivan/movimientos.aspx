@@ -43,10 +43,10 @@
 			<asp:Label id="lblTablas" runat="server" />
 		</asp:Panel>
 		<asp:Panel id="PanelBusquedaAvanzada" runat="server" Visible="False">
-			Desde <input type="text" id="fc_1211920461" runat="server" />
+			Desde <input type="text" id="CFechaInicial" runat="server" />
 			<asp:TextBox id="CHoraInicial" runat="server" MaxLength="4" />
 			<asp:RegularExpressionValidator id="REHoraInicial" runat="server" ControlToValidate="CHoraInicial" ValidationExpression="\d{4}" ErrorMessage="hhmm" />
-			Hasta <input type="text" id="fc_1211920532" runat="server" />
+			Hasta <input type="text" id="CFechaFinal" runat="server" />
 			<asp:TextBox id="CHoraFinal" runat="server" MaxLength="4" />
 			<asp:RegularExpressionValidator id="REHoraFinal" runat="server" ControlToValidate="CHoraFinal" ValidationExpression="\d{4}" ErrorMessage="hhmm" />
 			Siglas <asp:TextBox id="CSiglas" runat="server" />

@@ -122,13 +122,13 @@ Partial Public Class movimientos_visual
     Protected WithEvents PanelBusqueda As Global.System.Web.UI.WebControls.Panel
 
     '''<summary>
-    '''fc_1211920461 control.
+    '''CFechaInicial control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents fc_1211920461 As Global.System.Web.UI.HtmlControls.HtmlInputText
+    Protected WithEvents CFechaInicial As Global.System.Web.UI.HtmlControls.HtmlInputText
 
     '''<summary>
     '''CHoraInicial control.
@@ -149,13 +149,13 @@ Partial Public Class movimientos_visual
     Protected WithEvents REHoraInicial As Global.System.Web.UI.WebControls.RegularExpressionValidator
 
     '''<summary>
-    '''fc_1211920532 control.
+    '''CFechaFinal control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents fc_1211920532 As Global.System.Web.UI.HtmlControls.HtmlInputText
+    Protected WithEvents CFechaFinal As Global.System.Web.UI.HtmlControls.HtmlInputText
 
     '''<summary>
     '''CHoraFinal control.

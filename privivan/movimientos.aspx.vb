@@ -74,8 +74,8 @@ Partial Class movimientos_visual
             DoDataBind(Sql)
 
 
-            fc_1211920461.Value = Fechas.FormatoFecha(Now, "ymd")
-            fc_1211920532.Value = Fechas.FormatoFecha(Now, "ymd")
+            CFechaInicial.Value = Fechas.FormatoFecha(Now, "ymd")
+            CFechaFinal.Value = Fechas.FormatoFecha(Now, "ymd")
             CHoraInicial.Text = Fechas.Horas(Now).ToString & Fechas.Minutos(Now).ToString
             CHoraFinal.Text = Fechas.Horas(Now).ToString & Fechas.Minutos(Now).ToString
 
@@ -1950,8 +1950,8 @@ Partial Class movimientos_visual
             & "Select Top " & Integer.Parse(CNumPaginas.SelectedItem.Value.Trim(), Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture) _
             & " NumMov, NumMovFact, NumPosCarga, SecDespacho, Volumen, Monto, Fecha, FechaFact, TipoMov, NumEmpresa, NumCentro, NumVehiculo, NumConductor, NumDespachador, NumUsuario, NumFactura, NumSerie, FechaIni, Precio, Producto, Saldo = isnull(Saldo, 0), TurnoDesp = NumDespachador, TipoProducto = Producto, TipoVenta = Case When NumVehiculo > 0 Then 5 When NumConductor > 0 Then 1 When NumCentro > 0 Then 9 Else 0 End into dbo.TMovsConsulta " _
             & "From TMovs Where Fecha Between '" & _
-            Replace(Fechas.FormatoFecha(fc_1211920461.Value, "dmy"), "'", "''") & " " & Replace(Fechas.Hora5(CHoraInicial.Text), "'", "''") & "' and '" & _
-            Replace(Fechas.FormatoFecha(fc_1211920532.Value, "dmy"), "'", "''") & " " & Replace(Fechas.Hora5(CHoraFinal.Text), "'", "''") & "' "
+            Replace(Fechas.FormatoFecha(CFechaInicial.Value, "dmy"), "'", "''") & " " & Replace(Fechas.Hora5(CHoraInicial.Text), "'", "''") & "' and '" & _
+            Replace(Fechas.FormatoFecha(CFechaFinal.Value, "dmy"), "'", "''") & " " & Replace(Fechas.Hora5(CHoraFinal.Text), "'", "''") & "' "
 
         'Siglas de la Empresa
         If CSiglas.Text <> "" Then

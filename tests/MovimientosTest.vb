@@ -95,7 +95,7 @@ Public Class MovimientosTest
         b.Abrir(Pagina & "?idenvalidar2=u701&adaptador=ws701")
         b.PostBack("BtnBusquedaAvanzada", "")
         Dim html = b.Enviar(New Dictionary(Of String, String) From {
-            {"fc_1211920461", "2099-01-15"}, {"CHoraInicial", "0900"}, {"fc_1211920532", "2099-01-15"}, {"CHoraFinal", "1000"},
+            {"CFechaInicial", "2099-01-15"}, {"CHoraInicial", "0900"}, {"CFechaFinal", "2099-01-15"}, {"CHoraFinal", "1000"},
             {"CSiglas", "e701"}, {"DropTipoMov", "0,1"}, {"CNumPaginas", "10"}, {"btnAceptar", "Aceptar"}})
         Assert.Equal({"700011", "700014"}, Folios(html))
     End Sub
@@ -160,7 +160,7 @@ Public Class MovimientosTest
             b.Html = avanzada
             b.Url = url
             Dim html = b.Enviar(New Dictionary(Of String, String) From {
-                {"fc_1211920461", "2099-01-15"}, {"CHoraInicial", "0800"}, {"fc_1211920532", "2099-01-15"}, {"CHoraFinal", "0900"},
+                {"CFechaInicial", "2099-01-15"}, {"CHoraInicial", "0800"}, {"CFechaFinal", "2099-01-15"}, {"CHoraFinal", "0900"},
                 {"DropTipoMov", "3"}, {"CNumPaginas", "10"}, {"btnAceptar", "Aceptar"}})
             Assert.Equal({"700071", "700072", "700073", "700074"}, Folios(html))
         Next
