@@ -334,7 +334,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Descripcion As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -398,8 +397,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameAbono = fi
+        DameAbono = strHTML
 
     End Function
     Private Function DameCargo(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -412,7 +410,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Descripcion As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -476,8 +473,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameCargo = fi
+        DameCargo = strHTML
 
     End Function
     Private Function DameAbonoDesp(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -490,7 +486,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Descripcion As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -554,8 +549,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameAbonoDesp = fi
+        DameAbonoDesp = strHTML
 
     End Function
     Private Function DameCargoDesp(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -568,7 +562,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Descripcion As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -632,8 +625,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameCargoDesp = fi
+        DameCargoDesp = strHTML
 
     End Function
     Public Function DameTablaVentaContado(ByVal NumMov As Integer, ByVal Facturado As Boolean, ByVal i As Integer) As String
@@ -873,7 +865,6 @@ Partial Class movimientos_visual
         Dim Fecha_Emision As String
         Dim MontoPago As Double
         Dim MontoFactura As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -962,8 +953,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>MontoFactura</td><td>" & FormatCurrency(MontoFactura) &
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameFacturaContado = fi
+        DameFacturaContado = strHTML
 
     End Function
     Private Function DamePagoFactura(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -976,7 +966,6 @@ Partial Class movimientos_visual
         Dim Fecha_Emision As String
         Dim MontoPago As Double
         Dim MontoFactura As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -1064,8 +1053,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto Factura</td><td>" & FormatCurrency(MontoFactura) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DamePagoFactura = fi
+        DamePagoFactura = strHTML
 
     End Function
     Private Function DameCancPagoFactura(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -1078,7 +1066,6 @@ Partial Class movimientos_visual
         Dim Fecha_Emision As String
         Dim MontoPago As Double
         Dim MontoFactura As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -1166,8 +1153,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto Factura</td><td>" & FormatCurrency(MontoFactura) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameCancPagoFactura = fi
+        DameCancPagoFactura = strHTML
     End Function
     Private Function DamePagoaCuenta(ByVal NumMov As Integer, ByVal i As Integer) As String
         '-----------------------------------------
@@ -1179,7 +1165,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Descripcion As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -1243,8 +1228,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DamePagoaCuenta = fi
+        DamePagoaCuenta = strHTML
 
     End Function
     Private Function DameCancPagoaCuenta(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -1257,7 +1241,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Descripcion As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -1321,8 +1304,7 @@ Partial Class movimientos_visual
                         "</td></tr><tr><td>Monto</td><td>" & FormatCurrency(Monto) & _
                         "</td></tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameCancPagoaCuenta = fi
+        DameCancPagoaCuenta = strHTML
 
     End Function
     Public Function DameTablaVentaCreditoVehiculo(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -1761,7 +1743,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim FechaIni As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -1849,8 +1830,7 @@ Partial Class movimientos_visual
             "<tr><td></td><td></td><td></td><td></td>" & _
                         "<td>Otros</td>" & "<td>" + Otros + "</td>" & "</tr></table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameCorteTurno2 = fi
+        DameCorteTurno2 = strHTML
 
     End Function
     Private Function DameCorteTurno(ByVal NumMov As Integer, ByVal i As Integer) As String
@@ -1863,7 +1843,6 @@ Partial Class movimientos_visual
         Dim Fecha As String
         Dim Despachador As String
         Dim Monto As Double
-        Dim fi As String
         Dim Dr As SqlDataReader = Nothing
         Dim strSQL As String
         Dim strConexion As String = Application("Conexion")
@@ -1927,8 +1906,7 @@ Partial Class movimientos_visual
                         "<tr><td></td><td></td><td></td><td></td></tr>" & _
                         "</table></td></tr></table></td></tr></table></FONT>"
 
-        fi = strHTML
-        DameCorteTurno = fi
+        DameCorteTurno = strHTML
 
     End Function
     Private Sub DatosTickets_PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles DatosTickets.PageIndexChanged
