@@ -76,8 +76,8 @@ Partial Class movimientos_visual
 
             CFechaInicial.Value = Fechas.FormatoFecha(Now, "ymd")
             CFechaFinal.Value = Fechas.FormatoFecha(Now, "ymd")
-            CHoraInicial.Text = Fechas.Horas(Now).ToString & Fechas.Minutos(Now).ToString
-            CHoraFinal.Text = Fechas.Horas(Now).ToString & Fechas.Minutos(Now).ToString
+            CHoraInicial.Text = Fechas.Horas(Now) & Fechas.Minutos(Now)
+            CHoraFinal.Text = Fechas.Horas(Now) & Fechas.Minutos(Now)
 
             '-----------------------------------------
             '   Abriendo la base de datos
@@ -1937,22 +1937,22 @@ Partial Class movimientos_visual
         End If
 
         If DropTipoMov.SelectedItem.Value <> "0" Then
-            Sql = Sql & " and TipoMov in (" & ListaEnteros(DropTipoMov.SelectedItem.Value.ToString) & ") "
+            Sql = Sql & " and TipoMov in (" & ListaEnteros(DropTipoMov.SelectedItem.Value) & ") "
         End If
 
         'Pos Carga
         If IsNumeric(CNumPosCarga.SelectedItem.Value) Then
-            Sql = Sql & " and NumPosCarga = " & CNumPosCarga.SelectedItem.Value.ToString
+            Sql = Sql & " and NumPosCarga = " & CNumPosCarga.SelectedItem.Value
         End If
 
         'Despachador
         If IsNumeric(CNumDespachador.SelectedItem.Value) Then
-            Sql = Sql & " and NumDespachador = " & CNumDespachador.SelectedItem.Value.ToString
+            Sql = Sql & " and NumDespachador = " & CNumDespachador.SelectedItem.Value
         End If
 
         'Usuario
         If IsNumeric(CNumUsuario.SelectedItem.Value) Then
-            Sql = Sql & " and NumUsuario = " & CNumUsuario.SelectedItem.Value.ToString
+            Sql = Sql & " and NumUsuario = " & CNumUsuario.SelectedItem.Value
         End If
 
         Sql = Sql & " Order By Fecha Desc"
