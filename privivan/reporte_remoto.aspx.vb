@@ -36,7 +36,7 @@ Partial Public Class reporte_remoto
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Introducir aquí el código de usuario para inicializar la página.
-        Dim Saldo, Saldoa, Abonos, Cargos, Ventas, Movimientos As Double, FechaHasta, TipoMov, FechaAl, TipoFecha, Letrero, Facturacion, StrBitacoraCombinada, Reporte, NumConductor1, NumConductor2, NumVehiculo1, NumVehiculo2 As String
+        Dim Saldo, Saldoa, Abonos, Cargos, Ventas, Movimientos As Double, FechaHasta, TipoMov, TipoMovCargos, TipoMovAbonos, Letrero, Facturacion, StrBitacoraCombinada, Reporte, NumConductor1, NumConductor2, NumVehiculo1, NumVehiculo2 As String
         Dim NumConductor, NumVehiculo As Double, NumEs, TipoReporte, Consumos, SoloVehiculos, SoloConductores, Detallado, Agrupado, EnGrafico As Integer
 
         If Not Page.IsPostBack Then
@@ -173,12 +173,12 @@ Partial Public Class reporte_remoto
                     ' Bitacora
                     If Consumos = "1" Then
                         TipoMov = "0,1,3"
-                        TipoFecha = "0"
-                        FechaAl = "1"
+                        TipoMovAbonos = "0"
+                        TipoMovCargos = "1"
                     Else
                         TipoMov = "0,1,3,7,8,11,12"
-                        TipoFecha = "0,7,11"
-                        FechaAl = "1,8,12"
+                        TipoMovAbonos = "0,7,11"
+                        TipoMovCargos = "1,8,12"
                     End If
                     If Facturacion = "1" Then
                         Facturacion = "FechaFact"
@@ -231,7 +231,7 @@ Partial Public Class reporte_remoto
                     '*****************************
 
                     'Abonos 
-                    Str = "Set DateFormat dmy Select isnull(Sum(Monto), 0) as Abonos From TMovs, TTipoMov Where TMovs.TipoMov = TTipoMov.TipoMov and TMovs.TipoMov in (" & TipoFecha & ") and NumEmpresa=" & NumEmpresa.ToString & " and " & Facturacion & " >= @FechaInicial and " & Facturacion & " <= @FechaFinal"
+                    Str = "Set DateFormat dmy Select isnull(Sum(Monto), 0) as Abonos From TMovs, TTipoMov Where TMovs.TipoMov = TTipoMov.TipoMov and TMovs.TipoMov in (" & TipoMovAbonos & ") and NumEmpresa=" & NumEmpresa.ToString & " and " & Facturacion & " >= @FechaInicial and " & Facturacion & " <= @FechaFinal"
                     Sql.CommandText = Str
                     Dr = Sql.ExecuteReader
                     If Dr.Read Then
@@ -242,7 +242,7 @@ Partial Public Class reporte_remoto
                     Dr.Close()
 
                     'Cargos
-                    Str = "Set DateFormat dmy Select isnull(Sum(Monto), 0) as Cargos From TMovs, TTipoMov Where TMovs.TipoMov = TTipoMov.TipoMov and TMovs.TipoMov in (" & FechaAl & ") and NumEmpresa=" & NumEmpresa.ToString & " and " & Facturacion & " >= @FechaInicial and " & Facturacion & " <= @FechaFinal"
+                    Str = "Set DateFormat dmy Select isnull(Sum(Monto), 0) as Cargos From TMovs, TTipoMov Where TMovs.TipoMov = TTipoMov.TipoMov and TMovs.TipoMov in (" & TipoMovCargos & ") and NumEmpresa=" & NumEmpresa.ToString & " and " & Facturacion & " >= @FechaInicial and " & Facturacion & " <= @FechaFinal"
                     Sql.CommandText = Str
                     Dr = Sql.ExecuteReader
                     If Dr.Read Then
