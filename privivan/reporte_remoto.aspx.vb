@@ -36,7 +36,7 @@ Partial Public Class reporte_remoto
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Introducir aquí el código de usuario para inicializar la página.
-        Dim Saldo, Saldoa, Abonos, Cargos, Ventas, Movimientos As Double, FechaHasta, TipoMov, TipoMovCargos, TipoMovAbonos, Letrero, Facturacion, StrBitacoraCombinada, Reporte, NumConductor1, NumConductor2, NumVehiculo1, NumVehiculo2 As String
+        Dim Saldo, Saldoa, Abonos, Cargos, Ventas, Movimientos As Double, FechaHasta, TipoMov, TipoMovCargos, TipoMovAbonos, Letrero, Facturacion, Reporte, NumConductor1, NumConductor2, NumVehiculo1, NumVehiculo2 As String
         Dim NumConductor, NumVehiculo As Double, NumEs, TipoReporte, Consumos, SoloVehiculos, SoloConductores, Detallado, Agrupado, EnGrafico As Integer
 
         If Not Page.IsPostBack Then
@@ -64,8 +64,7 @@ Partial Public Class reporte_remoto
 
             If Trim(Letrero) = "" Then Letrero = "Kilometraje"
 
-            StrBitacoraCombinada = Request("BitacoraCombinada")
-            BitacoraCombinada = StrBitacoraCombinada
+            BitacoraCombinada = Request("BitacoraCombinada")
 
             If NumConductor1 = "" Then
                 NumConductor1 = "0"
