@@ -331,12 +331,12 @@ Partial Public Class reporte_remoto
                 Case 0
                     AgregarParametro(CDate(FechaInicial), "FechaInicial")
                     AgregarParametro(CDate(FechaFinal), "FechaFinal")
-                    AgregarParametro(FormatCurrency(Saldoa).ToString, "SaldoInicial")
-                    AgregarParametro(FormatCurrency(Saldo).ToString, "SaldoFinal")
-                    AgregarParametro(FormatCurrency(Abonos).ToString, "TotalAbonos")
-                    AgregarParametro(FormatCurrency(Cargos).ToString, "TotalCargos")
-                    AgregarParametro(FormatCurrency(Ventas).ToString, "Ventas")
-                    AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos")
+                    AgregarParametro(FormatCurrency(Saldoa), "SaldoInicial")
+                    AgregarParametro(FormatCurrency(Saldo), "SaldoFinal")
+                    AgregarParametro(FormatCurrency(Abonos), "TotalAbonos")
+                    AgregarParametro(FormatCurrency(Cargos), "TotalCargos")
+                    AgregarParametro(FormatCurrency(Ventas), "Ventas")
+                    AgregarParametro(FormatCurrency(Movimientos), "Movimientos")
                 Case 1
 
                     AgregarParametro(CDate(FechaInicial), "FechaInicial")
@@ -363,9 +363,9 @@ Partial Public Class reporte_remoto
                 Case 4
                     AgregarParametro(CDate(FechaInicial), "FechaInicial")
                     AgregarParametro(CDate(FechaFinal), "FechaFinal")
-                    AgregarParametro(FormatCurrency(Abonos).ToString, "TotalAbonos")
-                    AgregarParametro(FormatCurrency(Cargos).ToString, "TotalCargos")
-                    AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos")
+                    AgregarParametro(FormatCurrency(Abonos), "TotalAbonos")
+                    AgregarParametro(FormatCurrency(Cargos), "TotalCargos")
+                    AgregarParametro(FormatCurrency(Movimientos), "Movimientos")
 
                 Case 5
 
