@@ -56,7 +56,7 @@ Public Class redirigir_a_centro
             Try
                 Sql = "Select * From TCentrosSelvoto Where NumCentro = @NumCentro"
                 c.CommandText = Sql
-                c.Parameters.AddWithValue("@NumCentro", Request("NumCentro").ToString)
+                c.Parameters.AddWithValue("@NumCentro", Request("NumCentro"))
                 dr = c.ExecuteReader
                 ' Only the first matching row is used. If none matches, reading the column
                 ' throws and the error page is shown.
