@@ -70,15 +70,15 @@ Public Class suceso
                             LTipo.Text = logs(i).Entries(j).EntryType.ToString
                             LFecha.Text = logs(i).Entries(j).TimeGenerated.ToShortDateString
                             LHora.Text = logs(i).Entries(j).TimeGenerated.ToShortTimeString
-                            LOrigen.Text = Server.HtmlEncode(logs(i).Entries(j).Source.ToString)
-                            LCategoria.Text = Server.HtmlEncode(logs(i).Entries(j).Category.ToString)
+                            LOrigen.Text = Server.HtmlEncode(logs(i).Entries(j).Source)
+                            LCategoria.Text = Server.HtmlEncode(logs(i).Entries(j).Category)
                             LIDSuceso.Text = logs(i).Entries(j).EventID.ToString
                             Try
                                 LUsuario.Text = Server.HtmlEncode(logs(i).Entries(j).UserName)
                             Catch
                                 LUsuario.Text = "No Disponible"
                             End Try
-                            LEquipo.Text = Server.HtmlEncode(logs(i).Entries(j).MachineName.ToString)
+                            LEquipo.Text = Server.HtmlEncode(logs(i).Entries(j).MachineName)
                             CMensaje.Text = logs(i).Entries(j).Message
 
 
