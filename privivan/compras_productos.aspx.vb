@@ -60,7 +60,7 @@ Partial Class compras_productos
 
         If Not Page.IsPostBack Then
             Dim Cmd As SqlClient.SqlCommand
-            Dim SqlConn2 As SqlClient.SqlConnection = Nothing
+            Dim SqlConn As SqlClient.SqlConnection = Nothing
 
             Cmd = New SqlClient.SqlCommand
             Dim lrsAux As SqlClient.SqlDataReader = Nothing
@@ -68,9 +68,9 @@ Partial Class compras_productos
             Dim Cadena As String = Application("Conexion")
             'Se intenta abrir la base de datos
             Try
-                SqlConn2 = New SqlClient.SqlConnection(Cadena)
-                SqlConn2.Open()
-                Cmd.Connection = SqlConn2
+                SqlConn = New SqlClient.SqlConnection(Cadena)
+                SqlConn.Open()
+                Cmd.Connection = SqlConn
             Catch
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, ""))
             End Try
@@ -88,7 +88,7 @@ Partial Class compras_productos
                 CNumEs.Text = lrsAux("NumEs")
                 lrsAux.Close()
             Catch
-                SqlConn2.Close()
+                SqlConn.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & Codificar.QuitarCambioDeLinea(Err.Description, lsqlAux))
             End Try
 
@@ -109,8 +109,8 @@ Partial Class compras_productos
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & Codificar.QuitarCambioDeLinea(Err.Description, lsqlAux))
             Finally
                 lrsAux.Close()
-                SqlConn2.Close()
-                SqlConn2 = Nothing
+                SqlConn.Close()
+                SqlConn = Nothing
             End Try
         End If
     End Sub
