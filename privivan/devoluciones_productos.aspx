@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="Devoluciones_Productos.aspx.vb" Inherits="privivan.devoluciones_productos"%><%@ Register TagPrefix="cc1" Namespace="MsgBox" Assembly="MsgBox" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="devoluciones_productos.aspx.vb" Inherits="privivan.devoluciones_productos"%><%@ Register TagPrefix="cc1" Namespace="MsgBox" Assembly="MsgBox" %>
 <html>
 	<head>
 		<title>Devolucion de Productos</title>
