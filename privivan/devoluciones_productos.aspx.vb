@@ -53,9 +53,9 @@ Public Class devoluciones_productos
             Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=1100&error=" + Codificar.QuitarCambioDeLinea(Err.Description, ""))
         End Try
         'Permiso
-        Dim actualizaciones As ClassSelvoto
-        actualizaciones = New ClassSelvoto()
-        Select Case actualizaciones.Permiso(Application.Item("Conexion"), Session.Item("idenvalidar"), 69)
+        Dim Acceso As ClassSelvoto
+        Acceso = New ClassSelvoto()
+        Select Case Acceso.Permiso(Application.Item("Conexion"), Session.Item("idenvalidar"), 69)
             Case 0
                 Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application.Item("BD") + ", Servidor: " + Application.Item("Servidor") + "&error=" + Codificar.QuitarCambioDeLinea(Err.Description, ""))
             Case -1
@@ -65,8 +65,8 @@ Public Class devoluciones_productos
                 Response.Redirect("/privivan/selvoto.aspx?mensaje=1")
                 'El caso 1 es cuando el usuario cuenta con el permiso.
             Case 1
-                LUsuario.Text = actualizaciones.SobreNombre
-                CNumUsuario.Text = actualizaciones.NumUsuario
+                LUsuario.Text = Acceso.SobreNombre
+                CNumUsuario.Text = Acceso.NumUsuario
             Case 2
                 Session.Item("mensaje1") = "Usuario Suspendido"
                 Session.Item("mensaje2") = "Pongase en Contacto con"
@@ -132,14 +132,14 @@ Public Class devoluciones_productos
         Dim trans As SqlTransaction = Nothing
         Dim dr As SqlDataReader = Nothing
         Dim Fecha As String
-        Dim NumExhibidorProductos As Integer
+        Dim NumCorteTurno As Integer
         Dim conexion As String
-        Dim a, b As Double
-        Dim actualiza As Boolean
+        Dim Existencia, ExistenciaA As Double
+        Dim ExistenciaRealizada As Boolean
         comando = New SqlCommand
         SQL = ""
         conexion = Application.Item("Conexion")
-        actualiza = False
+        ExistenciaRealizada = False
         Try
             conn = New SqlConnection(conexion)
             conn.Open()
@@ -155,10 +155,10 @@ Public Class devoluciones_productos
             comando.CommandText = SQL
             dr = comando.ExecuteReader()
             dr.Read()
-            NumExhibidorProductos = dr.Item("NumCorteTurno")
+            NumCorteTurno = dr.Item("NumCorteTurno")
             Fecha = FechaHora(CStr(dr.Item("Fecha")))
         Catch
-            NumExhibidorProductos = 0
+            NumCorteTurno = 0
             Fecha = ""
         Finally
             If Not dr Is Nothing Then dr.Close()
@@ -183,14 +183,14 @@ Public Class devoluciones_productos
             Try
                 SQL = "Select " + vbTab + "Existencia = isnull(" +
                         "(" + vbTab + "Select InventarioFinal From TCortesTurnoExistencias " +
-                            "Where " + vbTab + "NumCorteTurno = " + NumExhibidorProductos.ToString() +
+                            "Where " + vbTab + "NumCorteTurno = " + NumCorteTurno.ToString() +
                                 " and Producto = @Producto" +
                         "), -1000000), " +
                         "ExistenciaA=" +
                         "(" + vbTab + "Select InventarioFinal From TCortesTurnoExistencias " +
                             "Where " +
                                 "NumCorteTurno = (Select Top 1 NumCorteTurno From TCortesTurnoPC Where Fecha < isnull((Select Fecha From TCortesTurnoPC Where " + vbTab +
-                                                            "NumCorteTurno = " + NumExhibidorProductos.ToString() + "), GetDate()) Order By Fecha Desc) and Producto = @Producto" +
+                                                            "NumCorteTurno = " + NumCorteTurno.ToString() + "), GetDate()) Order By Fecha Desc) and Producto = @Producto" +
                         ")"
                 comando.CommandText = SQL
                 comando.Parameters.Clear()
@@ -198,13 +198,13 @@ Public Class devoluciones_productos
                 dr = comando.ExecuteReader()
                 dr.Read()
                 If dr.Item("Existencia") = -1000000 Then
-                    b = dr.Item("ExistenciaA")
-                    a = b - CCantidad.Text
-                    actualiza = True
+                    ExistenciaA = dr.Item("ExistenciaA")
+                    Existencia = ExistenciaA - CCantidad.Text
+                    ExistenciaRealizada = True
                 Else
-                    b = dr.Item("Existencia")
-                    a = b - CCantidad.Text
-                    actualiza = False
+                    ExistenciaA = dr.Item("Existencia")
+                    Existencia = ExistenciaA - CCantidad.Text
+                    ExistenciaRealizada = False
                 End If
                 dr.Close()
             Catch
@@ -215,24 +215,24 @@ Public Class devoluciones_productos
             End Try
             'InventariosEntradasSalidas
             Try
-                If NumExhibidorProductos = 0 Then
+                If NumCorteTurno = 0 Then
                     SQL = "Insert Into TEntradasSalidas (NumEs, NumExhibidorProductos, Producto, Cantidad, " +
                         "InventarioInicial, InventarioFinal, NumUsuario, " +
                         "TipoEntradaSalida, Descripcion) Values (@NumEs, 1, @Producto, @Cantidad, " +
-                        b.ToString() + ", " + a.ToString() + ", @NumUsuario, 4, " +
+                        ExistenciaA.ToString() + ", " + Existencia.ToString() + ", @NumUsuario, 4, " +
                         "@Descripcion) "
                 Else
                     SQL = "Set DateFormat dmy Insert Into TEntradasSalidas (NumEs, NumExhibidorProductos, Producto, Cantidad, " +
                         "InventarioInicial, InventarioFinal, NumUsuario, " +
                         "TipoEntradaSalida, Descripcion, NumCorteTurno, Fecha) Values (@NumEs, 1, @Producto, @Cantidad, " +
-                        b.ToString() + ", " + a.ToString() + ", @NumUsuario, 4, " +
-                        "@Descripcion, " + NumExhibidorProductos.ToString() + ", '" + Fecha + "') "
-                    If actualiza Then
+                        ExistenciaA.ToString() + ", " + Existencia.ToString() + ", @NumUsuario, 4, " +
+                        "@Descripcion, " + NumCorteTurno.ToString() + ", '" + Fecha + "') "
+                    If ExistenciaRealizada Then
                         SQL += " Insert Into TCortesTurnoExistencias (NumCorteTurno, Producto, InventarioInicial, Devoluciones, InventarioFinal) " +
-                            "Values (" + NumExhibidorProductos.ToString() + ", @Producto, " + b.ToString() + ", @Cantidad, " + a.ToString() + ")"
+                            "Values (" + NumCorteTurno.ToString() + ", @Producto, " + ExistenciaA.ToString() + ", @Cantidad, " + Existencia.ToString() + ")"
                     Else
                         SQL += " Update TCortesTurnoExistencias Set Devoluciones = Devoluciones + @Cantidad, InventarioFinal = InventarioFinal - @Cantidad" +
-                        " Where Producto = @Producto and NumCorteTurno = " + NumExhibidorProductos.ToString()
+                        " Where Producto = @Producto and NumCorteTurno = " + NumCorteTurno.ToString()
                     End If
                 End If
                 comando.CommandText = SQL
@@ -248,7 +248,7 @@ Public Class devoluciones_productos
                 conn.Close()
                 Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=-1&error=" + Codificar.QuitarCambioDeLinea(Err.Description, SQL))
             End Try
-            Session.Item("MensajeInventario") = Session.Item("MensajeInventario") + "1: " + a.ToString() + "\n"
+            Session.Item("MensajeInventario") = Session.Item("MensajeInventario") + "1: " + Existencia.ToString() + "\n"
         End If
         Try
             trans.Commit()
