@@ -194,7 +194,7 @@ Public Class devoluciones_productos
                         ")"
                 comando.CommandText = SQL
                 comando.Parameters.Clear()
-                comando.Parameters.AddWithValue("@Producto", CProducto.SelectedItem.Value.ToString())
+                comando.Parameters.AddWithValue("@Producto", CProducto.SelectedItem.Value)
                 dr = comando.ExecuteReader()
                 dr.Read()
                 If dr.Item("Existencia") = -1000000 Then
@@ -238,7 +238,7 @@ Public Class devoluciones_productos
                 comando.CommandText = SQL
                 comando.Parameters.Clear()
                 comando.Parameters.AddWithValue("@NumEs", CNumEs.Text)
-                comando.Parameters.AddWithValue("@Producto", CProducto.SelectedItem.Value.ToString())
+                comando.Parameters.AddWithValue("@Producto", CProducto.SelectedItem.Value)
                 comando.Parameters.AddWithValue("@Cantidad", CDbl(CCantidad.Text))
                 comando.Parameters.AddWithValue("@NumUsuario", CNumUsuario.Text)
                 comando.Parameters.AddWithValue("@Descripcion", CDescripcion.Text)
