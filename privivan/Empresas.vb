@@ -115,10 +115,10 @@ Public Module Empresas
         Dim Sqlquery As New SqlCommand
         Dim DatosA As SqlDataReader = Nothing
         Dim Sql, Cnn, No, Siglas2 As String
-        Dim num2 As Integer
+        Dim NumEmpresa As Integer
         Sql = ""
         Siglas2 = ""
-        num2 = 0
+        NumEmpresa = 0
         Cnn = StrConexion
         Try
             Conexiona = Conectar(Cnn, Sqlquery, Txs)
@@ -138,7 +138,7 @@ Public Module Empresas
             No = DatosA("Siglas")
             DatosA.Close()
             If IsNumeric(No) Then
-                While num2 <> -10
+                While NumEmpresa <> -10
                     ' The candidate is the leading digits of a number from 0 to 999999, so it can
                     ' be shorter than six characters, e.g. Rnd() = 0.0042137 gives "4213".
                     Siglas2 = Microsoft.VisualBasic.Left(Int(Rnd() * 1000000), 6)
@@ -149,9 +149,9 @@ Public Module Empresas
                     Try
                         ' With no matching row the reader holds no data, so this read throws and
                         ' -10 ends the loop with an unused candidate.
-                        num2 = CInt(DatosA("NumEmpresa"))
+                        NumEmpresa = CInt(DatosA("NumEmpresa"))
                     Catch
-                        num2 = -10
+                        NumEmpresa = -10
                     End Try
                     DatosA.Close()
                 End While
