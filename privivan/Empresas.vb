@@ -37,7 +37,7 @@ Public Module Empresas
             ' Fields by position: name, address, neighbourhood, city, state, phone, postal code,
             ' short name, tax id. A value with fewer than nine parts throws at the missing index
             ' and is reported as a failed row.
-            ElementoEmp = Split(CEmpresas.Items(i).Value.ToString, "#")
+            ElementoEmp = Split(CEmpresas.Items(i).Value, "#")
             Try
                 RazonSocial = ElementoEmp(0).ToString
                 Direccion = ElementoEmp(1).ToString

@@ -23,7 +23,7 @@ Public Module Facturas
             ' Set DateFormat DMY makes the server read the literal as day-month-year, so the
             ' current culture's short date must put the day first. The same applies to the article
             ' queries.
-            SQL = "Set DateFormat DMY Select IVA = dbo.DameIVA('" & Fecha.ToShortDateString.ToString & "')"
+            SQL = "Set DateFormat DMY Select IVA = dbo.DameIVA('" & Fecha.ToShortDateString & "')"
             Cmd.CommandText = SQL
             Reader = Cmd.ExecuteReader
             Reader.Read()
