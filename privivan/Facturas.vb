@@ -104,17 +104,17 @@ Public Module Facturas
         Dim Renglon As Integer, Columna As Integer, Inicial As String, Final As String, Renglones() As String
         Dim FolioInicial As Integer, FolioFinal As Integer, j As Integer
         Dim Descripcion As String, NumUsuario As Integer, Monto As Double
-        Dim RaticosColounm As Integer, RaticosColounm2 As Integer, ClavePemex As Integer
+        Dim AjustarVolumen As Integer, RaticosColounm2 As Integer, ClavePemex As Integer
         Dim AlineacionCampo As Integer, Seleccionar As String, Campo As String, Substr As String, Razon() As String
         Dim TamañoCampo As Integer, Alineacion As Integer, y As Integer, k As Integer, ListaFolios As String
         Dim IVADesglosado As Integer, TotalMonto As String, Concepto As String, CantidadLetra1 As String
         Dim ElTotal As Double, CantidadLetra2 As String, CantidadLetra11 As String, CantidadLetra22 As String
         Dim CuantosRenglonesTickets As Integer, Linea As Integer, Arreglo() As String, NumVale As String
         Dim Vuelta As String, Renglon1 As String
-        Dim VueltaSubstr As String, RenglonesLabel As Integer, b As Boolean, Folio As String
+        Dim VueltaSubstr As String, RenglonesLabel As Integer, ConCopia As Boolean, Folio As String
         Dim x As Integer, ColumnaAct As Integer, TamañoAct As Integer, MasColumnaAct As Integer, MasTamañoAct As Integer, SeguirColumnaAct As Integer
         Dim DesgloseSinImpuestos As Integer
-        Dim i2 As Integer, ser As Integer, y2 As Integer
+        Dim i2 As Integer, TipoFactura As Integer, y2 As Integer
         Dim VarAImprimir As String, Articulo As Integer, ConDescr As Integer
 
         Conn = Nothing
@@ -159,7 +159,7 @@ Public Module Facturas
             TamañoFact = Reader("TamañoFact")
             NumArtFact = Reader("NumArtFact")
             ClavePemex = Reader("ClavePemex")
-            RaticosColounm = Reader("AjustarVolumen")
+            AjustarVolumen = Reader("AjustarVolumen")
             DesgloseSinImpuestos = Reader("DesgloseSinImpuestos")
             ' IVADesglosado is an Integer, so IVA is rounded on assignment: 16.0 stays 16, and
             ' 10.5 becomes 10. It is 0 when the format does not break out IVA, which leaves unit
@@ -206,7 +206,7 @@ Public Module Facturas
             Monto = Reader("Monto")
             FolioInicial = Reader("FolioInicial")
             FolioFinal = Reader("FolioFinal")
-            ser = Reader("TipoFactura")
+            TipoFactura = Reader("TipoFactura")
             Reader.Close()
         Catch
             Conn.Close()
@@ -348,7 +348,7 @@ Public Module Facturas
                                                 ' volume times price gives back the amount. For
                                                 ' example, 500.00 / 20.0000 = 25.0000. An empty or
                                                 ' unconvertible price makes the volume empty too.
-                                                If RaticosColounm = 1 Then
+                                                If AjustarVolumen = 1 Then
                                                     Volumen = FormatNumber(Math.Round(Reader2.Item("Monto"), 2) / precio, 4)
                                                 Else
                                                     Volumen = FormatNumber(Reader2.Item("Volumen"), 2)
@@ -635,14 +635,14 @@ Public Module Facturas
                                             ' column for a second copy of each folio line, and the
                                             ' main loop never prints that element on its own.
                                             If Reader("Cuantos") > 1 Then
-                                                b = True
+                                                ConCopia = True
                                                 ColumnaAct = Reader("Columna")
                                                 TamañoAct = Reader("Tamaño")
                                                 Reader.Read()
                                                 MasColumnaAct = Reader("Columna")
                                                 MasTamañoAct = Reader("Tamaño")
                                             Else
-                                                b = False
+                                                ConCopia = False
                                                 ColumnaAct = Reader("Columna")
                                                 TamañoAct = Reader("Tamaño")
                                             End If
@@ -652,7 +652,7 @@ Public Module Facturas
                                             ' prefix "NV:". Any other type lists movement numbers
                                             ' with "NF:", taking NumMovFact unless it is "0", in
                                             ' which case NumMov is used.
-                                            If ser = 5 Or ser = 6 Then
+                                            If TipoFactura = 5 Or TipoFactura = 6 Then
                                                 Vuelta = "NV:"
                                                 SQL = "Select NumVale From TVales Where " & vbTab & "NumFactura = " & NumFactura.ToString & " and NumSerie = " & NumSerie.ToString & " Order by TipoVale"
                                                 Cmd2.CommandText = SQL
@@ -674,7 +674,7 @@ Public Module Facturas
                                                     If (Len(Vuelta) + Len(Renglon1)) > TamañoAct Then
                                                         cuantosArriba = cuantosArriba - 1
                                                         Folio = Folio & Vuelta
-                                                        If b = True Then
+                                                        If ConCopia = True Then
                                                             x = MasColumnaAct - Len(Vuelta)
                                                             Folio = Folio & Space(x) & Vuelta
                                                         End If
@@ -712,7 +712,7 @@ Public Module Facturas
                                                     If (Len(Vuelta) + Len(Renglon1)) > TamañoAct Then
                                                         cuantosArriba = cuantosArriba - 1
                                                         Folio = Folio & Vuelta
-                                                        If b = True Then
+                                                        If ConCopia = True Then
                                                             x = MasColumnaAct - Len(Vuelta)
                                                             Folio = Folio & Space(x) & Vuelta
                                                         End If
@@ -733,7 +733,7 @@ Public Module Facturas
                                             ' Writes the last, partly filled line, plus its copy
                                             ' when the row has a second folio column.
                                             Folio = Folio & Vuelta
-                                            If b = True Then
+                                            If ConCopia = True Then
                                                 x = MasColumnaAct - Len(Vuelta)
                                                 Folio = Folio & Space(x) & Vuelta
                                             End If
