@@ -783,21 +783,21 @@ termina:
                                     cad = Space(8 - Len(cad)) & cad
                                     Dim PrecioCampo As String = Campo
                                     Dim MontoCampo As String = Campo
-                                    ' PrecioCampo holds the amount without IVA; for example,
+                                    ' MontoCampo holds the amount without IVA; for example,
                                     ' 116.00 with IVA 16 gives 100.00, right-aligned in 10 at the
-                                    ' end of the field. MontoCampo holds the unit price divided by
+                                    ' end of the field. PrecioCampo holds the unit price divided by
                                     ' IVADesglosado; for example, 23.20 with 16 gives 20.0000, or
                                     ' the stored price when IVADesglosado is 0.
-                                    PrecioCampo = FormatNumber(Reader2.Item("Monto") / (1.0 + IVA / 100.0), 2)
-                                    PrecioCampo = Space(10 - Len(PrecioCampo)) & PrecioCampo
-                                    MontoCampo = FormatNumber(Reader2.Item("Precio") / (1.0 + IVADesglosado / 100.0), 4)
-                                    MontoCampo = Space(7 - Len(MontoCampo)) & MontoCampo
+                                    MontoCampo = FormatNumber(Reader2.Item("Monto") / (1.0 + IVA / 100.0), 2)
+                                    MontoCampo = Space(10 - Len(MontoCampo)) & MontoCampo
+                                    PrecioCampo = FormatNumber(Reader2.Item("Precio") / (1.0 + IVADesglosado / 100.0), 4)
+                                    PrecioCampo = Space(7 - Len(PrecioCampo)) & PrecioCampo
                                     ' Seleccionar is used here as a number: the width reserved for
                                     ' the volume before the unit price. The volume is
                                     ' right-aligned in 8 characters and the unit price in 7, so
                                     ' longer texts make Space negative and throw.
-                                    Campo = cad & Space(Reader("Seleccionar") - Len(cad)) & MontoCampo
-                                    Campo = Campo & Space((Reader("Tamaño") - (Len(Campo) + Len(PrecioCampo)))) & PrecioCampo
+                                    Campo = cad & Space(Reader("Seleccionar") - Len(cad)) & PrecioCampo
+                                    Campo = Campo & Space((Reader("Tamaño") - (Len(Campo) + Len(MontoCampo)))) & MontoCampo
 
                                     AlineacionCampo = Len(Campo)
                                     TamañoCampo = Reader("Tamaño")
