@@ -961,7 +961,7 @@ termina:
         Dim Cmd As New SqlClient.SqlCommand
         Dim Reader As SqlClient.SqlDataReader = Nothing
         Dim SQL As String = ""
-        Dim ID As String
+        Dim Archivo As String
         Try
             Conn = New SqlClient.SqlConnection(SQLServer)
             Conn.Open()
@@ -974,10 +974,10 @@ termina:
             Cmd.CommandText = SQL
             Reader = Cmd.ExecuteReader
             Reader.Read()
-            ID = Reader("NombreArchivo").ToString.Trim
+            Archivo = Reader("NombreArchivo").ToString.Trim
             Conn.Close()
             Conn = Nothing
-            Return "00 " & ID & ".pdf"
+            Return "00 " & Archivo & ".pdf"
 
         Catch ex As Exception
             Conn.Close()
@@ -1255,11 +1255,11 @@ termina:
     ''' </summary>
     Function GenerarArchivoFactura(ByVal NombreArchivo As String, ByVal DescripcionSerie As String, ByVal CadenaFactura As String, ByVal IPComputadoraConImpresora As String) As String
         Dim fs As Object
-        Dim n As Object
+        Dim Archivo As Object
         fs = CreateObject("Scripting.FileSystemObject")
-        n = fs.CreateTextFile(NombreArchivo)
-        n.writeLine(CadenaFactura)
-        n.close()
+        Archivo = fs.CreateTextFile(NombreArchivo)
+        Archivo.writeLine(CadenaFactura)
+        Archivo.close()
         ' The file is closed before this call, so the complete text is on disk when the request is
         ' made.
         GenerarArchivoFactura = Identificador.PedirImpresionFactura(IPComputadoraConImpresora, DescripcionSerie)
