@@ -1382,7 +1382,6 @@ termina:
     ''' </summary>
     Private Function decimales(ByVal valor As String) As String
         Dim letras As String
-        Dim en_letras As String
         Dim en_decimales As String
         Dim dec As Integer
         Dim esep As Integer
@@ -1404,8 +1403,7 @@ termina:
             letras = valor
             en_decimales = "00"
         End If
-        en_letras = xintoletras(letras) + " " + en_decimales + "/100 M.N."
-        decimales = en_letras
+        decimales = xintoletras(letras) + " " + en_decimales + "/100 M.N."
     End Function
     ''' <summary>
     ''' Assumes 8 characters per ticket; Tamaño -1 means no limit. The Integer assignment rounds
