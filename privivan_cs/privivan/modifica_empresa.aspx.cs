@@ -155,13 +155,13 @@ namespace privivan
 			{
 				Cnn.Close();
 			}
-			Response.Redirect("/privivan/empresas/listar_empresas.aspx?opcion=12&idenvalidar=" + idenvalidar.Value.ToString());
+			Response.Redirect("/privivan/empresas/listar_empresas.aspx?opcion=12&idenvalidar=" + idenvalidar.Value);
 		}
 
 
 		private void BtnCancelar_Click(object sender, System.EventArgs e)
 		{
-			Response.Redirect("/privivan/empresas/listar_empresas.aspx?opcion=12&idenvalidar=" + idenvalidar.Value.ToString());
+			Response.Redirect("/privivan/empresas/listar_empresas.aspx?opcion=12&idenvalidar=" + idenvalidar.Value);
 		}
 
 		private void Mensaje_YesChoosed(object sender, string Key)
