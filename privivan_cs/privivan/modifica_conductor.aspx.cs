@@ -123,7 +123,7 @@ namespace privivan
 
         protected void BtnModificaConductor_Click(object sender, EventArgs e)
         {
-            int aux = 0;
+            int filasAfectadas = 0;
             try
             {
                 using (var cn = new CoreDataAcces().DataCoreConection())
@@ -148,7 +148,7 @@ namespace privivan
                     instruccion.Parameters.AddWithValue("@fechaExamenMedico", FechaExamenMedico.Text);
                     instruccion.Parameters.AddWithValue("@fechaPsicometrico", FechaPsicometrico.Text);
 
-                    aux = instruccion.ExecuteNonQuery();
+                    filasAfectadas = instruccion.ExecuteNonQuery();
 
                 }
             }
@@ -156,7 +156,7 @@ namespace privivan
             {
 
             }
-            if (aux == 1)
+            if (filasAfectadas == 1)
             {
                 Response.Redirect("modifica_conductor.aspx?Val=OK_1");
 
