@@ -23,7 +23,7 @@ Public Module Facturas
             ' Set DateFormat DMY makes the server read the literal as day-month-year, so the
             ' current culture's short date must put the day first. The same applies to the article
             ' queries.
-            SQL = "Set DateFormat DMY Select IVA = dbo.DameIVA('" & Fecha.ToShortDateString.ToString & "')"
+            SQL = "Set DateFormat DMY Select IVA = dbo.DameIVA('" & Fecha.ToShortDateString & "')"
             Cmd.CommandText = SQL
             Reader = Cmd.ExecuteReader
             Reader.Read()
@@ -104,17 +104,17 @@ Public Module Facturas
         Dim Renglon As Integer, Columna As Integer, Inicial As String, Final As String, Renglones() As String
         Dim FolioInicial As Integer, FolioFinal As Integer, j As Integer
         Dim Descripcion As String, NumUsuario As Integer, Monto As Double
-        Dim RaticosColounm As Integer, RaticosColounm2 As Integer, ClavePemex As Integer
+        Dim AjustarVolumen As Integer, RaticosColounm2 As Integer, ClavePemex As Integer
         Dim AlineacionCampo As Integer, Seleccionar As String, Campo As String, Substr As String, Razon() As String
         Dim TamañoCampo As Integer, Alineacion As Integer, y As Integer, k As Integer, ListaFolios As String
         Dim IVADesglosado As Integer, TotalMonto As String, Concepto As String, CantidadLetra1 As String
         Dim ElTotal As Double, CantidadLetra2 As String, CantidadLetra11 As String, CantidadLetra22 As String
         Dim CuantosRenglonesTickets As Integer, Linea As Integer, Arreglo() As String, NumVale As String
         Dim Vuelta As String, Renglon1 As String
-        Dim VueltaSubstr As String, RenglonesLabel As Integer, b As Boolean, Folio As String
+        Dim VueltaSubstr As String, RenglonesLabel As Integer, ConCopia As Boolean, Folio As String
         Dim x As Integer, ColumnaAct As Integer, TamañoAct As Integer, MasColumnaAct As Integer, MasTamañoAct As Integer, SeguirColumnaAct As Integer
         Dim DesgloseSinImpuestos As Integer
-        Dim i2 As Integer, ser As Integer, y2 As Integer
+        Dim i2 As Integer, TipoFactura As Integer, y2 As Integer
         Dim VarAImprimir As String, Articulo As Integer, ConDescr As Integer
 
         Conn = Nothing
@@ -159,7 +159,7 @@ Public Module Facturas
             TamañoFact = Reader("TamañoFact")
             NumArtFact = Reader("NumArtFact")
             ClavePemex = Reader("ClavePemex")
-            RaticosColounm = Reader("AjustarVolumen")
+            AjustarVolumen = Reader("AjustarVolumen")
             DesgloseSinImpuestos = Reader("DesgloseSinImpuestos")
             ' IVADesglosado is an Integer, so IVA is rounded on assignment: 16.0 stays 16, and
             ' 10.5 becomes 10. It is 0 when the format does not break out IVA, which leaves unit
@@ -206,7 +206,7 @@ Public Module Facturas
             Monto = Reader("Monto")
             FolioInicial = Reader("FolioInicial")
             FolioFinal = Reader("FolioFinal")
-            ser = Reader("TipoFactura")
+            TipoFactura = Reader("TipoFactura")
             Reader.Close()
         Catch
             Conn.Close()
@@ -348,7 +348,7 @@ Public Module Facturas
                                                 ' volume times price gives back the amount. For
                                                 ' example, 500.00 / 20.0000 = 25.0000. An empty or
                                                 ' unconvertible price makes the volume empty too.
-                                                If RaticosColounm = 1 Then
+                                                If AjustarVolumen = 1 Then
                                                     Volumen = FormatNumber(Math.Round(Reader2.Item("Monto"), 2) / precio, 4)
                                                 Else
                                                     Volumen = FormatNumber(Reader2.Item("Volumen"), 2)
@@ -635,14 +635,14 @@ Public Module Facturas
                                             ' column for a second copy of each folio line, and the
                                             ' main loop never prints that element on its own.
                                             If Reader("Cuantos") > 1 Then
-                                                b = True
+                                                ConCopia = True
                                                 ColumnaAct = Reader("Columna")
                                                 TamañoAct = Reader("Tamaño")
                                                 Reader.Read()
                                                 MasColumnaAct = Reader("Columna")
                                                 MasTamañoAct = Reader("Tamaño")
                                             Else
-                                                b = False
+                                                ConCopia = False
                                                 ColumnaAct = Reader("Columna")
                                                 TamañoAct = Reader("Tamaño")
                                             End If
@@ -652,7 +652,7 @@ Public Module Facturas
                                             ' prefix "NV:". Any other type lists movement numbers
                                             ' with "NF:", taking NumMovFact unless it is "0", in
                                             ' which case NumMov is used.
-                                            If ser = 5 Or ser = 6 Then
+                                            If TipoFactura = 5 Or TipoFactura = 6 Then
                                                 Vuelta = "NV:"
                                                 SQL = "Select NumVale From TVales Where " & vbTab & "NumFactura = " & NumFactura.ToString & " and NumSerie = " & NumSerie.ToString & " Order by TipoVale"
                                                 Cmd2.CommandText = SQL
@@ -674,7 +674,7 @@ Public Module Facturas
                                                     If (Len(Vuelta) + Len(Renglon1)) > TamañoAct Then
                                                         cuantosArriba = cuantosArriba - 1
                                                         Folio = Folio & Vuelta
-                                                        If b = True Then
+                                                        If ConCopia = True Then
                                                             x = MasColumnaAct - Len(Vuelta)
                                                             Folio = Folio & Space(x) & Vuelta
                                                         End If
@@ -712,7 +712,7 @@ Public Module Facturas
                                                     If (Len(Vuelta) + Len(Renglon1)) > TamañoAct Then
                                                         cuantosArriba = cuantosArriba - 1
                                                         Folio = Folio & Vuelta
-                                                        If b = True Then
+                                                        If ConCopia = True Then
                                                             x = MasColumnaAct - Len(Vuelta)
                                                             Folio = Folio & Space(x) & Vuelta
                                                         End If
@@ -733,7 +733,7 @@ Public Module Facturas
                                             ' Writes the last, partly filled line, plus its copy
                                             ' when the row has a second folio column.
                                             Folio = Folio & Vuelta
-                                            If b = True Then
+                                            If ConCopia = True Then
                                                 x = MasColumnaAct - Len(Vuelta)
                                                 Folio = Folio & Space(x) & Vuelta
                                             End If
@@ -783,21 +783,21 @@ termina:
                                     cad = Space(8 - Len(cad)) & cad
                                     Dim PrecioCampo As String = Campo
                                     Dim MontoCampo As String = Campo
-                                    ' PrecioCampo holds the amount without IVA; for example,
+                                    ' MontoCampo holds the amount without IVA; for example,
                                     ' 116.00 with IVA 16 gives 100.00, right-aligned in 10 at the
-                                    ' end of the field. MontoCampo holds the unit price divided by
+                                    ' end of the field. PrecioCampo holds the unit price divided by
                                     ' IVADesglosado; for example, 23.20 with 16 gives 20.0000, or
                                     ' the stored price when IVADesglosado is 0.
-                                    PrecioCampo = FormatNumber(Reader2.Item("Monto") / (1.0 + IVA / 100.0), 2)
-                                    PrecioCampo = Space(10 - Len(PrecioCampo)) & PrecioCampo
-                                    MontoCampo = FormatNumber(Reader2.Item("Precio") / (1.0 + IVADesglosado / 100.0), 4)
-                                    MontoCampo = Space(7 - Len(MontoCampo)) & MontoCampo
+                                    MontoCampo = FormatNumber(Reader2.Item("Monto") / (1.0 + IVA / 100.0), 2)
+                                    MontoCampo = Space(10 - Len(MontoCampo)) & MontoCampo
+                                    PrecioCampo = FormatNumber(Reader2.Item("Precio") / (1.0 + IVADesglosado / 100.0), 4)
+                                    PrecioCampo = Space(7 - Len(PrecioCampo)) & PrecioCampo
                                     ' Seleccionar is used here as a number: the width reserved for
                                     ' the volume before the unit price. The volume is
                                     ' right-aligned in 8 characters and the unit price in 7, so
                                     ' longer texts make Space negative and throw.
-                                    Campo = cad & Space(Reader("Seleccionar") - Len(cad)) & MontoCampo
-                                    Campo = Campo & Space((Reader("Tamaño") - (Len(Campo) + Len(PrecioCampo)))) & PrecioCampo
+                                    Campo = cad & Space(Reader("Seleccionar") - Len(cad)) & PrecioCampo
+                                    Campo = Campo & Space((Reader("Tamaño") - (Len(Campo) + Len(MontoCampo)))) & MontoCampo
 
                                     AlineacionCampo = Len(Campo)
                                     TamañoCampo = Reader("Tamaño")
@@ -961,7 +961,7 @@ termina:
         Dim Cmd As New SqlClient.SqlCommand
         Dim Reader As SqlClient.SqlDataReader = Nothing
         Dim SQL As String = ""
-        Dim ID As String
+        Dim Archivo As String
         Try
             Conn = New SqlClient.SqlConnection(SQLServer)
             Conn.Open()
@@ -974,10 +974,10 @@ termina:
             Cmd.CommandText = SQL
             Reader = Cmd.ExecuteReader
             Reader.Read()
-            ID = Reader("NombreArchivo").ToString.Trim
+            Archivo = Reader("NombreArchivo").ToString.Trim
             Conn.Close()
             Conn = Nothing
-            Return "00 " & ID & ".pdf"
+            Return "00 " & Archivo & ".pdf"
 
         Catch ex As Exception
             Conn.Close()
@@ -1255,11 +1255,11 @@ termina:
     ''' </summary>
     Function GenerarArchivoFactura(ByVal NombreArchivo As String, ByVal DescripcionSerie As String, ByVal CadenaFactura As String, ByVal IPComputadoraConImpresora As String) As String
         Dim fs As Object
-        Dim n As Object
+        Dim Archivo As Object
         fs = CreateObject("Scripting.FileSystemObject")
-        n = fs.CreateTextFile(NombreArchivo)
-        n.writeLine(CadenaFactura)
-        n.close()
+        Archivo = fs.CreateTextFile(NombreArchivo)
+        Archivo.writeLine(CadenaFactura)
+        Archivo.close()
         ' The file is closed before this call, so the complete text is on disk when the request is
         ' made.
         GenerarArchivoFactura = Identificador.PedirImpresionFactura(IPComputadoraConImpresora, DescripcionSerie)
@@ -1382,7 +1382,6 @@ termina:
     ''' </summary>
     Private Function decimales(ByVal valor As String) As String
         Dim letras As String
-        Dim en_letras As String
         Dim en_decimales As String
         Dim dec As Integer
         Dim esep As Integer
@@ -1404,8 +1403,7 @@ termina:
             letras = valor
             en_decimales = "00"
         End If
-        en_letras = xintoletras(letras) + " " + en_decimales + "/100 M.N."
-        decimales = en_letras
+        decimales = xintoletras(letras) + " " + en_decimales + "/100 M.N."
     End Function
     ''' <summary>
     ''' Assumes 8 characters per ticket; Tamaño -1 means no limit. The Integer assignment rounds
