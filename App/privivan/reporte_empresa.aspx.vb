@@ -118,10 +118,10 @@ Namespace privivan
 
         Private Sub AgregarParametro(ByVal Parametros As ParameterFields, ByVal Valor As Object, ByVal NombreParametro As String)
             Dim Parametro As New ParameterField
-            Dim Valor1 As New ParameterDiscreteValue
+            Dim ValorDiscreto As New ParameterDiscreteValue
             Parametro.ParameterFieldName = NombreParametro
-            Valor1.Value = Valor
-            Parametro.CurrentValues.Add(Valor1)
+            ValorDiscreto.Value = Valor
+            Parametro.CurrentValues.Add(ValorDiscreto)
             Parametros.Add(Parametro)
         End Sub
     End Class
