@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="reportes_empresa.aspx.vb" Inherits="privivan.listar_empresas"%><%@ Register TagPrefix="cc1" Namespace="MsgBox" Assembly="MsgBox" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="listar_empresas.aspx.vb" Inherits="privivan.listar_empresas"%><%@ Register TagPrefix="cc1" Namespace="MsgBox" Assembly="MsgBox" %>
 <html>
 	<head>
 		<title>Empresas</title>
