@@ -31,11 +31,11 @@ Partial Class listar_empresas
         End Try
 
         Dim selecc As String
-        Dim c As New ClassSelvoto()
+        Dim Permiso As New ClassSelvoto()
         selecc = ""
 
 
-        Select Case c.Permiso(Application("Conexion"), Session("idenvalidar"), Request("opcion"))
+        Select Case Permiso.Permiso(Application("Conexion"), Session("idenvalidar"), Request("opcion"))
             Case 0
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=" & 0 & "&ref=" & "Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & _
                 "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, ""))
@@ -65,8 +65,8 @@ Partial Class listar_empresas
                         Response.Redirect("/privivan/selvoto.asp?mensaje=1")
                 End Select
             Case 1
-                LUsuario.Text = c.SobreNombre
-                CNumUsuario.Text = c.NumUsuario
+                LUsuario.Text = Permiso.SobreNombre
+                CNumUsuario.Text = Permiso.NumUsuario
                 Select Case Request("opcion")
                     Case 11
                         Titulo.Text = "Selección de Empresas para Baja"
