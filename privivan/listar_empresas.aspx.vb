@@ -273,8 +273,8 @@ Partial Class listar_empresas
         Dim cCon As String = Application("Conexion")
 
         Dim RS As String
-        Dim Bit As String
-        Dim R As String
+        Dim Siglas As String
+        Dim RFC As String
         Dim S As String
 
         Dim tx As SqlTransaction = Nothing
@@ -284,8 +284,8 @@ Partial Class listar_empresas
         sql = ""
 
         RS = ""
-        Bit = ""
-        R = ""
+        Siglas = ""
+        RFC = ""
         S = ""
 
         Try
@@ -308,8 +308,8 @@ Partial Class listar_empresas
             dr = cmd.ExecuteReader()
             dr.Read()
             RS = dr("RazonSocial")
-            Bit = dr("Siglas")
-            R = dr("RFC")
+            Siglas = dr("Siglas")
+            RFC = dr("RFC")
             dr.Close()
         Catch
             If Not dr Is Nothing Then dr.Close()
