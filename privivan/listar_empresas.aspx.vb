@@ -243,9 +243,9 @@ Partial Class listar_empresas
                 Case 11
                     MensajeBaja.ShowConfirmation("La eliminación de este registro, incluye eliminar todos los movimientos que dependen de él. Esta seguro que desea eliminarlo ?", e.Item.Cells(0).Text, True, False)
                 Case 15
-                    Response.Redirect("/privivan/empresas/consulta_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value.ToString)
+                    Response.Redirect("/privivan/empresas/consulta_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value)
                 Case 12
-                    Response.Redirect("/privivan/empresas/modifica_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value.ToString)
+                    Response.Redirect("/privivan/empresas/modifica_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value)
                 Case 14
                     CNumEmpresa.Text = e.Item.Cells(0).Text
                     CRazonSocial.Text = e.Item.Cells(3).Text
@@ -255,7 +255,7 @@ Partial Class listar_empresas
                         MensajeSusp.ShowConfirmation("Seguro que quiere Activar a " & Trim(e.Item.Cells(3).Text), "activar", True, False)
                     End If
                 Case 13
-                    Response.Redirect("/privivan/empresas/abono_cargo_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value.ToString)
+                    Response.Redirect("/privivan/empresas/abono_cargo_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value)
             End Select
         End If
     End Sub
@@ -303,7 +303,7 @@ Partial Class listar_empresas
         Try
             ' Busca los datos de la empresa antes de eliminarla, para guardarlos en la bitácora...
             sql = "Select RazonSocial, Siglas, RFC From TEmpresas Where NumEmpresa = @NumEmpresa"
-            cmd.Parameters.AddWithValue("@NumEmpresa", Key.ToString)
+            cmd.Parameters.AddWithValue("@NumEmpresa", Key)
             cmd.CommandText = sql
             dr = cmd.ExecuteReader()
             dr.Read()
@@ -315,7 +315,7 @@ Partial Class listar_empresas
             If Not dr Is Nothing Then dr.Close()
             tx.Rollback()
             ObjConexion.Close()
-            Response.Redirect(Application("PaginaError") & "?err=" & "160" & "&ref=" & Key.ToString)
+            Response.Redirect(Application("PaginaError") & "?err=" & "160" & "&ref=" & Key)
         End Try
 
         Try
@@ -347,7 +347,7 @@ Partial Class listar_empresas
             tx.Commit()
         Catch
             tx.Rollback()
-            Response.Redirect(Application("PaginaError") & "?back=-2&err=" & "220" & "&ref=" & Key.ToString & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, sql))
+            Response.Redirect(Application("PaginaError") & "?back=-2&err=" & "220" & "&ref=" & Key & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, sql))
         Finally
             ObjConexion.Close()
             ObjConexion = Nothing
