@@ -512,9 +512,7 @@ Partial Class factura_pv
         End If
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
 
@@ -663,9 +661,7 @@ Partial Class factura_pv
         End If
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
     Private Sub BtnBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBuscar.Click
@@ -988,9 +984,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
 
@@ -1044,9 +1038,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
     Protected Function RefreshDatos() As ICollection
@@ -1088,9 +1080,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
 
     End Function
 
@@ -1133,9 +1123,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
 
     End Function
 
