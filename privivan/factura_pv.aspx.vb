@@ -1280,9 +1280,9 @@ LlenoCampos:
 
             'Si el Articulo en el grid es diferente a un Ticket, el SobreNombre se pondra normalmente con cada articulo
             If DatosFactura.Items(i).Cells(7).Text <> "0" Then
-                CadenaInsert = CadenaInsert & FormatNumber(Cantidad).ToString & " Litros de " & Trim(Descripcion) + " (" & Precio + ") "
+                CadenaInsert = CadenaInsert & FormatNumber(Cantidad) & " Litros de " & Trim(Descripcion) + " (" & Precio + ") "
             Else
-                CadenaInsert = CadenaInsert & FormatNumber(Cantidad).ToString & " " & Trim(Descripcion) + " (" & Precio + ") "
+                CadenaInsert = CadenaInsert & FormatNumber(Cantidad) & " " & Trim(Descripcion) + " (" & Precio + ") "
             End If
 
             'Insertando Articulos en TArticulosFactura
