@@ -541,25 +541,25 @@ Partial Class factura_pv
         For i = 0 To DatosFacturaAUX.Items.Count - 1
             'Verificando que el Prodcuto y su Precio sea diferente al que esta en el grid actual
 
-            Dim numMovs As Array, numMovsNoCero As Boolean
+            Dim numMovs As Array, numMovsMismoTipo As Boolean
             numMovs = Split(DatosFacturaAUX.Items(i).Cells(7).Text, ",")
             If CNumMov.Text = "0" Then
                 If numMovs(0) = "0" Then
-                    numMovsNoCero = True
+                    numMovsMismoTipo = True
                 Else
-                    numMovsNoCero = False
+                    numMovsMismoTipo = False
                 End If
             Else
                 If CInt(numMovs(0)) > 0 Then
-                    numMovsNoCero = True
+                    numMovsMismoTipo = True
                 Else
-                    numMovsNoCero = False
+                    numMovsMismoTipo = False
                 End If
             End If
 
 
             If Trim(CProducto.Text) = Trim(DatosFacturaAUX.Items(i).Cells(6).Text) And _
-                numMovsNoCero And _
+                numMovsMismoTipo And _
                 Trim(CPrecio.Text) = Trim(Replace(Replace(DatosFacturaAUX.Items(i).Cells(3).Text, "$", ""), ",", "")) And _
                 CIEPS.Text = DatosFacturaAUX.Items(i).Cells(9).Text Then 'If que muestra si el producto del grid es el mismo que el que acaba de ingresar o es uno nuevo
                 NoAgregarFila = False
