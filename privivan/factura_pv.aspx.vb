@@ -512,9 +512,7 @@ Partial Class factura_pv
         End If
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
 
@@ -543,25 +541,25 @@ Partial Class factura_pv
         For i = 0 To DatosFacturaAUX.Items.Count - 1
             'Verificando que el Prodcuto y su Precio sea diferente al que esta en el grid actual
 
-            Dim numMovs As Array, numMovsNoCero As Boolean
+            Dim numMovs As Array, numMovsMismoTipo As Boolean
             numMovs = Split(DatosFacturaAUX.Items(i).Cells(7).Text, ",")
             If CNumMov.Text = "0" Then
                 If numMovs(0) = "0" Then
-                    numMovsNoCero = True
+                    numMovsMismoTipo = True
                 Else
-                    numMovsNoCero = False
+                    numMovsMismoTipo = False
                 End If
             Else
                 If CInt(numMovs(0)) > 0 Then
-                    numMovsNoCero = True
+                    numMovsMismoTipo = True
                 Else
-                    numMovsNoCero = False
+                    numMovsMismoTipo = False
                 End If
             End If
 
 
             If Trim(CProducto.Text) = Trim(DatosFacturaAUX.Items(i).Cells(6).Text) And _
-                numMovsNoCero And _
+                numMovsMismoTipo And _
                 Trim(CPrecio.Text) = Trim(Replace(Replace(DatosFacturaAUX.Items(i).Cells(3).Text, "$", ""), ",", "")) And _
                 CIEPS.Text = DatosFacturaAUX.Items(i).Cells(9).Text Then 'If que muestra si el producto del grid es el mismo que el que acaba de ingresar o es uno nuevo
                 NoAgregarFila = False
@@ -663,9 +661,7 @@ Partial Class factura_pv
         End If
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
     Private Sub BtnBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBuscar.Click
@@ -988,9 +984,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
 
@@ -1044,9 +1038,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
     End Function
 
     Protected Function RefreshDatos() As ICollection
@@ -1088,9 +1080,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
 
     End Function
 
@@ -1133,9 +1123,7 @@ LlenoCampos:
         Next i
 
         'Creando DataView para retornar el GridView
-        Dim dv As New DataView(dt)
-
-        Return dv
+        Return New DataView(dt)
 
     End Function
 
@@ -1292,9 +1280,9 @@ LlenoCampos:
 
             'Si el Articulo en el grid es diferente a un Ticket, el SobreNombre se pondra normalmente con cada articulo
             If DatosFactura.Items(i).Cells(7).Text <> "0" Then
-                CadenaInsert = CadenaInsert & FormatNumber(Cantidad).ToString & " Litros de " & Trim(Descripcion) + " (" & Precio + ") "
+                CadenaInsert = CadenaInsert & FormatNumber(Cantidad) & " Litros de " & Trim(Descripcion) + " (" & Precio + ") "
             Else
-                CadenaInsert = CadenaInsert & FormatNumber(Cantidad).ToString & " " & Trim(Descripcion) + " (" & Precio + ") "
+                CadenaInsert = CadenaInsert & FormatNumber(Cantidad) & " " & Trim(Descripcion) + " (" & Precio + ") "
             End If
 
             'Insertando Articulos en TArticulosFactura

@@ -31,11 +31,11 @@ Partial Class listar_empresas
         End Try
 
         Dim selecc As String
-        Dim c As New ClassSelvoto()
+        Dim Permiso As New ClassSelvoto()
         selecc = ""
 
 
-        Select Case c.Permiso(Application("Conexion"), Session("idenvalidar"), Request("opcion"))
+        Select Case Permiso.Permiso(Application("Conexion"), Session("idenvalidar"), Request("opcion"))
             Case 0
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=" & 0 & "&ref=" & "Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & _
                 "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, ""))
@@ -65,8 +65,8 @@ Partial Class listar_empresas
                         Response.Redirect("/privivan/selvoto.asp?mensaje=1")
                 End Select
             Case 1
-                LUsuario.Text = c.SobreNombre
-                CNumUsuario.Text = c.NumUsuario
+                LUsuario.Text = Permiso.SobreNombre
+                CNumUsuario.Text = Permiso.NumUsuario
                 Select Case Request("opcion")
                     Case 11
                         Titulo.Text = "Selección de Empresas para Baja"
@@ -243,9 +243,9 @@ Partial Class listar_empresas
                 Case 11
                     MensajeBaja.ShowConfirmation("La eliminación de este registro, incluye eliminar todos los movimientos que dependen de él. Esta seguro que desea eliminarlo ?", e.Item.Cells(0).Text, True, False)
                 Case 15
-                    Response.Redirect("/privivan/empresas/consulta_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value.ToString)
+                    Response.Redirect("/privivan/empresas/consulta_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value)
                 Case 12
-                    Response.Redirect("/privivan/empresas/modifica_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value.ToString)
+                    Response.Redirect("/privivan/empresas/modifica_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value)
                 Case 14
                     CNumEmpresa.Text = e.Item.Cells(0).Text
                     CRazonSocial.Text = e.Item.Cells(3).Text
@@ -255,7 +255,7 @@ Partial Class listar_empresas
                         MensajeSusp.ShowConfirmation("Seguro que quiere Activar a " & Trim(e.Item.Cells(3).Text), "activar", True, False)
                     End If
                 Case 13
-                    Response.Redirect("/privivan/empresas/abono_cargo_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value.ToString)
+                    Response.Redirect("/privivan/empresas/abono_cargo_empresa.aspx?NumEmpresa=" & e.Item.Cells(0).Text & "&idenvalidar=" & idenvalidar.Value)
             End Select
         End If
     End Sub
@@ -273,8 +273,8 @@ Partial Class listar_empresas
         Dim cCon As String = Application("Conexion")
 
         Dim RS As String
-        Dim Bit As String
-        Dim R As String
+        Dim Siglas As String
+        Dim RFC As String
         Dim S As String
 
         Dim tx As SqlTransaction = Nothing
@@ -284,8 +284,8 @@ Partial Class listar_empresas
         sql = ""
 
         RS = ""
-        Bit = ""
-        R = ""
+        Siglas = ""
+        RFC = ""
         S = ""
 
         Try
@@ -303,19 +303,19 @@ Partial Class listar_empresas
         Try
             ' Busca los datos de la empresa antes de eliminarla, para guardarlos en la bitácora...
             sql = "Select RazonSocial, Siglas, RFC From TEmpresas Where NumEmpresa = @NumEmpresa"
-            cmd.Parameters.AddWithValue("@NumEmpresa", Key.ToString)
+            cmd.Parameters.AddWithValue("@NumEmpresa", Key)
             cmd.CommandText = sql
             dr = cmd.ExecuteReader()
             dr.Read()
             RS = dr("RazonSocial")
-            Bit = dr("Siglas")
-            R = dr("RFC")
+            Siglas = dr("Siglas")
+            RFC = dr("RFC")
             dr.Close()
         Catch
             If Not dr Is Nothing Then dr.Close()
             tx.Rollback()
             ObjConexion.Close()
-            Response.Redirect(Application("PaginaError") & "?err=" & "160" & "&ref=" & Key.ToString)
+            Response.Redirect(Application("PaginaError") & "?err=" & "160" & "&ref=" & Key)
         End Try
 
         Try
@@ -347,7 +347,7 @@ Partial Class listar_empresas
             tx.Commit()
         Catch
             tx.Rollback()
-            Response.Redirect(Application("PaginaError") & "?back=-2&err=" & "220" & "&ref=" & Key.ToString & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, sql))
+            Response.Redirect(Application("PaginaError") & "?back=-2&err=" & "220" & "&ref=" & Key & "&error=" & Codificar.QuitarCambioDeLinea(Err.Description, sql))
         Finally
             ObjConexion.Close()
             ObjConexion = Nothing
