@@ -851,7 +851,6 @@ Partial Public Class reporte_gasolinera
         'Para el Movimiento en sí
         Dim Conn As SqlConnection = Nothing, Cmd As New SqlCommand, DR As SqlDataReader = Nothing
         Dim SQL As String = ""
-        Dim RegreseValor As Double
 
         Dim StrConn As String = Application("Conexion")
         Try 'Abrimos la Conexi@n
@@ -972,8 +971,7 @@ Partial Public Class reporte_gasolinera
         Conn = Nothing
 
         If IsNumeric(Total) = False Then Total = 0
-        RegreseValor = Total
-        Return RegreseValor
+        Return Total
     End Function
 
     ''' <summary>
