@@ -640,30 +640,30 @@ Partial Public Class reporte_gasolinera
                         ' FormatCurrency follows the current culture, and the report receives text
                         ' rather than a number. Under a culture with $ and two decimals, 1234.5
                         ' becomes "$1,234.50".
-                        AgregarParametro(FormatCurrency(VentasEmpresas).ToString, "VentasEmpresas", False)
+                        AgregarParametro(FormatCurrency(VentasEmpresas), "VentasEmpresas", False)
 
-                        AgregarParametro(FormatCurrency(ImporteVentas).ToString, "VentasContado", False)
-                        AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                        AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                        AgregarParametro(FormatCurrency(ImporteCortes).ToString, "TotalCorte", False)
-                        AgregarParametro(FormatCurrency(TCandC).ToString, "Ventas", False)
-                        AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos", False)
+                        AgregarParametro(FormatCurrency(ImporteVentas), "VentasContado", False)
+                        AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                        AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                        AgregarParametro(FormatCurrency(ImporteCortes), "TotalCorte", False)
+                        AgregarParametro(FormatCurrency(TCandC), "Ventas", False)
+                        AgregarParametro(FormatCurrency(Movimientos), "Movimientos", False)
                     End If
                 Case 2
                     AgregarParametro(CDate(FechaInicial), "FechaInicial", False)
                     AgregarParametro(CDate(FechaFinal), "FechaFinal", False)
-                    AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                    AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                    AgregarParametro(FormatCurrency(TCandC).ToString, "Ventas", False)
-                    AgregarParametro(FormatCurrency(VentasEmpresas).ToString, "VentasEmpresas", False)
-                    AgregarParametro(FormatCurrency(ImporteVentas).ToString, "VentasContado", False)
+                    AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                    AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                    AgregarParametro(FormatCurrency(TCandC), "Ventas", False)
+                    AgregarParametro(FormatCurrency(VentasEmpresas), "VentasEmpresas", False)
+                    AgregarParametro(FormatCurrency(ImporteVentas), "VentasContado", False)
                 Case 3
                     AgregarParametro(CDate(FechaInicial), "FechaInicial", False)
                     AgregarParametro(CDate(FechaFinal), "FechaFinal", False)
                     AgregarParametro(NumUsuario, "NumUsuario", False)
-                    AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                    AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                    AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos", False)
+                    AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                    AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                    AgregarParametro(FormatCurrency(Movimientos), "Movimientos", False)
 
                 Case 24
                     'Reporte Global de Despachadores
@@ -743,10 +743,10 @@ Partial Public Class reporte_gasolinera
                 Case 13
                     AgregarParametro(CDate(FechaInicial), "FechaInicial", False)
                     AgregarParametro(CDate(FechaFinal), "FechaFinal", False)
-                    AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                    AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                    AgregarParametro(FormatCurrency(ImporteCortes).ToString, "TotalCorte", False)
-                    AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos", False)
+                    AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                    AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                    AgregarParametro(FormatCurrency(ImporteCortes), "TotalCorte", False)
+                    AgregarParametro(FormatCurrency(Movimientos), "Movimientos", False)
                     Parametro = New CrystalDecisions.Shared.ParameterField
                     Parametro.ParameterFieldName = "CargosYAbonos"
                     Dim n As Integer
