@@ -101,11 +101,11 @@ Partial Public Class reporte_gasolinera
             Try : cortesPC = CInt(Session("cortesPC")) : Catch : End Try
 
             'Bitacoras
-            Dim NumEmpresa0 As String = Request("NumEmpresa")
+            Dim NumEmpresa1 As String = Request("NumEmpresa")
             Dim NumEmpresa2 As String
-            Dim NumConductor0 As String = Request("NumConductor")
+            Dim NumConductor1 As String = Request("NumConductor")
             Dim NumConductor2 As String
-            Dim NumVehiculo0 As String = Request("NumVehiculo")
+            Dim NumVehiculo1 As String = Request("NumVehiculo")
             Dim NumVehiculo2 As String
             Dim Usuarios As String = Request("Usuarios")
             ' The asterisks are added even when the text is empty, which gives "**".
@@ -113,9 +113,9 @@ Partial Public Class reporte_gasolinera
 
             ' An empty filter widens to the whole range, 0 to 9999999999. A given value becomes
             ' both bounds, so only that id matches.
-            If NumEmpresa0 = "" Then NumEmpresa0 = "0" : NumEmpresa2 = "9999999999" Else NumEmpresa2 = NumEmpresa0
-            If NumConductor0 = "" Then NumConductor0 = "0" : NumConductor2 = "9999999999" Else NumConductor2 = NumConductor0
-            If NumVehiculo0 = "" Then NumVehiculo0 = "0" : NumVehiculo2 = "9999999999" Else NumVehiculo2 = NumVehiculo0
+            If NumEmpresa1 = "" Then NumEmpresa1 = "0" : NumEmpresa2 = "9999999999" Else NumEmpresa2 = NumEmpresa1
+            If NumConductor1 = "" Then NumConductor1 = "0" : NumConductor2 = "9999999999" Else NumConductor2 = NumConductor1
+            If NumVehiculo1 = "" Then NumVehiculo1 = "0" : NumVehiculo2 = "9999999999" Else NumVehiculo2 = NumVehiculo1
             ' Text bounds for the Between on TEmpresas.Siglas. Left empty, they span "0" to
             ' "zzzzz".
             If EmpresaInicial = "" Then EmpresaInicial = "0"
@@ -758,12 +758,12 @@ Partial Public Class reporte_gasolinera
                 Case 14
                     AgregarParametro(CDate(FechaInicial), "FechaI", False)
                     AgregarParametro(CDate(FechaFinal), "FechaF", False)
-                    AgregarParametro(NumEmpresa0, "NumEmpresa1", False)
+                    AgregarParametro(NumEmpresa1, "NumEmpresa1", False)
                     AgregarParametro(NumEmpresa2, "NumEmpresa2", False)
                     AgregarParametro(DescripcionBitacora, "DescripcionBitacora", False)
-                    AgregarParametro(NumConductor0, "NumConductor1", False)
+                    AgregarParametro(NumConductor1, "NumConductor1", False)
                     AgregarParametro(NumConductor2, "NumConductor2", False)
-                    AgregarParametro(NumVehiculo0, "NumVehiculo1", False)
+                    AgregarParametro(NumVehiculo1, "NumVehiculo1", False)
                     AgregarParametro(NumVehiculo2, "NumVehiculo2", False)
                     If Usuarios = "" Then
                         Parametro = New CrystalDecisions.Shared.ParameterField
