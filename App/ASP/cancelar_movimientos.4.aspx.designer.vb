@@ -11,7 +11,6 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlPanelNota() As Panel
-            Dim result As Panel
             Dim container As Panel = New Panel()
             PanelNota = container
             container.ApplyStyleSheetSkin(Me)
@@ -86,13 +85,11 @@ Namespace ASP
             salirButton = __BuildControlBtnSalir()
             parser.AddParsedSubObject(salirButton)
             parser.AddParsedSubObject(New LiteralControl("</TD>" & vbCrLf & StrDup(8, vbTab) & "</TR>" & vbCrLf & StrDup(7, vbTab) & "</TABLE>" & vbCrLf & StrDup(6, vbTab)))
-            result = container
-            Return result
+            Return container
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlforma() As HtmlForm
-            Dim result As HtmlForm
             Dim formCtl As HtmlForm = New HtmlForm()
             forma = formCtl
             formCtl.ID = "forma"
@@ -196,8 +193,7 @@ Namespace ASP
             notaPanel = __BuildControlPanelNota()
             parser.AddParsedSubObject(notaPanel)
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & StrDup(4, vbTab) & "</tr>" & vbCrLf & StrDup(3, vbTab) & "</table>" & vbCrLf & StrDup(2, vbTab)))
-            result = formCtl
-            Return result
+            Return formCtl
         End Function
 
         <DebuggerNonUserCode()>
