@@ -230,7 +230,7 @@ Partial Class gasolinera_operacion_cancelarnotas_cancelar_movimientos_aspx
 
         ' SUBSTRING is 1-based, so this reads the fifth character of OpcionesEstacion. Top 1 means
         ' the loop runs at most once. With no station row, cortesPC stays "" and the session value
-        ' is not written, so neither cut block at 299 or 302 is rendered.
+        ' is not written, so neither cut block of the Operacion menu is rendered.
         sql = "Select Top 1 Opcion = SUBSTRING(OpcionesEstacion, 5, 1) From TEstaciones Where NumEs > 0"
         rsEstacion.Open(sql, conexion, 2, 3)
         Do While Not rsEstacion.EOF
@@ -272,7 +272,7 @@ Partial Class gasolinera_operacion_cancelarnotas_cancelar_movimientos_aspx
             menuCentros = menuCentros & "aI(""text=" & Server.HtmlEncode(Trim(rsCentros("Descripcion").Value)) & ";url=/privivan/gasolinera/operacion/ventascombustibles/redirigir_a_centro.aspx?NumCentro=" & Trim(rsCentros("NumCentro").Value) & ";"");"
             rsCentros.movenext()
             ' This is set only inside the loop, so it is True only when at least one center row
-            ' came back. It gates the "a Centros" items at 280 and 284.
+            ' came back. It gates the "a Centros" items of the Operacion menu.
             tieneCentros = True
         Loop
 
@@ -294,8 +294,8 @@ Partial Class gasolinera_operacion_cancelarnotas_cancelar_movimientos_aspx
         If opcion73 Or opcion79 Or opcion133 Or opcion81 Or opcion83 Or opcion85 Or opcion87 Or opcion89 Then
             __w.Write(vbCrLf & "aI(""image=/privivan/design/menu1/facturacion.gif;showmenu=Facturacion;text=Facturación;"");" & vbCrLf)
         End If
-        ' This uses the same option set as 338, so the entry appears whenever the submenu gets the
-        ' maintenance and folio items.
+        ' This uses the same option set as the Mantenimiento Facturas item, so the entry appears
+        ' whenever the submenu gets the maintenance and folio items.
         If opcion73 Or opcion75 Or opcion77 Or opcion79 Or opcion81 Or opcion83 Or opcion85 Or opcion87 Or opcion89 Then
             __w.Write(vbCrLf & "aI(""image=/privivan/design/menu1/facturacionempresas.gif;showmenu=Facturacion Empresas;text=Facturación Empresas;"");" & vbCrLf)
         End If
@@ -323,7 +323,7 @@ Partial Class gasolinera_operacion_cancelarnotas_cancelar_movimientos_aspx
             __w.Write(vbCrLf & "aI(""text=Abono/Cargo a Despachador;url=/privivan/despachadores/listar_despachadores_abono_cargo.aspx?opcion=23;"");" & vbCrLf & "aI(""text=Ventas Manuales Contado;url=/privivan/gasolinera/operacion/ventascombustibles/ventas_manuales_contado.aspx;"");" & vbCrLf)
         End If
         ' At most one of the two cut blocks is written when option 53 is held. Which one depends
-        ' on the station flag read at 228. When cortesPC is "", neither is written.
+        ' on the station flag read above. When cortesPC is "", neither is written.
         If opcion53 And cortesPC = "0" Then
             Me.WriteUTF8ResourceString(__w, 16116, 340, True)
         End If
