@@ -101,11 +101,11 @@ Partial Public Class reporte_gasolinera
             Try : cortesPC = CInt(Session("cortesPC")) : Catch : End Try
 
             'Bitacoras
-            Dim NumEmpresa0 As String = Request("NumEmpresa")
+            Dim NumEmpresa1 As String = Request("NumEmpresa")
             Dim NumEmpresa2 As String
-            Dim NumConductor0 As String = Request("NumConductor")
+            Dim NumConductor1 As String = Request("NumConductor")
             Dim NumConductor2 As String
-            Dim NumVehiculo0 As String = Request("NumVehiculo")
+            Dim NumVehiculo1 As String = Request("NumVehiculo")
             Dim NumVehiculo2 As String
             Dim Usuarios As String = Request("Usuarios")
             ' The asterisks are added even when the text is empty, which gives "**".
@@ -113,9 +113,9 @@ Partial Public Class reporte_gasolinera
 
             ' An empty filter widens to the whole range, 0 to 9999999999. A given value becomes
             ' both bounds, so only that id matches.
-            If NumEmpresa0 = "" Then NumEmpresa0 = "0" : NumEmpresa2 = "9999999999" Else NumEmpresa2 = NumEmpresa0
-            If NumConductor0 = "" Then NumConductor0 = "0" : NumConductor2 = "9999999999" Else NumConductor2 = NumConductor0
-            If NumVehiculo0 = "" Then NumVehiculo0 = "0" : NumVehiculo2 = "9999999999" Else NumVehiculo2 = NumVehiculo0
+            If NumEmpresa1 = "" Then NumEmpresa1 = "0" : NumEmpresa2 = "9999999999" Else NumEmpresa2 = NumEmpresa1
+            If NumConductor1 = "" Then NumConductor1 = "0" : NumConductor2 = "9999999999" Else NumConductor2 = NumConductor1
+            If NumVehiculo1 = "" Then NumVehiculo1 = "0" : NumVehiculo2 = "9999999999" Else NumVehiculo2 = NumVehiculo1
             ' Text bounds for the Between on TEmpresas.Siglas. Left empty, they span "0" to
             ' "zzzzz".
             If EmpresaInicial = "" Then EmpresaInicial = "0"
@@ -640,30 +640,30 @@ Partial Public Class reporte_gasolinera
                         ' FormatCurrency follows the current culture, and the report receives text
                         ' rather than a number. Under a culture with $ and two decimals, 1234.5
                         ' becomes "$1,234.50".
-                        AgregarParametro(FormatCurrency(VentasEmpresas).ToString, "VentasEmpresas", False)
+                        AgregarParametro(FormatCurrency(VentasEmpresas), "VentasEmpresas", False)
 
-                        AgregarParametro(FormatCurrency(ImporteVentas).ToString, "VentasContado", False)
-                        AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                        AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                        AgregarParametro(FormatCurrency(ImporteCortes).ToString, "TotalCorte", False)
-                        AgregarParametro(FormatCurrency(TCandC).ToString, "Ventas", False)
-                        AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos", False)
+                        AgregarParametro(FormatCurrency(ImporteVentas), "VentasContado", False)
+                        AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                        AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                        AgregarParametro(FormatCurrency(ImporteCortes), "TotalCorte", False)
+                        AgregarParametro(FormatCurrency(TCandC), "Ventas", False)
+                        AgregarParametro(FormatCurrency(Movimientos), "Movimientos", False)
                     End If
                 Case 2
                     AgregarParametro(CDate(FechaInicial), "FechaInicial", False)
                     AgregarParametro(CDate(FechaFinal), "FechaFinal", False)
-                    AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                    AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                    AgregarParametro(FormatCurrency(TCandC).ToString, "Ventas", False)
-                    AgregarParametro(FormatCurrency(VentasEmpresas).ToString, "VentasEmpresas", False)
-                    AgregarParametro(FormatCurrency(ImporteVentas).ToString, "VentasContado", False)
+                    AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                    AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                    AgregarParametro(FormatCurrency(TCandC), "Ventas", False)
+                    AgregarParametro(FormatCurrency(VentasEmpresas), "VentasEmpresas", False)
+                    AgregarParametro(FormatCurrency(ImporteVentas), "VentasContado", False)
                 Case 3
                     AgregarParametro(CDate(FechaInicial), "FechaInicial", False)
                     AgregarParametro(CDate(FechaFinal), "FechaFinal", False)
                     AgregarParametro(NumUsuario, "NumUsuario", False)
-                    AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                    AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                    AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos", False)
+                    AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                    AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                    AgregarParametro(FormatCurrency(Movimientos), "Movimientos", False)
 
                 Case 24
                     'Reporte Global de Despachadores
@@ -743,10 +743,10 @@ Partial Public Class reporte_gasolinera
                 Case 13
                     AgregarParametro(CDate(FechaInicial), "FechaInicial", False)
                     AgregarParametro(CDate(FechaFinal), "FechaFinal", False)
-                    AgregarParametro(FormatCurrency(ImporteAbonos).ToString, "TotalAbonos", False)
-                    AgregarParametro(FormatCurrency(ImporteCargos).ToString, "TotalCargos", False)
-                    AgregarParametro(FormatCurrency(ImporteCortes).ToString, "TotalCorte", False)
-                    AgregarParametro(FormatCurrency(Movimientos).ToString, "Movimientos", False)
+                    AgregarParametro(FormatCurrency(ImporteAbonos), "TotalAbonos", False)
+                    AgregarParametro(FormatCurrency(ImporteCargos), "TotalCargos", False)
+                    AgregarParametro(FormatCurrency(ImporteCortes), "TotalCorte", False)
+                    AgregarParametro(FormatCurrency(Movimientos), "Movimientos", False)
                     Parametro = New CrystalDecisions.Shared.ParameterField
                     Parametro.ParameterFieldName = "CargosYAbonos"
                     Dim n As Integer
@@ -758,12 +758,12 @@ Partial Public Class reporte_gasolinera
                 Case 14
                     AgregarParametro(CDate(FechaInicial), "FechaI", False)
                     AgregarParametro(CDate(FechaFinal), "FechaF", False)
-                    AgregarParametro(NumEmpresa0, "NumEmpresa1", False)
+                    AgregarParametro(NumEmpresa1, "NumEmpresa1", False)
                     AgregarParametro(NumEmpresa2, "NumEmpresa2", False)
                     AgregarParametro(DescripcionBitacora, "DescripcionBitacora", False)
-                    AgregarParametro(NumConductor0, "NumConductor1", False)
+                    AgregarParametro(NumConductor1, "NumConductor1", False)
                     AgregarParametro(NumConductor2, "NumConductor2", False)
-                    AgregarParametro(NumVehiculo0, "NumVehiculo1", False)
+                    AgregarParametro(NumVehiculo1, "NumVehiculo1", False)
                     AgregarParametro(NumVehiculo2, "NumVehiculo2", False)
                     If Usuarios = "" Then
                         Parametro = New CrystalDecisions.Shared.ParameterField
@@ -851,7 +851,6 @@ Partial Public Class reporte_gasolinera
         'Para el Movimiento en sí
         Dim Conn As SqlConnection = Nothing, Cmd As New SqlCommand, DR As SqlDataReader = Nothing
         Dim SQL As String = ""
-        Dim RegreseValor As Double
 
         Dim StrConn As String = Application("Conexion")
         Try 'Abrimos la Conexi@n
@@ -972,8 +971,7 @@ Partial Public Class reporte_gasolinera
         Conn = Nothing
 
         If IsNumeric(Total) = False Then Total = 0
-        RegreseValor = Total
-        Return RegreseValor
+        Return Total
     End Function
 
     ''' <summary>
