@@ -428,7 +428,7 @@ Partial Class factura_pv
                     dr(9) = DatosFactura.Items(i).Cells(10).Text
 
                     'Sumandole el TotalIVA del grid con el TotalIVA para agregar
-                    dr(10) = CDbl(DatosFactura.Items(i).Cells(11).Text) + CDbl(CImporte.Text / (1 + CIVA.Text / 100) * (CIVA.Text / 100))
+                    dr(10) = CDbl(DatosFactura.Items(i).Cells(11).Text) + CImporte.Text / (1 + CIVA.Text / 100) * (CIVA.Text / 100)
 
                     dr(11) = DatosFactura.Items(i).Cells(12).Text
                     'Agregando Fila
@@ -581,7 +581,7 @@ Partial Class factura_pv
                     dr(9) = DatosFacturaAUX.Items(i).Cells(10).Text
 
                     'Sumandole el TotalIVA del grid con el TotalIVA para agregar
-                    dr(10) = CDbl(DatosFacturaAUX.Items(i).Cells(11).Text) + CDbl(CImporte.Text / (1 + CIVA.Text / 100) * (CIVA.Text / 100))
+                    dr(10) = CDbl(DatosFacturaAUX.Items(i).Cells(11).Text) + CImporte.Text / (1 + CIVA.Text / 100) * (CIVA.Text / 100)
 
                     dr(11) = DatosFacturaAUX.Items(i).Cells(12).Text
                     'Agregando Fila
