@@ -63,8 +63,7 @@ Namespace Global.ASP
             control.ID = "Titulo"
             Dim parser As IParserAccessor = control
             ' The title text is added as a child literal. A Label with child controls renders
-            ' those children instead of its Text, so setting Text later would have no visible
-            ' effect while this child remains.
+            ' those children instead of its Text; setting Text later clears them.
             parser.AddParsedSubObject(New LiteralControl("Conexiones Selvoto"))
             Return control
         End Function
